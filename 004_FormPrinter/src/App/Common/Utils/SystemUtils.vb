@@ -1,0 +1,106 @@
+Imports Microsoft.Win32
+
+Namespace App.Common.Utils
+Public Class SystemUtils
+
+#Region "System Environment"
+
+	''' <summary>
+	''' Gibt die Auflösung des Bildschirms zurück (DPI).
+	''' </summary>
+	Public Shared ReadOnly Property SystemDPI As Resolution
+		Get
+			' Graphics for the whole screen. Using disposes it even though the value is returned
+			' from inside the block.
+			Using grfx As Graphics = Drawing.Graphics.FromHwnd(IntPtr.Zero)
+				Return New Resolution(grfx.DpiX, grfx.DpiY)
+			End Using
+		End Get
+	End Property
+
+
+	''' <summary>
+	''' Gibt an, ob die Anwendung als 64 Bit Prozess ausgeführt wird.
+	''' </summary>
+	Public Shared ReadOnly Property Is64BitInstance() As Boolean
+		Get
+			' Pointer size is 8 bytes in a 64-bit process and 4 in a 32-bit one.
+			Return IntPtr.Size = 8
+		End Get
+	End Property
+
+
+	Public Shared Function GetInstalledFrameworkVersions() As IEnumerable(Of String)
+		Dim funcsDictionary As New Dictionary(Of String, Func(Of Boolean)) From {
+			{"3.5", New Func(Of Boolean)(AddressOf DotNet35Installed)},
+			{"4.0", New Func(Of Boolean)(AddressOf DotNet40Installed)},
+			{"4.5", New Func(Of Boolean)(AddressOf DotNet45Installed)},
+			{"4.5.1", New Func(Of Boolean)(AddressOf DotNet451Installed)},
+			{"4.5.2", New Func(Of Boolean)(AddressOf DotNet452Installed)}
+		}
+		Dim query = From v In funcsDictionary
+					Where v.Value.Invoke()
+					Select v.Key
+		' ToArray runs every registry check once here, not again on each enumeration of the
+		' result.
+		Return query.ToArray()
+	End Function
+
+
+#Region "Check registry NDP nodes to list what .NET is installed"
+
+	Private Shared ReadOnly Property NetFrameworkBaseKey As RegistryKey
+		Get
+			Return RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, "").OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\")
+		End Get
+	End Property
+
+	Private Shared Function DotNet35Installed() As Boolean
+		' https://support.microsoft.com/en-us/kb/318785
+		Dim key = NetFrameworkBaseKey.OpenSubKey("v3.5")
+
+		' if the registry key exists, .NET 3.5 is installed
+		Return (key IsNot Nothing)
+	End Function
+
+	Private Shared Function DotNet40Installed() As Boolean
+		Dim key = NetFrameworkBaseKey.OpenSubKey("v4")
+
+		Return (key IsNot Nothing)
+	End Function
+
+	Private Shared Function DotNet45Installed() As Boolean
+		Dim key = NetFrameworkBaseKey.OpenSubKey("v4\Full")
+		' A missing Release value converts to 0 and fails the check. The thresholds rise from 4.5
+		' to 4.5.2, so a machine that passes 4.5.2 also reports 4.5 and 4.5.1.
+		If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 378389 Then
+			Return True
+		End If
+
+		Return 0
+	End Function
+
+	Private Shared Function DotNet451Installed() As Boolean
+		Dim key = NetFrameworkBaseKey.OpenSubKey("v4\Full")
+		If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 378675 Then
+			Return True
+		End If
+
+		Return 0
+	End Function
+
+	Private Shared Function DotNet452Installed() As Boolean
+		Dim key = NetFrameworkBaseKey.OpenSubKey("v4\Full")
+		If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 379893 Then
+			Return True
+		End If
+
+		Return 0
+	End Function
+
+#End Region
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,28 @@
+Namespace App.Core.DataConnect.Exceptions
+''' <summary>
+''' Serializable so the exception can cross serialization boundaries.
+''' </summary>
+<Serializable()> _
+Public Class DataConnectException : Inherits Exception
+
+    Private ReadOnly _errorCode As DataConnectErrorCode
+    Public ReadOnly Property ErrorCode As DataConnectErrorCode
+        Get
+            Return _errorCode
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The error code is fixed at construction and cannot be changed later.
+    ''' </summary>
+    Sub New(ByVal message As String, ByVal errorCode As DataConnectErrorCode)
+        MyBase.New(message)
+        _errorCode = errorCode
+    End Sub
+
+    Sub New(ByVal message As String, ByVal errorCode As DataConnectErrorCode, ByVal innerException As Exception)
+        MyBase.New(message, innerException)
+        _errorCode = errorCode
+    End Sub
+End Class
+End namespace

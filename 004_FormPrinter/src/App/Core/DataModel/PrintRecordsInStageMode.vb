@@ -1,0 +1,9 @@
+Namespace App.Core.DataModel
+  ''' <summary>
+  ''' NeverConfirm is value 0, so no confirmation is requested unless another mode is set.
+  ''' </summary>
+  Public Enum PrintRecordsInStageMode
+    NeverConfirm
+    ConfirmEveryRecord
+  End Enum
+End Namespace

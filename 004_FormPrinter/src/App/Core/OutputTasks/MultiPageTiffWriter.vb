@@ -1,0 +1,86 @@
+Imports System.Drawing.Imaging
+Imports System.IO
+Imports FormPrinter.App.Common.ChainTask
+Imports FormPrinter.App.Common.Utils
+
+Namespace App.Core.OutputTasks
+    ''' <summary>
+    ''' Write Image data as a TiffFormat with Multiple Pages to Stream
+    ''' </summary>
+    ''' <typeparam name="TOutputData">Type of Returned Image / Page in Output</typeparam>
+    ''' <remarks></remarks>
+    Public Class MultiPageTiffWriter(Of TOutputData)
+        Inherits ChainTaskLink(Of IEnumerable(Of TOutputData), Stream, VoidValue, TOutputData, VoidValue, Image)
+
+        Public Sub New(inner As IChainTask(Of TOutputData, VoidValue, Image))
+            MyBase.New(inner)
+        End Sub
+
+        ''' <summary>
+        ''' Disposes every page, including the first, so this runs only after Flush.
+        ''' </summary>
+        Private Shared Sub ReleaseImages(images As IEnumerable(Of Image))
+            For Each img In images
+                img.Dispose()
+            Next
+        End Sub
+
+        Public Overrides Sub InitializePerform(allData As IEnumerable(Of IEnumerable(Of TOutputData)))
+            inner.InitializePerform(allData.Flatten)
+        End Sub
+
+        ''' <summary>
+        ''' Render multiple Data to Tiff Image as MultiPage Document
+        ''' </summary>
+        ''' <param name="data">Data to ConvertJ</param>
+        ''' <param name="stream">a Stream for saving the MultiPage TIFF</param>
+        ''' <remarks></remarks>
+        Public Overrides Function Perform(data As IEnumerable(Of TOutputData), stream As Stream) As VoidValue
+            ' With empty data, nothing is written to the stream.
+            If data.Any Then
+                ' All pages are rendered into memory first, because the first image must start the
+                ' file before the others are appended.
+                Dim lstPages = GetImages(data)
+                Dim firstPage = lstPages.First
+
+                Dim tiffCodec = ImageFormat.Tiff.GetImageDecoder
+                ' One parameter set is reused. Its single entry is replaced before each save step.
+                Dim ep As New EncoderParameters(1)
+
+                'Save first Page and init Multipage-Output
+                ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.MultiFrame))
+                ' MultiFrame on the first Save opens a multi-frame TIFF. Later frames are added
+                ' through SaveAdd on this same first image.
+                firstPage.Save(stream, tiffCodec, ep)
+
+                'Add all Frames to MultiPage-Document
+                ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.FrameDimensionPage))
+                For Each p In lstPages.Skip(1)
+                    ' Each further image becomes a new page, in data order.
+                    firstPage.SaveAdd(p, ep)
+                Next
+
+                ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.Flush))
+                ' Flush completes the multi-frame file. Without it the TIFF is left unfinished.
+                firstPage.SaveAdd(ep)
+
+                'Release memory of all references Images
+                ReleaseImages(lstPages)
+
+            End If
+
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' Convert Data to a List of Render Images
+        ''' </summary>
+        ''' <param name="data">Data to convert</param>
+        ''' <returns>List of Convertedd Images</returns>
+        ''' <remarks>All Tiff Pages are in memory until the complete Data is initialized</remarks>
+        Private Function GetImages(data As IEnumerable(Of TOutputData)) As IEnumerable(Of Image)
+            Return (From d As TOutputData In data
+                    Select inner.Perform(d, Nothing)).ToArray()
+        End Function
+    End Class
+End Namespace
