@@ -62,6 +62,8 @@ Partial Public Class AppWorkspace
 
 
     Public Structure ArrayWrapper(Of T)
+        Implements ICloneable
+
         Private _Array() As T
         Public ReadOnly Property Array As T()
             Get
@@ -81,6 +83,13 @@ Partial Public Class AppWorkspace
             ' the list be compared.
             Return TypeOf obj Is ArrayWrapper(Of T) AndAlso _
                 Me.Array.SequenceEqual(CType(obj, ArrayWrapper(Of T)).Array)
+        End Function
+
+        ''' <summary>
+        ''' Flache Kopie: ein neues Array mit denselben Elementen, damit UndoRedo die Version klonen kann.
+        ''' </summary>
+        Public Function Clone() As Object Implements ICloneable.Clone
+            Return New ArrayWrapper(Of T)(CType(Me.Array.Clone(), T()))
         End Function
 
         Public Shared Operator =(ByVal a As ArrayWrapper(Of T), ByVal b As ArrayWrapper(Of T))
@@ -731,7 +740,7 @@ Partial Public Class AppWorkspace
                 ' Items must not be this collection or a query over it, because the inner list
                 ' changes while it is enumerated. A page not in the collection makes IndexOf
                 ' return -1 and the removal throws. Nothing entries are skipped.
-                For Each Item In Items
+                For Each Item As AppWorkspacePage In Items
                     Me.RemoveInternal(Item)
                 Next
                 Me.HandleListItemsChanged()

@@ -95,7 +95,7 @@ Partial Public Class AppWorkspace
                 If disposing Then
                     URHelper.Dispose()
                     ' Disposing the collection also disposes every page it holds.
-                    For Each Item In Me.Items
+                    For Each Item As AppWorkspacePage In Me.Items
                         Item.Dispose()
                     Next
                 End If
@@ -172,7 +172,7 @@ Partial Public Class AppWorkspace
             End Get
         End Property
 
-        Default Public ReadOnly Property Count(DrawLevel As DrawPriority) As Integer
+        Public ReadOnly Property Count(DrawLevel As DrawPriority) As Integer
             Get
                 Dim Anzahl As Integer
                 Dim startIndex = ItemCountBeforeDrawLevel(DrawLevel)
@@ -228,7 +228,7 @@ Partial Public Class AppWorkspace
             End Get
         End Property
 
-        Public Property Item(index As Integer) As ISelectableObject Implements IList(Of ISelectableObject).Item
+        Default Public Property Item(index As Integer) As ISelectableObject Implements IList(Of ISelectableObject).Item
             Get
                 If index < 0 OrElse Not index < InnerList.Count Then Throw New ArgumentOutOfRangeException("index out of range")
                 Return InnerList(index)
@@ -313,7 +313,7 @@ Partial Public Class AppWorkspace
                 ' Redraw in AddInternal still runs. A single canvas redraw and cursor update
                 ' follow the loop.
                 UpdateInterface = False
-                For Each Item In Items
+                For Each Item As ISelectableObject In Items
                     AddInternal(Item, False)
                 Next
                 UpdateInterface = True
@@ -461,7 +461,7 @@ Partial Public Class AppWorkspace
             Dim index As Integer = Me.IndexOf(Item)
             If index = -1 Then Throw New ArgumentException("Element ist nicht Bestandteil dieser Collection")
             ' Valid z-indices run from 0 to the number of items in this level minus one.
-            If newZIndex = -1 OrElse newZIndex > Me(Item.DrawLevel) - 1 Then Throw New System.IndexOutOfRangeException("Es wurde ein zu hoher Z-Index angegeben.")
+            If newZIndex = -1 OrElse newZIndex > Me.Count(Item.DrawLevel) - 1 Then Throw New System.IndexOutOfRangeException("Es wurde ein zu hoher Z-Index angegeben.")
 
             Dim zIndexBasis As Integer = ItemCountBeforeDrawLevel(Item.DrawLevel)
             Dim newIndex As Integer = zIndexBasis + newZIndex

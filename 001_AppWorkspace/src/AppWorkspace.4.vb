@@ -961,7 +961,6 @@ Partial Public Class AppWorkspace
     Partial Public Class TurboImageRenderer
         Implements IDisposable
 
-        Private Const GenerateCacheSizeDiffSchwelle As Single = 2.2
         Private Const PeanutAbsDelta As Integer = 100
         Private Const MaxCopyCount As Integer = 4
 

@@ -17,7 +17,7 @@ Partial Public Class AppWorkspace
 
     Protected WithEvents _SelectedObjects As SelectedSelectableObjectCollection
 
-    Public Event SelectedObjectsChanged As SelectedObjectsChangedEventHandler
+    Public Event SelectedObjectsChanged As SelectedSelectableObjectCollection.SelectedObjectsChangedEventHandler
 
     ''' <summary>
     ''' Statt direkt die Eventmethode SelectedObjectsChanged aufzurufen wird diese Methode aufgerufen.
@@ -94,21 +94,21 @@ Partial Public Class AppWorkspace
         For Each Page In Pages
             ' Position and scale changes affect objects on every page. The other object events go
             ' only to the selected page.
-            RaiseObjectEvent(Sub(obj) obj.RaiseCanvasPositionChanged(), Page)
+            RaiseObjectEvent(Sub(obj) obj.Object_CanvasPositionChanged(Me, EventArgs.Empty), Page)
         Next
     End Sub
 
     ''' <summary>Wird aufgerufen, wenn ein Kontextmenu angefordert wird.</summary>
     Protected Sub OnObjectContexMenu(e As CooperatedContextMenuEventArgs)
-        RaiseObjectEvent(Sub(obj) obj.RaiseContextMenuRequested(e))
+        RaiseObjectEvent(Sub(obj) obj.Object_ContexMenu(Me, e))
     End Sub
 
     Protected Sub OnObjectDragOver(e As ObjDragEventArgs)
-        RaiseObjectEvent(Sub(obj) obj.RaiseDragOver(e))
+        RaiseObjectEvent(Sub(obj) obj.Object_DragOver(Me, e))
     End Sub
 
     Protected Sub OnObjectDragDrop(e As ObjDragEventArgs)
-        RaiseObjectEvent(Sub(obj) obj.RaiseDragDrop(e))
+        RaiseObjectEvent(Sub(obj) obj.Object_DragDrop(Me, e))
     End Sub
 
     Protected Sub OnObjectKeyDown(e As KeyEventArgs)
@@ -116,7 +116,7 @@ Partial Public Class AppWorkspace
         ' Every object sees the event as unhandled at first. The same args instance is passed on,
         ' so once one object sets Handled, later objects see True.
         e.Handled = False
-        RaiseObjectEvent(Sub(obj) obj.RaiseKeyDown(e))
+        RaiseObjectEvent(Sub(obj) obj.Object_KeyDown(Me, e))
 
         ' Restores the caller's value, so Handled set by an object never reaches the caller.
         e.Handled = handled
@@ -125,26 +125,26 @@ Partial Public Class AppWorkspace
     Protected Sub OnObjectKeyUp(e As KeyEventArgs)
         Dim handled = e.Handled
         e.Handled = False
-        RaiseObjectEvent(Sub(obj) obj.RaiseKeyUp(e))
+        RaiseObjectEvent(Sub(obj) obj.Object_KeyUp(Me, e))
         e.Handled = handled
     End Sub
 
     Protected Sub OnObjectMouseDown(e As CooperatedObjMouseEventArgs)
-        RaiseObjectEvent(Sub(obj) obj.RaiseMouseDown(e))
+        RaiseObjectEvent(Sub(obj) obj.Object_MouseDown(Me, e))
 
     End Sub
     ''' <remarks>Da in diese Mehotde auch ohne Aufruf vom System (wie z.B. .PerformMouseEnter) kann es sein, dass noch kein AktAction-Objekt gesetzt wurde.
     ''' Aus diesem Grunde wird bei Bedarf der Klon eines leeren SelObjAction-Objektes generiert.</remarks>
     Protected Sub OnObjectMouseMove(e As ObjMouseEventArgs)
         Dim CoopArgs = GetCooperatedObjMouseEventArgs(e)
-        RaiseObjectEvent(Sub(obj) obj.RaiseMouseMove(CoopArgs))
+        RaiseObjectEvent(Sub(obj) obj.Object_MouseMove(Me, CoopArgs))
     End Sub
 
     ''' <remarks>Da in diese Mehotde auch ohne Aufruf vom System (wie z.B. .PerformMouseEnter) kann es sein, dass noch kein AktAction-Objekt gesetzt wurde.
     ''' Aus diesem Grunde wird bei Bedarf der Klon eines leeren SelObjAction-Objektes generiert.</remarks>
     Protected Sub OnObjectMouseUp(e As ObjMouseEventArgs)
         Dim CoopArgs = GetCooperatedObjMouseEventArgs(e)
-        RaiseObjectEvent(Sub(obj) obj.RaiseMouseUp(CoopArgs))
+        RaiseObjectEvent(Sub(obj) obj.Object_MouseUp(Me, CoopArgs))
         ' Ends the current action after all objects have seen MouseUp. Later moves then get the
         ' empty fallback action from GetCooperatedObjMouseEventArgs.
         AktAction = Nothing
@@ -153,23 +153,23 @@ Partial Public Class AppWorkspace
     Protected Sub OnObjectDoubleClick(e As MouseEventArgs)
         ' Built directly from the control event, without the current action.
         Dim ObjArgs = New ObjMouseEventArgs(e, ScaleFactor, Translatation)
-        RaiseObjectEvent(Sub(obj) obj.RaiseDoubleClick(ObjArgs))
+        RaiseObjectEvent(Sub(obj) obj.Object_DoubleClick(Me, ObjArgs))
     End Sub
 
     Protected Sub OnObjectMouseWheel(e As ObjMouseEventArgs)
         Dim CoopArgs = GetCooperatedObjMouseEventArgs(e)
-        RaiseObjectEvent(Sub(obj) obj.RaiseMouseWheel(CoopArgs))
+        RaiseObjectEvent(Sub(obj) obj.Object_MouseWheel(Me, CoopArgs))
     End Sub
 
     Protected Sub OnObjectRubberBand(RubberBand As RectangleF)
         ' A new RubberBandEventArgs is created for each object, so no object sees another one's
         ' changes to the args.
-        RaiseObjectEvent(Sub(obj) obj.RaiseRubberBand(New RubberBandEventArgs(RubberBand, CanvasRectScaled(SelectedPage), RubberBandModus)))
+        RaiseObjectEvent(Sub(obj) obj.Object_RubberBand(Me, New RubberBandEventArgs(RubberBand, CanvasRectScaled(SelectedPage), RubberBandModus)))
     End Sub
 
     Protected Sub OnObjectScaleFactorChanged()
         For Each Page In Pages
-            RaiseObjectEvent(Sub(obj) obj.RaiseScaleFactorChanged(), Page)
+            RaiseObjectEvent(Sub(obj) obj.Object_ScaleFactorChanged(Me, EventArgs.Empty), Page)
         Next
     End Sub
 
@@ -552,7 +552,7 @@ Partial Public Class AppWorkspace
                 CanvasMargin = .GetPadding("CanvasMargin")
                 BackColor = .GetColor("BackColor")
                 ' If the attribute is absent, the current value of SaveBGCompressed is kept.
-                If .HasAttribute("SaveBGCompressed") Then SaveBGCompressed = .GetBoolean("SaveBGCompressed")
+                If .ContainsElement("SaveBGCompressed") Then SaveBGCompressed = .GetBoolean("SaveBGCompressed")
                 BackgroundImage = .GetImage("BackgroundImage")
 
                 ' Existing objects are removed, so loading replaces the page content rather than
@@ -761,12 +761,12 @@ Partial Public Class AppWorkspace
                     Page.RaiseObjectMessage(sender, e)
                 Next
             Else
-                RaiseObjectEvent(Sub(obj) obj.RaiseObjectMessage(sender, e))
+                RaiseObjectEvent(Sub(obj) obj.Object_Message(sender, e))
             End If
         End Sub
 
         Protected Sub OnAppWorkspaceChanged(e As AppWorkspaceChangedEventArgs)
-            RaiseObjectEvent(Sub(obj) obj.RaiseAppWorkspaceChanged(e))
+            RaiseObjectEvent(Sub(obj) obj.Object_AppWorkspaceChanged(Me, e))
         End Sub
 
         ''' <summary>wird aufgerufen um alle Cursorevents eines Objektes zu starten.</summary>

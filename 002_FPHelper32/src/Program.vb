@@ -119,8 +119,6 @@ Module Program
                 ' Missing libraries are reported as ERROR 108 instead of a crash report.
                 If (File.Exists(AppDomain.CurrentDomain.BaseDirectory & "/NTwain.dll") = False) Then
                     Throw New OperationException(ErrorId.Scan_ComponentMissing, "NTwain.dll wurde nicht im FormPrinter-Verzeichnis gefunden")
-                ElseIf (File.Exists(AppDomain.CurrentDomain.BaseDirectory & "/CommonWin32.dll") = False) Then
-                    Throw New OperationException(ErrorId.Scan_ComponentMissing, "CommonWin32.dll wurde nicht im FormPrinter-Verzeichnis gefunden")
                 End If
                 Dim imagePaths As IEnumerable(Of String)
                 ' The flag is matched anywhere among the remaining arguments.
@@ -166,6 +164,20 @@ Module Program
 
                 ' Paths are pipe-separated; if nothing was scanned, the line is just "OK ".
                 ExitWithSuccess(String.Join("|", localImagePaths))
+
+            Case "WIA_XP"
+                LogAction("Start WIA_XP")
+                Dim imagePath As String
+                Try
+                    imagePath = WIA_XP.scanImageWIA_XP()
+                Catch ex As DllNotFoundException
+                    ' As for TWAIN, a library that cannot be loaded (here COM itself) is a missing
+                    ' component, not a crash.
+                    Throw New OperationException(ErrorId.Scan_ComponentMissing, "WIA konnte nicht geladen werden: " + ex.Message)
+                End Try
+                ' Nothing means no device or no image was chosen.
+                If imagePath Is Nothing Then Throw New OperationException(ErrorId.Scan_Abort)
+                ExitWithSuccess(imagePath)
 
         End Select
     End Sub

@@ -31,13 +31,13 @@ Module Utils
             ' 8 characters from 36 give 36^8, about 2.8 trillion, possible names.
             Dim fileName = New String(Enumerable.Repeat(chars, 8).[Select](Function(s) s(rnd.Next(s.Length))).ToArray())
 
-            Dim tmpDirectory As String = $"{OriginalCurrentDirectory}\tmp"
+            Dim tmpDirectory As String = IO.Path.Combine(OriginalCurrentDirectory, "tmp")
             If Not IO.Directory.Exists(tmpDirectory) Then
                 IO.Directory.CreateDirectory(tmpDirectory)
                 ' Only a folder created here is marked hidden.
                 IO.File.SetAttributes(tmpDirectory, IO.FileAttributes.Hidden)
             End If
-            Dim path As String = $"{tmpDirectory}\{fileName}.tmp"
+            Dim path As String = IO.Path.Combine(tmpDirectory, fileName & ".tmp")
             ' Retries with a new name on a collision. No file is created here.
             If IO.File.Exists(path) Then Return GetLocalTmpFileName() Else Return path
         Catch ex As Exception

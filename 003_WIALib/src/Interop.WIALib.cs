@@ -27,6 +27,13 @@ namespace WIALib {
     [Guid("B10BA1BC-3713-4EC0-8EEA-690EBD2CED8A")]
     public interface IWia {
         
+        [DispId(1)]
+        Collection Devices {
+            [DispId(1)]
+            [return: MarshalAs(UnmanagedType.Interface)]
+            get;
+        }
+        
         /// <summary>
         /// Device travels as a VARIANT passed by reference, so the callee may replace the object
         /// the caller passed in.
@@ -58,6 +65,13 @@ namespace WIALib {
         // Members of IWia
         // 
         
+        [DispId(1)]
+        public extern virtual Collection Devices {
+            [DispId(1)]
+            [return: MarshalAs(UnmanagedType.Interface)]
+            get;
+        }
+        
         [DispId(2)]
         [return: MarshalAs(UnmanagedType.Interface)]
         public extern virtual Item Create(
@@ -82,6 +96,13 @@ namespace WIALib {
         // Members of IWia
         // 
         
+        [DispId(1)]
+        public extern virtual Collection Devices {
+            [DispId(1)]
+            [return: MarshalAs(UnmanagedType.Interface)]
+            get;
+        }
+        
         [DispId(2)]
         [return: MarshalAs(UnmanagedType.Interface)]
         public extern virtual Item Create(
@@ -93,6 +114,12 @@ namespace WIALib {
         [TypeLibFunc(64)]
         public extern virtual void _DebugDialog(
                                     int fWait);
+        
+        public virtual extern event _IWiaEvents_OnDeviceConnectedEventHandler OnDeviceConnected;
+        
+        public virtual extern event _IWiaEvents_OnDeviceDisconnectedEventHandler OnDeviceDisconnected;
+        
+        public virtual extern event _IWiaEvents_OnTransferCompleteEventHandler OnTransferComplete;
     }
     
     // Event interface WIALib._IWiaEvents
@@ -754,6 +781,13 @@ namespace WIALib {
     [Guid("5267FF5E-7CAF-4769-865D-17A25968525E")]
     public interface IWiaDeviceInfo {
         
+        [DispId(2)]
+        string Type {
+            [DispId(2)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+        }
+        
         [DispId(1)]
         [return: MarshalAs(UnmanagedType.Interface)]
         Item Create();
@@ -773,6 +807,13 @@ namespace WIALib {
         // Members of IWiaDeviceInfo
         // 
         
+        [DispId(2)]
+        public extern virtual string Type {
+            [DispId(2)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+        }
+        
         [DispId(1)]
         [return: MarshalAs(UnmanagedType.Interface)]
         public extern virtual Item Create();
@@ -787,6 +828,12 @@ namespace WIALib {
     [TypeLibType(4160)]
     [Guid("C34C8CE7-B253-4F89-AA25-8A24AD71D0C0")]
     public interface ICollection : System.Collections.IEnumerable {
+        
+        [DispId(1)]
+        int Count {
+            [DispId(1)]
+            get;
+        }
         
         /// <summary>
         /// DispId -4 is the standard enumerator id. The custom marshaler wraps the returned
@@ -807,6 +854,12 @@ namespace WIALib {
         // 
         // Members of ICollection
         // 
+        
+        [DispId(1)]
+        public extern virtual int Count {
+            [DispId(1)]
+            get;
+        }
         
         [DispId(-4)]
         [TypeLibFunc(64)]

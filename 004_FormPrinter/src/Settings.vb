@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Globalization
 Imports System.Threading
 
+Namespace App.Core.Configuration
 Partial Public Class Settings
     Implements IDisposable
 
@@ -158,6 +159,11 @@ Partial Public Class Settings
     Public Enum ScanInterface
         WIA = 0
         TWAIN = 1
+        ''' <summary>
+        ''' Codes of the two WIA implementations behind WIA (in-process WIA 2.0 / helper WIA_XP).
+        ''' </summary>
+        WIA_Vista = 2
+        WIA_XP = 3
     End Enum
 
     ''' <summary>
@@ -1109,3 +1115,4 @@ Partial Public Class Settings
         End Sub
     End Class
 End Class
+End Namespace

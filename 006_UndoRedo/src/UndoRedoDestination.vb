@@ -34,6 +34,11 @@ Public Interface IUndoRedoable
     ''' So werden sie z.B. beim DoMarkVersion-Aufruf nicht als nBenutzt markiert. 
     ''' </summary>
     Sub MarkVersionsAsUnused(indexesFromTopOfStack As IReadOnlyCollection(Of Integer))
+
+    ''' <summary>
+    ''' Liefert, ob der aktuelle Wert der gespeicherten (markierten) Version entspricht
+    ''' </summary>
+    ReadOnly Property IsMarkedVersion As Boolean
 End Interface
 
 ''' <summary>
@@ -73,6 +78,11 @@ Public Interface IUndoItem(Of T)
     ''' Wiederherstellungen am Eigenschaftsobgekt nicht mehr eingegangen wird
     ''' </summary>
     Sub CutAutoSyncValue()
+
+    Event ItemChanged As EventHandler(Of UndoRedoItemChangedEventArgs(Of T))
+    ReadOnly Property IsMarkedVersion As Boolean
+    ReadOnly Property Title As String
+    Property AutoSyncValue As Boolean
 
 End Interface
 
@@ -119,6 +129,15 @@ Public Enum URHelperMode
     Normal
     ChangeLastItem
     ChangeLastItemMarkVersion
+
+    ' Namen, unter denen die Aufrufer dieselben Modi verwenden
+    SubmitChanges = Normal
+    UsingUndo = Normal
+    Inactive = Normal
+    DontSubmitChanges = ChangeLastItem
+    DisableChanges = ChangeLastItem
+    LoadMode = ChangeLastItemMarkVersion
+    Reset = ChangeLastItemMarkVersion
 End Enum
 
 

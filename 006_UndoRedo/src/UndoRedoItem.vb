@@ -60,7 +60,7 @@ Public NotInheritable Class UndoRedoItem(Of T)
    ''' Wird bei Undo und Redo ausgelöst, wenn sich <see cref="CurrentVersion"/> ändert.
    ''' <remarks>Die Parameter sind möglicherweise *nicht* geklont</remarks>
    ''' </summary>
-   Public Event ItemChanged As EventHandler(Of UndoRedoItemChangedEventArgs(Of T))
+   Public Event ItemChanged As EventHandler(Of UndoRedoItemChangedEventArgs(Of T)) Implements IUndoItem(Of T).ItemChanged
 
    ''' <summary>
    ''' Empfangen des letzten gespeicherten Wertes.
@@ -162,7 +162,7 @@ Public NotInheritable Class UndoRedoItem(Of T)
       End Set
    End Property
 
-   Public ReadOnly Property Title As String
+   Public ReadOnly Property Title As String Implements IUndoItem(Of T).Title
       <DebuggerStepThrough()>
       Get
          Return Me._Title
@@ -451,7 +451,7 @@ Public NotInheritable Class UndoRedoItem(Of T)
    ''' <summary>
    ''' Vergleicht <see cref="CurrentVersion"/> mit <see cref="MarkedVersion"/>
    ''' </summary>
-   Public ReadOnly Property IsMarkedVersion As Boolean
+   Public ReadOnly Property IsMarkedVersion As Boolean Implements IUndoRedoable.IsMarkedVersion, IUndoItem(Of T).IsMarkedVersion
       Get
          ' Both Nothing counts as marked, and exactly one Nothing counts as not marked.
          ' Otherwise this uses the Equals of CurrentVersion.
@@ -473,7 +473,7 @@ Public NotInheritable Class UndoRedoItem(Of T)
    ''' Wenn <c>True</c>, darf die nächste hinzugefügte Version in den vorherigen UndoContainer
    ''' integriert werden.
    ''' </summary>
-   Public Property AutoSyncValue As Boolean = False
+   Public Property AutoSyncValue As Boolean = False Implements IUndoItem(Of T).AutoSyncValue
 
    ''' <summary>
    ''' Markiert, dass beim nächsten Hinzufügen einer neuen Version ein neues Undo-Element erstellt wird

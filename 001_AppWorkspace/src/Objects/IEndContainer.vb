@@ -7,5 +7,9 @@ Public Interface IEndContainer
         Startside
         Endside
     End Enum
+
+    Property Endpoint(Side As Side) As PointF
+    ReadOnly Property EndpointAngle(Side As Side) As Single
+    ReadOnly Property EndpointRadiusOfCurvature(Side As Side) As Single
 End Interface
 End Namespace

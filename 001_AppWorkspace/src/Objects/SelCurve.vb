@@ -2,6 +2,7 @@ Option Explicit On
 Option Infer Off
 
 Imports System.Drawing.Drawing2D
+Imports AppWorkspace.Objects.IEndContainer.Side
 
 Namespace Objects
 
@@ -309,7 +310,7 @@ Namespace Objects
                 ' larger Y, in which case it is 2R higher.
                 Dim Rec As New RectangleF(UnrotatedEndpoint(Startside).X - Radius, UnrotatedEndpoint(Startside).Y - If(UnrotatedEndpoint(Startside).Y > UnrotatedEndpoint(Endside).Y, 2 * Radius, 0), Radius * 2, Radius * 2)
                 ' Zero radius, from coincident endpoints, leaves the path empty.
-                If Rec.Size <> Size.Empty Then
+                If Rec.Size <> Drawing.Size.Empty Then
                     If Math.Abs(ArcAngle) > 0.01 Then
                         If EndpointsRadiusOfCurvature(Startside) > 0 Then
                             ' In GDI+, -90 is the top of the circle, where the start sits when the

@@ -1,4 +1,5 @@
 Imports System.Drawing.Drawing2D
+Imports Action = AppWorkspace.AppWorkspace.Action
 
 Namespace Objects
 ''' <summary>

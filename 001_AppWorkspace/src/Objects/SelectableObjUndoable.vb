@@ -77,7 +77,7 @@ Namespace Objects
         Public Overridable Function Clone() As Object Implements System.ICloneable.Clone
             ' Clone is an XML round trip, so only what SaveToXml writes is copied. The concrete
             ' type needs a public parameterless constructor for Activator.CreateInstance.
-            Dim tmpstr As New AppWorkspace.SerXMLFileFormat("XML.SelectabelObjUndoable.Clone", "1.5", "SelectabebleObjUndoable")
+            Dim tmpstr As New SerXMLFileFormat("XML.SelectabelObjUndoable.Clone", "1.5", "SelectabebleObjUndoable")
             Call Me.SaveToXml(tmpstr)
             Dim ReturnObject As SelectableObjUndoable = DirectCast(Activator.CreateInstance(Me.GetType), SelectableObjUndoable)
             Call ReturnObject.LoadFromXml(tmpstr)

@@ -1,4 +1,5 @@
 Imports System.Collections.Specialized
+Imports Action = AppWorkspace.AppWorkspace.Action
 
 Namespace Objects
 Public MustInherit Class SelectableObject
@@ -476,7 +477,7 @@ Public MustInherit Class SelectableObject
     ''' here is only recorded in the shared table. It is not applied to this object.
     ''' </summary>
     Protected Overridable Sub InitializeMouseMove(ByVal e As CooperatedObjMouseEventArgs)
-        If Selected AndAlso e.Button = MouseButtons.Left AndAlso e.ObjAction IsNot Nothing AndAlso e.ObjAction.RotatedAction <> 0 Then
+        If Selected AndAlso e.Button = Windows.Forms.MouseButtons.Left AndAlso e.ObjAction IsNot Nothing AndAlso e.ObjAction.RotatedAction <> 0 Then
             TmpCoreData = GetNewCoreBase(e)
             Dim CorrectedCoreData As CoreBase = GetCorrectedOutOfArreaGeometry(TmpCoreData, e.ObjAction.RotatedAction)
             SetCooperatedDiffInfo(TmpCoreData, CorrectedCoreData)
@@ -485,7 +486,7 @@ Public MustInherit Class SelectableObject
 
     Protected TmpCoreData As CoreBase 'Wird nur bei MouseMoveInitialState gesetzt
     Protected Overridable Sub Object_MouseMove(ByVal sender As Object, ByVal e As CooperatedObjMouseEventArgs)
-        If Selected AndAlso e.Button = MouseButtons.Left AndAlso e.ObjAction IsNot Nothing AndAlso e.ObjAction.RotatedAction <> 0 Then
+        If Selected AndAlso e.Button = Windows.Forms.MouseButtons.Left AndAlso e.ObjAction IsNot Nothing AndAlso e.ObjAction.RotatedAction <> 0 Then
             Dim newCoreData As CoreBase = TmpCoreData
             Select Case e.ObjAction.RotatedAction
                 Case Action.MoveAll
@@ -576,7 +577,7 @@ Public MustInherit Class SelectableObject
     Protected Overridable Sub GenerateContextMenu(ByVal sender As Object, ByVal e As CooperatedContextMenuEventArgs) Implements ISelectableObject.Object_ContexMenu
         ' Only a right click on a selected object adds the Delete item, and every call creates a
         ' new menu item.
-        If e.Button = MouseButtons.Right AndAlso Selected Then
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso Selected Then
             e.ContextMenuData.ConfirmItems( _
                  MenuDataGroup_ObjectGeneral, _
                  New MenuData.MenuDataItem() _
@@ -1333,19 +1334,19 @@ Public MustInherit Class SelectableObject
 
     Public Sub BringToFront()
         If Owner Is Nothing Then Exit Sub
-        ' The target index is clamped to Owner.Objects(DrawLevel) - 1.
-        Owner.Objects.MoveZIndex(Me, Owner.Objects(DrawLevel) - 1)
+        ' The target index is clamped to Owner.Objects.Count(DrawLevel) - 1.
+        Owner.Objects.MoveZIndex(Me, Owner.Objects.Count(DrawLevel) - 1)
     End Sub
 
     Public Sub BringOneStepToFront()
         If Owner Is Nothing Then Exit Sub
-        Owner.Objects.MoveZIndex(Me, Math.Min((ZIndex + 1), Owner.Objects(DrawLevel) - 1))
+        Owner.Objects.MoveZIndex(Me, Math.Min((ZIndex + 1), Owner.Objects.Count(DrawLevel) - 1))
     End Sub
 
     Public Sub BringOneStepBeforeOther(ByVal Other As ISelectableObject)
         If Owner Is Nothing OrElse Other Is Nothing Then Exit Sub
         If Other.DrawLevel <> DrawLevel Then Throw New InvalidOperationException("Das Objekt hat einen anderen DrawLevel")
-        Owner.Objects.MoveZIndex(Me, Math.Min((Owner.Objects.ZIndex(Other) + 1), Owner.Objects(DrawLevel) - 1))
+        Owner.Objects.MoveZIndex(Me, Math.Min((Owner.Objects.ZIndex(Other) + 1), Owner.Objects.Count(DrawLevel) - 1))
     End Sub
 
 #End Region

@@ -7,8 +7,7 @@ Imports FormPrinter.App.Common.Scan.Device
 Imports FormPrinter.App.Common.Utils
 Imports FormPrinter.App.Common.Utils.Settings
 Imports FormPrinter.App.Core.Calibration
-Imports FormPrinter.App.Core.Rendering
-Imports FormPrinter.App.Core.Rendering.OutputTasks
+Imports FormPrinter.App.Core.OutputTasks
 Namespace Gui_FP.GuiLogic
 ''' <summary>
 ''' Umfasst die logik für das kalibrieren
@@ -170,9 +169,9 @@ Public Class CalibrationTasks
         ' Reads the calibration currently stored for the chosen printer.
         Return New PrintRenderContext() _
         With {
-            .Calibration = Context.Config.Calibration(printerName, CalibrationDevice.Printer),
-            .CompatibilityMode = OutputTasks.CompatibilityMode.None,
-            .PrinterPageAlign = PaperAligns.Unknown,
+            .LegacyCalibration = Context.Config.Calibration(printerName, CalibrationDevice.Printer),
+            .CompatibilityMode = CompatibilityMode.None,
+            .PrinterPageAlign = Settings.PaperAligns.Unknown,
             .TranslationVector = UPointF.Empty
         }
     End Function

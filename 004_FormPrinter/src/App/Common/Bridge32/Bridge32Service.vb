@@ -58,10 +58,11 @@ Public Class Bridge32Service
                              helperProcess.StartInfo.UseShellExecute = False
                              helperProcess.Start()
                              startedProcess = True
-                             ' Only the first line of standard output is taken as the reply.
-                             ' Standard error is then read to its end, which waits until the
-                             ' helper closes that stream.
-                             consoleOutput = helperProcess.StandardOutput.ReadLine()
+                             ' The last non-empty line of standard output is taken as the reply
+                             ' (the helper writes an empty line before it). Standard error is
+                             ' then read to its end, which waits until the helper closes that
+                             ' stream.
+                             consoleOutput = helperProcess.StandardOutput.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).LastOrDefault()
                              errorStream = helperProcess.StandardError.ReadToEnd()
                          Catch ex As Exception
                              execException = ex

@@ -123,8 +123,8 @@ Namespace App.Common.Scan
         End Property
 
         Public Shared Function FromInterfaceCode(ByVal code As Integer) As IScanInterface
-            For Each scan In AvailableScanInterfaces
-                If scan.InterfaceCode = code Then Return scan
+            For Each scanInterface In AvailableScanInterfaces
+                If scanInterface.InterfaceCode = code Then Return scanInterface
             Next
             Throw New ArgumentException(String.Format("Dem Code {0} ist kein ScanInterface zugeordnet.", code), "code")
         End Function

@@ -6,8 +6,7 @@ Namespace App.Common.Scan
         Const ReinstallScanner As String = "Installieren Sie den Scanner neu, falls das Problem dauerhaft bestehen bleibt."
 
         Private ReadOnly ERROR_DLL_INIT_FAILED As New WIA.ErrorReference(&H80004005, "DLLInitFailed",
-                                           "Es konnte keine Verbindung zum Scanner hergestellt werden.",
-                                           ReinstallScanner)
+                                           "Es konnte keine Verbindung zum Scanner hergestellt werden. " & ReinstallScanner)
 
         Private ReadOnly commonCOMErrors As New List(Of WIA.ErrorReference) From {
             ERROR_DLL_INIT_FAILED

@@ -55,7 +55,9 @@ Friend Class ScanUtils
             ' Any reply type other than OK or ERROR ends in NotImplementedException.
             Select Case result.MsgType
                 Case Bridge32ResultType.OK
-                    Dim fileName = result.MsgContent
+                    ' The helper joins the paths of several scanned pages with "|"; the
+                    ' first page is taken.
+                    Dim fileName = result.MsgContent.Split("|"c)(0)
                     Dim fileExists As Boolean = File.Exists(fileName)
                     ' AndAlso keeps FileInfo.Length from being read for a missing file, which
                     ' would throw.

@@ -1,6 +1,6 @@
 Namespace App.Core.Advertising
 ''' <summary>
-''' Shows the campaign loaded in the background after a successful run. It reloads whenever the
+''' Shows the campaign loaded in the background when the program closes. It reloads whenever the
 ''' provider reports changed data or a refresh is requested.
 ''' </summary>
 Public Class AdvertisingServiceImpl
@@ -45,12 +45,12 @@ Public Class AdvertisingServiceImpl
     End Sub
 
     ''' <summary>
-    ''' Only AfterSuccessfulPipeline is handled. Any other trigger throws to the caller, because the
+    ''' Only AppClosing is handled. Any other trigger throws to the caller, because the
     ''' exception is raised outside the try block below.
     ''' </summary>
     Public Sub HandleAdvertising(advertisingTriggerMoment As AdvertisingTriggerMoment) Implements IAdvertisingService.HandleAdvertising
         Select Case advertisingTriggerMoment
-            Case AdvertisingTriggerMoment.AfterSuccessfulPipeline
+            Case AdvertisingTriggerMoment.AppClosing
                 HandleAdvertisingInternal()
             Case Else
                 Throw New InvalidOperationException("Unbekannter Trigger")

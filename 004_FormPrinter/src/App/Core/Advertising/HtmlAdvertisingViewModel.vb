@@ -112,11 +112,11 @@ Public Class HtmlAdvertisingViewModel
         End Get
     End Property
 
-    Private Property AdvertisingSpaceSize As Size
+    Public Property AdvertisingSpaceSize As Size
         Get
             Return _advertisingSpaceSize
         End Get
-        Set(value As Size)
+        Private Set(value As Size)
             _advertisingSpaceSize = value
             ' Unlike Url, this event is raised on the calling thread.
             RaisePropertyChanged(NameOf(AdvertisingSpaceSize))

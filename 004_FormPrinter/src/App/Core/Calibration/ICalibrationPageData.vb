@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 Imports FormPrinter.App.Common.Utils
-Imports FormPrinter.App.Core.Rendering.OutputTasks
+Imports FormPrinter.App.Core.OutputTasks
 
 Namespace App.Core.Calibration
 	''' <summary>

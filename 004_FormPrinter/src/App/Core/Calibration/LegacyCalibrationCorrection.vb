@@ -4,7 +4,7 @@ Namespace App.Core.Calibration
   <Serializable()>
   Public Class LegacyCalibrationCorrection
 
-    Private _IsLegacyStructureScannerRight As Boolean = False
+    Protected _IsLegacyStructureScannerRight As Boolean = False
 
     ''' <summary>
     ''' Angabe des Gerätes typs</summary>

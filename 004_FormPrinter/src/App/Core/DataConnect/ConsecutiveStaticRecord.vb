@@ -27,7 +27,7 @@ Namespace App.Core.DataConnect
             Return _inner.ResolveToAbsolutePath(path)
         End Function
 
-        Default Public Property RecordItem(columnIndex As Integer) As String
+        Default Public Property RecordItem(columnIndex As Integer) As String Implements IRecordContent.RecordItem
             Get
                 ' An index outside the array throws IndexOutOfRangeException.
                 Return _data(columnIndex)

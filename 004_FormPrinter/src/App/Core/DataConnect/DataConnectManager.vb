@@ -323,7 +323,7 @@ Namespace App.Core.DataConnect
             ' up again at 5.
             Dim neuZuzuordnendeControls As New HashSet(Of SelectableControlBase)(selControls)
             For Each abweichung In relevanteAbweichendePositionen
-                Dim neueColumnIndex = ColumnCache.IndexOf(_savedColumnCacheForCompare(abweichung))
+                Dim neueColumnIndex = Array.IndexOf(ColumnCache, _savedColumnCacheForCompare(abweichung))
                 ' -1 means the name is gone, and controls linked to that position keep their
                 ' index.
                 If neueColumnIndex > 0 Then
@@ -696,7 +696,7 @@ Namespace App.Core.DataConnect
                 End Set
             End Property
 
-            Public Property RecordItem(columnIndex As Integer) As String
+            Public Property RecordItem(columnIndex As Integer) As String Implements IRecordContent.RecordItem
                 Get
                     ' Columns outside FirstColumn..LastColumn are read one cell at a time. Columns
                     ' inside that range are served from a single-row cache, which is filled in one

@@ -25,7 +25,7 @@ Public Class FakeRecord
         Return path
     End Function
 
-    Public Property RecordItem(columnIndex As Integer) As String
+    Public Property RecordItem(columnIndex As Integer) As String Implements IRecordContent.RecordItem
         Get
             Return ""
         End Get

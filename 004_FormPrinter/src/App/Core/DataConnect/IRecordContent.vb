@@ -5,6 +5,8 @@ Namespace App.Core.DataConnect
   ''' </summary>
   Public Interface IRecordContent
 
+    Default Property RecordItem(columnIndex As Integer) As String
+
     Function ResolveToAbsolutePath(path As String) As String
 
     Function MakeRelativePath(path As String) As String

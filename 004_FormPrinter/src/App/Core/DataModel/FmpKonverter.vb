@@ -242,8 +242,22 @@ Namespace App.Core.DataModel
                     Case "FormPrinter.Globale_Elemente+PaperSizeModifized"
                         Return GetType(OldDataStructuresForFmp.PaperSizeModifized)
                     Case Else
-                        Return Nothing
+                        Dim t As Type = Type.GetType(String.Format("{0}, {1}", typeName, assemblyName), False)
+                        If t IsNot Nothing AndAlso IsFileType(t) Then Return t
+                        Throw New Runtime.Serialization.SerializationException("Der Typ " & typeName & " ist im FMP-Format nicht vorgesehen.")
                 End Select
+            End Function
+
+            Private Shared ReadOnly FileTypes As Type() = {GetType(Object), GetType(String), GetType(Decimal), GetType(DateTime),
+                                                           GetType(Version), GetType(Drawing.Printing.PaperSize), GetType(Font), GetType(Point),
+                                                           GetType(Size), GetType(Color), GetType(Padding), GetType(List(Of Object))}
+
+            Private Shared Function IsFileType(t As Type) As Boolean
+                If t.IsArray Then Return IsFileType(t.GetElementType)
+                If t.IsPrimitive OrElse t.IsEnum Then Return True
+                If GetType(Image).IsAssignableFrom(t) AndAlso t.Assembly Is GetType(Image).Assembly Then Return True
+                If t.FullName = "System.UnitySerializationHolder" AndAlso t.Assembly Is GetType(Object).Assembly Then Return True
+                Return Array.IndexOf(FileTypes, t) >= 0
             End Function
         End Class
 

@@ -145,9 +145,9 @@ Public Class ErrorReport
 
     With reportElement
       .Attribute(xmlns.GetName("Version")).Value = My.Application.Info.Version.ToString(4)
-      .Attribute(xmlns.GetName("Edition")).Value = CStr(Context.LizenzRechte.GetEditionCode())
+      .Attribute(xmlns.GetName("Edition")).Value = CStr(Context.LicenseManager.License.EditionKey)
 
-      .Attribute(xmlns.GetName("Demo")).Value = CStr(Context.LizenzRechte.IsDemo)
+      .Attribute(xmlns.GetName("Demo")).Value = CStr(Context.LicenseManager.License.IsDemo)
       ' An IntPtr.Size of 4 gives "32 Bit". Any other size gives "64 Bit".
       .Attribute(xmlns.GetName("CPU")).Value = $"{(If(IntPtr.Size = 4, 32, 64))} Bit"
     End With

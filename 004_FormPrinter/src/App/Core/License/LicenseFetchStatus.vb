@@ -1,13 +1,5 @@
 Namespace App.Core.License
-  ''' <summary>
-  ''' Ok is value 0, so an unset status reads as success.
-  ''' </summary>
-  Public Enum LicenseFetchStatus
-    Ok
-    ProgressError
-    LicenceDenied
-    NetworkError
-  End Enum
+  ' LicenseFetchStatus: see FplxLicenseFetchService.vb (one enum, LicenceDenied = 0).
 
   Public Enum LicenseType
     Normal

@@ -65,14 +65,14 @@ Partial Class PrintPreviewView
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.PC_Preview.AutoScrollMinSize = New System.Drawing.Size(921, 0)
-        Me.PC_Preview.CollisionBehavior = AppWorkspace.AppWorkspace.CollisionBehaviors.Normal
+        Me.PC_Preview.CollisionBehavior = AppWorkspace.AppWorkspace.CollisionBehaviors.Demarcation
         Me.PC_Preview.Cursor = System.Windows.Forms.Cursors.Default
         Me.PC_Preview.ImportantCursor = System.Windows.Forms.Cursors.Default
         Me.PC_Preview.Location = New System.Drawing.Point(11, 49)
         Me.PC_Preview.LogicScaleFactor = 1.0!
         Me.PC_Preview.Name = "PC_Preview"
         Me.PC_Preview.Renderer = Nothing
-        Me.PC_Preview.RubberBandModus = AppWorkspace.AppWorkspace.RubberBandModie.Normal
+        Me.PC_Preview.RubberBandModus = AppWorkspace.AppWorkspace.RubberBandModie.Intersect
         Me.PC_Preview.SelectedPage = Nothing
         Me.PC_Preview.SelectedPageIndex = -1
         Me.PC_Preview.ShowRubberband = False

@@ -410,7 +410,7 @@ Namespace Gui_FP.Gui.SelControls
                     Dim currentCursor As Cursor = Cursor.Current
 
                     Return New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.None, currentCursor, _
-                                 AppWorkspace.AppWorkspace.CursorPriority.Normal, True, True)
+                                 AppWorkspace.AppWorkspace.CursorPriority.Middle, True, True)
                 Catch ex As Exception
 
                 End Try

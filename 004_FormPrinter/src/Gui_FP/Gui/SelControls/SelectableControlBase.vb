@@ -967,11 +967,11 @@ Namespace Gui_FP.Gui.SelControls
 		'See AppWorkspacePage.GetAction(), Übergibt Action-Prioritäten und Sondercursor je Rotationswinkel
 		Public Overrides Function GetAction(ByVal e As AppWorkspace.AppWorkspace.ObjMouseEventArgs) As AppWorkspace.AppWorkspace.SelObjAction
 			If Me(Modie.ConfigDataConnectRelation) Then
-				Return New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.Selected, Cursors.Default, AppWorkspace.AppWorkspace.CursorPriority.MaxVisiblePriority, MouseOverObj(e), False)
+				Return New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.None, Cursors.Default, AppWorkspace.AppWorkspace.CursorPriority.High, MouseOverObj(e), False)
 			ElseIf Edit Then
 				Return MyBase.GetAction(e)
 			Else 'Nur Text-Edit
-				Return New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.Selected, Cursors.Default, AppWorkspace.AppWorkspace.CursorPriority.MinPriority, True, True)
+				Return New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.None, Cursors.Default, AppWorkspace.AppWorkspace.CursorPriority.Lowest, True, True)
 			End If
 		End Function
 
@@ -1121,10 +1121,10 @@ Main:		result.Clear()
 			' Snapping is skipped for keyboard moves and while Shift is held. It also waits until
 			' the rotate point has moved away from where it was on mouse down.
 			If Not actionRaisedByKey AndAlso SnapingActivated AndAlso (Me.MouseDownCoreData Is Nothing OrElse idea.RotatePoint <> MouseDownCoreData.RotatePoint) Then
-				Dim moveLeft = rotatedAction = AppWorkspace.AppWorkspace.Action.Move OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.SW OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.RotatedW OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.NW
-				Dim moveTop = rotatedAction = AppWorkspace.AppWorkspace.Action.Move OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.NW OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.RotatedN OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.NE
-				Dim moveRight = rotatedAction = AppWorkspace.AppWorkspace.Action.NE OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.RotatedE OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.SE
-				Dim moveBottom = rotatedAction = AppWorkspace.AppWorkspace.Action.SE OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.RotatedS OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.SW
+				Dim moveLeft = rotatedAction = AppWorkspace.AppWorkspace.Action.MoveAll OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeLeftAll OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeLeftLine OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeTopAll
+				Dim moveTop = rotatedAction = AppWorkspace.AppWorkspace.Action.MoveAll OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeTopAll OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeTopLine OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeRightAll
+				Dim moveRight = rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeRightAll OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeRightLine OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeBottomAll
+				Dim moveBottom = rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeBottomAll OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeBottomLine OrElse rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeLeftAll
 				If moveLeft OrElse moveTop OrElse moveRight OrElse moveBottom Then
 					' Each offset starts at bor + 1, just past the snap range. If no neighbour
 					' edge comes nearer, the evaluate step below resets it to 0 and that edge does
@@ -1147,7 +1147,7 @@ Main:		result.Clear()
 					' For a move, the nearer of the left-edge and right-edge alignments becomes
 					' the X offset, and the same for top and bottom. Right and bottom are set to 0
 					' so the size stays the same.
-					If rotatedAction = AppWorkspace.AppWorkspace.Action.Move Then
+					If rotatedAction = AppWorkspace.AppWorkspace.Action.MoveAll Then
 						optMoveLeft = MinDiff(optMoveLeft, optMoveRight)
 						optMoveTop = MinDiff(optMoveTop, optMoveBottom)
 						optMoveRight = 0 : optMoveBottom = 0
@@ -1159,7 +1159,7 @@ Main:		result.Clear()
 					evaluate.Invoke(optMoveBottom)
 					' For a resize, the edge offsets become a size change. Left +2 and right +3
 					' give X +2 and Width +1, so the right edge lands on its snap target.
-					If rotatedAction <> AppWorkspace.AppWorkspace.Action.Move Then
+					If rotatedAction <> AppWorkspace.AppWorkspace.Action.MoveAll Then
 						'Ränder ==> Größe
 						optMoveRight -= optMoveLeft : optMoveBottom -= optMoveTop
 					End If

@@ -354,7 +354,7 @@ Partial Class CalibrationPanel
         Me.AW_Correction.Location = New System.Drawing.Point(0, 0)
         Me.AW_Correction.Margin = New System.Windows.Forms.Padding(6)
         Me.AW_Correction.Name = "AW_Correction"
-        Me.AW_Correction.RubberBandModus = AppWorkspace.AppWorkspace.RubberBandModie.MoveViewPoint
+        Me.AW_Correction.RubberBandModus = AppWorkspace.AppWorkspace.RubberBandModie.Intersect
         Me.AW_Correction.SelectedPage = Nothing
         Me.AW_Correction.SelectedPageIndex = -1
         Me.AW_Correction.ShowRubberband = False

@@ -19,7 +19,7 @@ Public Class ScanInterfaceWIA
     Public ReadOnly Property InterfaceCode As Integer _
     Implements IScanInterface.InterfaceCode
         Get
-            Return ScanInterface.WIA
+            Return Settings.ScanInterface.WIA
         End Get
     End Property
 

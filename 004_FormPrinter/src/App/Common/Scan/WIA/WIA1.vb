@@ -19,7 +19,7 @@ Friend Class WIA1
     Public ReadOnly Property InterfaceCode As Integer _
     Implements IScanInterface.InterfaceCode
         Get
-            Return ScanInterface.WIA_XP
+            Return Settings.ScanInterface.WIA_XP
         End Get
     End Property
 

@@ -30,7 +30,7 @@ Friend Class WIA2
     Public ReadOnly Property InterfaceCode As Integer _
     Implements IScanInterface.InterfaceCode
         Get
-            Return ScanInterface.WIA_Vista
+            Return Settings.ScanInterface.WIA_Vista
         End Get
     End Property
 

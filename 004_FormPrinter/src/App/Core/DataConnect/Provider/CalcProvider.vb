@@ -45,10 +45,16 @@ Namespace App.Core.DataConnect.Provider
                     ' Only looks up the registration, with throwOnError set to False; this does
                     ' not start the office process. Any other failure also counts as not
                     ' accessible.
-                    Return Type.GetTypeFromProgID("com.sun.star.ServiceManager", False) IsNot Nothing
+                    Return GetTypeFromProgID("com.sun.star.ServiceManager", False) IsNot Nothing
                 Catch ex As Exception
                     Return False
                 End Try
+            End Get
+        End Property
+
+        Private ReadOnly Property InstanceProviderInfo As ProviderType Implements IDataProvider.ProviderInfo
+            Get
+                Return ProviderInfo
             End Get
         End Property
 #End Region
@@ -276,7 +282,7 @@ Namespace App.Core.DataConnect.Provider
             End Get
         End Property
 
-        Public ReadOnly Property WorkbookPath As String
+        Public ReadOnly Property WorkbookPath As String Implements IDataProvider.WorkbookPath
             Get
                 ' Getting this path also updates LastKnownPath, so a later Reconnect reopens the
                 ' file at its current location.
@@ -299,7 +305,7 @@ Namespace App.Core.DataConnect.Provider
             End Get
         End Property
 
-        Public Property WorkbookVisible As Boolean
+        Public Property WorkbookVisible As Boolean Implements IDataProvider.WorkbookVisible
             Get
                 Return Spreadsheet.CurrentController.Frame.getContainerWindow.IsVisible()
             End Get

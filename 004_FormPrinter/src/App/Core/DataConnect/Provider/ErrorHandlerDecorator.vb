@@ -71,7 +71,7 @@ Namespace App.Core.DataConnect.Provider
 
 #Region "Properties"
 
-        Public ReadOnly Property ProviderInfo As ProviderType
+        Public ReadOnly Property ProviderInfo As ProviderType Implements IDataProvider.ProviderInfo
             Get
                 Return CType(WrapReconnectByError(Function() inner.ProviderInfo), ProviderType)
             End Get
@@ -84,7 +84,7 @@ Namespace App.Core.DataConnect.Provider
             End Get
         End Property
 
-        Public ReadOnly Property WorkbookPath As String
+        Public ReadOnly Property WorkbookPath As String Implements IDataProvider.WorkbookPath
             Get
                 Return CStr(WrapReconnectByError(Function() inner.WorkbookPath))
             End Get
@@ -96,7 +96,7 @@ Namespace App.Core.DataConnect.Provider
             End Get
         End Property
 
-        Public Property WorkbookVisible As Boolean
+        Public Property WorkbookVisible As Boolean Implements IDataProvider.WorkbookVisible
             Get
                 Return CBool(WrapReconnectByError(Function() inner.WorkbookVisible))
             End Get

@@ -9,6 +9,12 @@ Namespace App.Core.DataConnect.Provider
     ReadOnly Property IsReadOnly As Boolean
     ReadOnly Property IsConnected As Boolean
 
+    ''' <summary>
+    ''' Pfad der Arbeitsmappe, "" für eine neue, noch nicht gespeicherte Arbeitsmappe
+    ''' </summary>
+    ReadOnly Property WorkbookPath As String
+    Property WorkbookVisible As Boolean
+
     Function GetWorksheets() As IEnumerable(Of String)
 
     Sub BringToFront()

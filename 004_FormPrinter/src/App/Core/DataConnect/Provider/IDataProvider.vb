@@ -9,6 +9,8 @@ Namespace App.Core.DataConnect.Provider
   Public Interface IDataProvider
     Inherits IDataConenctConnectionProperties
 
+    ReadOnly Property ProviderInfo As ProviderType
+
     Sub Save()
 
     Sub Reconnect()

@@ -222,7 +222,7 @@ Namespace App.Core.DataConnect.Provider
             ' means the connection was already closed, so only a warning is logged. Any other id
             ' is rejected.
             If TypeOf provider IsNot ReleaseManagementDecorator OrElse Cache.Contains(provider) = False Then
-                If Not Utils.Extensions.IsBetween(provider.Id, 0, _nextFreeProviderId - 1) Then
+                If Not Common.Utils.Extensions.IsBetween(provider.Id, 0, _nextFreeProviderId - 1) Then
                     Throw New ArgumentException(
                         "Dieser Provider wurde nicht über die Fatory erzeugt - wurde evtl. ein weiterer Wrapper übergeben?")
                 Else

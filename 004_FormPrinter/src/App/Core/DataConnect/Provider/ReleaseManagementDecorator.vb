@@ -23,7 +23,7 @@ Namespace App.Core.DataConnect.Provider
             Me.inner = inner
         End Sub
 
-        Public ReadOnly Property ProviderInfo As ProviderType
+        Public ReadOnly Property ProviderInfo As ProviderType Implements IDataProvider.ProviderInfo
             Get
                 Return inner.ProviderInfo
             End Get
@@ -37,7 +37,7 @@ Namespace App.Core.DataConnect.Provider
             End Get
         End Property
 
-        Public ReadOnly Property WorkbookPath As String
+        Public ReadOnly Property WorkbookPath As String Implements IDataProvider.WorkbookPath
             Get
                 Return inner.WorkbookPath
             End Get
@@ -49,7 +49,7 @@ Namespace App.Core.DataConnect.Provider
             End Get
         End Property
 
-        Public Property WorkbookVisible As Boolean
+        Public Property WorkbookVisible As Boolean Implements IDataProvider.WorkbookVisible
             Get
                 Return inner.WorkbookVisible
             End Get

@@ -638,14 +638,14 @@ Partial Public NotInheritable Class MainWorkspaceForm
         '
         Me.AWS_Main.AutoScrollMinSize = New System.Drawing.Size(536, 0)
         Me.AWS_Main.ClipboardObjectEnable = False
-        Me.AWS_Main.CollisionBehavior = AppWorkspace.AppWorkspace.CollisionBehaviors.none
+        Me.AWS_Main.CollisionBehavior = AppWorkspace.AppWorkspace.CollisionBehaviors.LeaveCanvas
         Me.AWS_Main.Cursor = System.Windows.Forms.Cursors.Default
         Me.AWS_Main.Dock = System.Windows.Forms.DockStyle.Fill
         Me.AWS_Main.ImportantCursor = System.Windows.Forms.Cursors.Default
         Me.AWS_Main.Location = New System.Drawing.Point(0, 0)
         Me.AWS_Main.LogicScaleFactor = 1.0!
         Me.AWS_Main.Name = "AWS_Main"
-        Me.AWS_Main.RubberBandModus = AppWorkspace.AppWorkspace.RubberBandModie.selecting
+        Me.AWS_Main.RubberBandModus = AppWorkspace.AppWorkspace.RubberBandModie.Intersect
         Me.AWS_Main.SelectedPage = Nothing
         Me.AWS_Main.SelectedPageIndex = -1
         Me.AWS_Main.ShowRubberband = False

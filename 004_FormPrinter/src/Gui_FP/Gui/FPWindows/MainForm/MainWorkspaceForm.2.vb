@@ -55,6 +55,28 @@ Partial Public NotInheritable Class MainWorkspaceForm
 
 	Sub New(startupTasks As StartupTasks)
 		Me.startupTasks = startupTasks
+		closeGate = New System.Threading.ManualResetEvent(True)
+		_databaseViewModel = New DatabaseViewModel()
+		mergeObjects = New HashSet(Of SelectableControlBase)()
+		autoRecognizedCheckboxes = New Dictionary(Of AppWorkspace.AppWorkspace.AppWorkspacePage, HashSet(Of SelectableControlBase))()
+		autoRecognizedLineTBs = New Dictionary(Of AppWorkspace.AppWorkspace.AppWorkspacePage, HashSet(Of SelectableControlBase))()
+		autoRecognizedRectTBs = New Dictionary(Of AppWorkspace.AppWorkspace.AppWorkspacePage, HashSet(Of SelectableControlBase))()
+		_GP_NE_HoverTab = NEAT_Tab.None
+		_SelectedTool = Tool.Cursor
+		_SelectedFocusedControls = New SelectableControlBase() {}
+		Collapsed_PageSlider_Threshold = 20
+		Min_PageSlider_Width = 63
+		Max_PageSlider_Width = 250
+	End Sub
+
+	''' <summary>
+	''' Erzeugt die Steuerelemente des Fensters. Wird beim Start als eigener (STA-)Schritt nach dem Konstruktor aufgerufen.
+	''' </summary>
+	Public Sub InitializeComponentsPublic()
+		InitializeComponent()
+		PGH_LeftBar.DisplayPanelIndex = 0
+		PS_PageSlider = New PageSlider(AWS_Main, Max_PageSlider_Width) With {.Dock = DockStyle.Fill, .Parent = SC_Pages_Workspace.Panel1}
+		KeyPreview = True
 	End Sub
 
 	Private Sub Initialize()

@@ -295,7 +295,7 @@ Partial Public NotInheritable Class MainWorkspaceForm
             End If
             Context.Config.Save_async()
             ' Opened projects start in Control mode, new ones in Edit mode.
-            Context.Modus = SelectableControlBase.Modie.Control
+            Context.Modus = SelectableControlBase.Modie.Default
             AWS_Main.FocusFirstControl()
             Return True
         Catch ex As ObjectDisposedException

@@ -53,8 +53,8 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
 
                 ' GroupAll matches the "Alle Seiten in eine Datei" option. GroupNothing is used
                 ' when that option is not chosen.
-                exprt.Grouping = If(groupPages, GroupingBehaviour.GroupAll, GroupingBehaviour.GroupNothing)
-                exprt.OpenAfterCreation = If(openSubdirectoryAfterSaving, OpenBehaviour.OpenExplorer, OpenBehaviour.DoNothing)
+                exprt.Grouping = If(groupPages, GroupingBehaviour.OneFileForAll, GroupingBehaviour.OneFileForEachPageAndRecord)
+                exprt.OpenAfterCreation = If(openSubdirectoryAfterSaving, OpenBehaviour.OpenInExplorer, OpenBehaviour.DontOpen)
                 exprt.ExecuteExportTask(Context.Formular.Pages, Nothing)
             End If
         End Sub
@@ -70,7 +70,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                                             ) With {
                                                  .Filter = filter,
                                                  .Title = "Formular als PDF exportieren",
-                                                 .FileName = Context.Formular(False)
+                                                 .FileName = Context.Formular.FormularName(False)
                                              }
                 Dim filepath As String = ShowDialog_SaveDialogEx(dialog, Me)
                 If filepath Is Nothing Then Exit Sub
@@ -78,7 +78,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 Dim openFileAfterCreation As Boolean = Context.Config(Settings.FlagProperties.ShowPdfAfterExport)
                 ' The PDF task writes all data into a single file at filepath.
                 Dim exportTask = GuiLogic.PdfExportTask.CreateForExportPdfAllDataInOneFile(filepath)
-                exportTask.OpenAfterCreation = If(openFileAfterCreation, OpenBehaviour.OpenShell, OpenBehaviour.DoNothing)
+                exportTask.OpenAfterCreation = If(openFileAfterCreation, OpenBehaviour.Execute, OpenBehaviour.DontOpen)
 
                 exportTask.ExecuteExportTask(Context.Formular.Pages, Nothing)
             End If
@@ -283,24 +283,24 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
 
         Private ReadOnly Property CanCut_Workspace As Boolean
             Get
-                Return (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.Arrange) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.CanCutObjects)
+                Return (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.CanCutObjects)
             End Get
         End Property
         Private ReadOnly Property CanCopy_Workspace As Boolean
             Get
-                Return (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.Arrange) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.CanCopyObjects)
+                Return (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.CanCopyObjects)
             End Get
         End Property
         Private ReadOnly Property CanPaste_Workspace As Boolean
             Get
                 ' Unlike cut and copy, workspace paste also requires the workspace itself to have
                 ' focus.
-                Return Context.Formular IsNot Nothing AndAlso (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.Arrange) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.Focused AndAlso AWS_Main.CanPasteObjects)
+                Return Context.Formular IsNot Nothing AndAlso (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.Focused AndAlso AWS_Main.CanPasteObjects)
             End Get
         End Property
         Private ReadOnly Property CanDelete_Workspace As Boolean
             Get
-                Return (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.Arrange) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.SelectedObjects.Count > 0)
+                Return (Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) AndAlso Not SelectedControls_AnyEditValue AndAlso AWS_Main.SelectedObjects.Count > 0)
             End Get
         End Property
 
@@ -317,7 +317,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         End Property
         Private ReadOnly Property CanPaste_Text As Boolean
             Get
-                Return Not Context.Modus(SelectableControlBase.Modie.Arrange) AndAlso SelectedFocusedControls.Length = 1 AndAlso (TypeOf SelectedFocusedControls(0) Is SelectableControlBase AndAlso SelectedFocusedControls(0).CanPasteContent)
+                Return Not Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) AndAlso SelectedFocusedControls.Length = 1 AndAlso (TypeOf SelectedFocusedControls(0) Is SelectableControlBase AndAlso SelectedFocusedControls(0).CanPasteContent)
             End Get
         End Property
 
@@ -512,7 +512,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             ' For one control this gives "Es gibt ein Textfeld, bei dem". For three it gives "Es
             ' gibt 3 Textfelder, bei welchen".
             Dim TextFelderMitText As String = If(controlsWithOverflow.Count = 1, "Es gibt ein Textfeld, bei dem", $"Es gibt {controlsWithOverflow.Count} Textfelder, bei welchen")
-            If Context.Interactions.AskUser($"{TextFelderMitText} der Text abgeschnitten werden würde.{vbCrLf}Reduzieren Sie die Menge an Text, vergrößern Sie das Textfeld oder verkleinern Sie die Schriftgröße.{vbCrLf}Aus technischen Gründen wird der Text möglicherweise noch vollständig auf der Oberfläche angezeigt.{vbCrLf}{vbCrLf}Möchten Sie den Vorgang abbrechen und das Problem beheben?") Then
+            If Context.Interactions.AskUser($"{TextFelderMitText} der Text abgeschnitten werden würde.{vbCrLf}Reduzieren Sie die Menge an Text, vergrößern Sie das Textfeld oder verkleinern Sie die Schriftgröße.{vbCrLf}Aus technischen Gründen wird der Text möglicherweise noch vollständig auf der Oberfläche angezeigt.{vbCrLf}{vbCrLf}Möchten Sie den Vorgang abbrechen und das Problem beheben?", NotificationLevel.Warning) Then
                 Return True
             End If
             Return False
@@ -522,7 +522,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         Private Shared ReadOnly Property CanSelectAllWorkspaceItems As Boolean
             Get
                 ' Selecting all workspace items is allowed in edit mode but not in arrange mode.
-                Return Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.Arrange)
+                Return Context.Modus(SelectableControlBase.Modie.Edit) AndAlso Not Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation)
             End Get
         End Property
 

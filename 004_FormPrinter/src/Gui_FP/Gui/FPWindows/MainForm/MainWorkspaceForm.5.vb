@@ -44,10 +44,9 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             dataConenctMappingTabActive = False
             UpdateControlDependingFunctionality()
             _dataConnectSetupFileData = Nothing
-            ' Both data-connection modes are cleared when the mapping tab closes, and the left bar
+            ' The data-connection mode is cleared when the mapping tab closes, and the left bar
             ' returns to the form editor.
-            Context.Modus(SelectableControlBase.Modie.DataConnectionLinkMode) = False
-            Context.Modus(SelectableControlBase.Modie.DataConnectionMode) = False
+            Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) = False
             PGH_LeftBar.DisplayPanel = P_EditFormular
         End Sub
 
@@ -76,7 +75,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             ' The record strip is hidden while the data connection mode is active, even if the
             ' form has a connection. AndAlso ensures DatabaseProperties is read only when a form
             ' is loaded.
-            SP_Database.Visible = formular IsNot Nothing AndAlso formular.DatabaseProperties.HasDatabaseConnection AndAlso Not Context.Modus(SelectableControlBase.Modie.DataConnectionMode)
+            SP_Database.Visible = formular IsNot Nothing AndAlso formular.DatabaseProperties.HasDatabaseConnection AndAlso Not Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation)
             UpdateTitle()
         End Sub
 
@@ -244,7 +243,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 End If
                 ' The selected tab is filled after the hover fill, so a selected tab keeps the
                 ' panel background even while the mouse is over it.
-                Dim fillTab As Action(Of Rectangle) = Sub(r2) .FillRectangle(Style.CurrentStyle.N_LeftPanelBg, r2)
+                Dim fillTab As Action(Of Rectangle) = Sub(r2) .FillRectangle(Style.CurrentStyle.ActiveTabBrush, r2)
                 If GP_NE_SelectedTab = NEAT_Tab.NewElement Then
                     fillTab(tab1)
                 ElseIf GP_NE_SelectedTab = NEAT_Tab.AutoDetection Then
@@ -417,7 +416,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             If e.Data.GetFormats.Count = 1 AndAlso TypeOf e.Data.GetData(e.Data.GetFormats()(0)) Is SelControlToolboxEntry AndAlso AWS_Main.SelectedPage IsNot Nothing Then
                 'Update bzw Einfügen eines Control aus der Sammlung der SelControls
                 e.Effect = DragDropEffects.Move
-            ElseIf Context.Modus(SelectableControlBase.Modie.DragPicture) AndAlso e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            ElseIf Context.Modus(SelectableControlBase.Modie.Edit) AndAlso e.Data.GetDataPresent(DataFormats.FileDrop) Then
                 'Einfügen eines Bildes
                 Try
                     Dim str As String = CType(e.Data.GetData(DataFormats.FileDrop), String())(0)
@@ -472,7 +471,8 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 ' The drop point becomes the top-left corner of the new object, with the rotation
                 ' point at its center. Example: canvas point (100, 40) and an 80x20 outline give
                 ' (140, 50).
-                tmp.RotatePoint = New PointF(cnvsPnt.X + tmp.WrappedRotatedOutlineRect.Width / 2, cnvsPnt.Y + tmp.WrappedRotatedOutlineRect.Height / 2)
+                Dim outline As RectangleF = DirectCast(tmp, SelectableControlBase).Rect
+                tmp.RotatePoint = New PointF(cnvsPnt.X + outline.Width / 2, cnvsPnt.Y + outline.Height / 2)
                 DirectCast(tmp, SelectableControlBase).Font = Context.Formular.LastSettedFont
                 DirectCast(tmp, SelectableControlBase).ForeColor = Context.Formular.LastSettedColor
                 ' A missing page raises into the catch below, so nothing is added and the user
@@ -509,7 +509,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 _SelectedTool = value
                 UpdatePressedToolButton()
 
-                Context.Modus(SelectableControlBase.Modie.SplitMode) = (value = Tool.Split)
+                Context.Modus(SelectableControlBase.Modie.SplitTb) = (value = Tool.Split)
 
                 ' While merging, rubber-band and object selection are turned off.
                 ' DeselectSelObjects is also attached to SelectedObjectsChanged, so the selection

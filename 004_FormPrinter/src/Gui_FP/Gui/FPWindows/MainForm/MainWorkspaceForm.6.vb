@@ -64,8 +64,8 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 ' MergeLine erzeugen
                 mergeLine = New MergeLine With {.LinePen = ny}
                 ' Both ends start at the click point. Later mouse moves only move side B.
-                mergeLine.Endpoint(IEndContainer.Side.A) = pos
-                mergeLine.Endpoint(IEndContainer.Side.B) = pos
+                mergeLine.Endpoint(IEndContainer.Side.Startside) = pos
+                mergeLine.Endpoint(IEndContainer.Side.Endside) = pos
 
                 ' Merge-Linie einfügen
                 Context.Formular.EnableUndoRedo = False
@@ -98,7 +98,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
 
                 If Not mergeLine Is Nothing Then
                     ' Zeichenvorgang für Linie unter Berücksichtigung der MergeLine-Restriktionen
-                    Dim posStart As PointF = mergeLine.Endpoint(IEndContainer.Side.A)
+                    Dim posStart As PointF = mergeLine.Endpoint(IEndContainer.Side.Startside)
                     Dim dy As Integer = pos.Y - posStart.Y ' Abstand Startpunkt von der Maus
 
                     ' Keeps the line within 2 degrees of horizontal. With a horizontal distance of
@@ -117,7 +117,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         pos = New PointF(pos.X, posStart.Y + maxDeltaY)
                     End If
 
-                    mergeLine.Endpoint(IEndContainer.Side.B) = pos
+                    mergeLine.Endpoint(IEndContainer.Side.Endside) = pos
 
                     ' bestimme die zu markieren Items.
                     Dim conditionedRectF As RectangleF = RectangleF.FromLTRB(Math.Min(pos.X, posStart.X),
@@ -182,7 +182,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             ' is returned. Checkboxes can be merged in but can never start a merge.
             Return AWS_Main.SelPageObjects _
                 .LastOrDefault(Function(ele) Not ele Is Nothing AndAlso (
-                    TypeOf ele Is SelTextBox AndAlso ele.Rect.IntersectsWith(posTopLeft)))
+                    TypeOf ele Is SelTextBox AndAlso DirectCast(ele, SelTextBox).Rect.IntersectsWith(posTopLeft)))
         End Function
 
         ''' <summary>
@@ -288,7 +288,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         Context.Formular.UndoRedoManager.CloseUndoContainer()
                     End Try
                 Catch ex As Exception
-                    Context.Interactions.InformUser("Fehler beim Zusammenführen der Elemente", NotificationLevel.Warn)
+                    Context.Interactions.InformUser("Fehler beim Zusammenführen der Elemente", NotificationLevel.Warning)
                 Finally
                     ' Runs on every path, including failures, so no helper line stays on a page.
                     ' With mergeLine set to Nothing, the next mouse move takes the hover branch
@@ -433,7 +433,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 Dim ts As Thread = New Thread(Sub()
                                                   Try
                                                       recResult = RecognizeFields(page.DisplayResolution,
-                                                                        page.BackgroundImage.GetBound(GraphicsUnit.Pixel),
+                                                                        page.BackgroundImage.GetBounds(GraphicsUnit.Pixel),
                                                                         returnedRectTBs,
                                                                         returnedLineTBs,
                                                                         returnedCheckBoxes,

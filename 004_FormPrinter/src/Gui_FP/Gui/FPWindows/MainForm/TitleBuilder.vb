@@ -8,7 +8,7 @@ Public Class TitleBuilder
         If formular Is Nothing Then
             sb.Append(Context.ProgrammName)
         Else
-            sb.Append(formular.Displaytitle())
+            sb.Append(formular.FormularName(True))
             If formular.FileIsReadonly Then
                 sb.Append(" [Schreibgeschützt]")
             End If

@@ -368,7 +368,7 @@ Partial Public Class SetupWindowFormular
     Private ReadOnly Property T3_MultiPages() As Boolean
         Get
             ' Several pages need both the license feature and a new form.
-            Return Context.LizenzRechte(Permission.Feature.MultiPages) AndAlso TypeOf Me.SetupFile Is SetupWindowFile_NewFormular
+            Return Context.LicenseManager.HasPermission(FormPrinter.App.Core.License.Features.MultiPages) AndAlso TypeOf Me.SetupFile Is SetupWindowFile_NewFormular
         End Get
     End Property
 

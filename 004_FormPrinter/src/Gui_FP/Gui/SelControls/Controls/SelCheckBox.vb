@@ -24,7 +24,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 			If initializeComponents Then
 				InitializeComponents(owner, New CoreSelectableControl(New RectangleF(rect.Location, GetPreferedSize()),
 																	  Function(rectToCheck) _
-																	  New RectangleF(rectToCheck.Location, GetPreferedSize())), AppWorkspace.AppWorkspace.DrawPriority.FloatingContent)
+																	  New RectangleF(rectToCheck.Location, GetPreferedSize())), AppWorkspace.AppWorkspace.DrawPriority.Level3)
 				' Takes the initial Checked state as the baseline for revert.
 				MoveBackableContent_Save()
 			End If
@@ -326,7 +326,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 		Private flagRenderForWorkspace As Boolean = False
 
 		Public Overrides Sub RenderGrabBox(e As AppWorkspace.AppWorkspace.RenderEventArgs)
-			Dim x = Me.GetGrabBoxRec(Me.ScaledRect, GrabPosition.TopLeft)
+			Dim x = Me.GetGrabBoxRec(Me.ScaledRect, GrabPosition.MoveOnly)
 			Dim x2 = New Rectangle(CInt(x.Left), CInt(x.Top), CInt(x.Width), CInt(x.Height))
 
 			e.Graphics.FillRectangle(Brushes.White, x2)
@@ -425,7 +425,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
 		Protected Overrides Function GetGrabBoxRec(refRect As RectangleF, grabBox As GrabPosition) As RectangleF
 
-			If grabBox >= GrabPosition.TopLeft AndAlso grabBox <= GrabPosition.BottomRight Then
+			If grabBox >= GrabPosition.ObenLinks AndAlso grabBox <= GrabPosition.MitteLinks Then
 				Return RectangleF.Empty
 			Else
 				Return MyBase.GetGrabBoxRec(refRect, grabBox)
@@ -437,7 +437,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 			Dim location As PointF = e.ScaledLocation(Me)
 
 			Return MyBase.MouseOverObj(e) OrElse
-				(Me.Edit AndAlso GetGrabBoxRec(rect, GrabPosition.TopLeft).Contains(location))
+				(Me.Edit AndAlso GetGrabBoxRec(rect, GrabPosition.MoveOnly).Contains(location))
 		End Function
 
 #End Region

@@ -84,7 +84,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             MyBase.New(New ModifiedDateTimePicker)
 
             If initializeComponents Then
-                Me.InitializeComponents(owner, New CoreSelectableControl(rect), DrawPriority.ControlLevel)
+                Me.InitializeComponents(owner, New CoreSelectableControl(rect), DrawPriority.Level2)
                 ' The starting value is saved as the point that MoveBackableContent_MoveBack
                 ' returns to.
                 MoveBackableContent_Save()
@@ -548,7 +548,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             Dim objAction As SelObjAction = MyBase.GetAction(e)
             ' In edit mode, the right-edge resize becomes a plain action with the default cursor,
             ' so mouse input goes to the picker rather than resizing the field.
-            If EditValue AndAlso objAction.RotatedAction = Action.ResizeRC Then objAction = New SelObjAction(Me, Action.[Do], Cursors.Default, CursorPriority.High, objAction.MouseOverObj, objAction.SelectedAtRequest)
+            If EditValue AndAlso objAction.RotatedAction = Action.ResizeRightLine Then objAction = New SelObjAction(Me, Action.CustomAction3, Cursors.Default, CursorPriority.High, objAction.MouseOverObj, objAction.SelectedAtRequest)
             Return objAction
         End Function
 
@@ -559,8 +559,8 @@ Namespace Gui_FP.Gui.SelControls.Controls
         ''' </summary>
         Protected Overrides Function GetGrabBoxRec(refRect As RectangleF, grabBox As AppWorkspace.Objects.SelectableObject.GrabPosition) As RectangleF
             Select Case grabBox
-                Case GrabPosition.TopLeft, GrabPosition.TopMiddle, GrabPosition.TopRight, _
-                     GrabPosition.BottomLeft, GrabPosition.BottomMiddle, GrabPosition.BottomRight
+                Case GrabPosition.ObenLinks, GrabPosition.ObenMitte, GrabPosition.ObenRechts, _
+                     GrabPosition.UntenLinks, GrabPosition.UntenMitte, GrabPosition.UntenRechts
                     Return Rectangle.Empty
             End Select
             Return MyBase.GetGrabBoxRec(refRect, grabBox)
@@ -573,8 +573,8 @@ Namespace Gui_FP.Gui.SelControls.Controls
             ' A hit counts inside the rectangle and on the two side grab boxes, which lie partly
             ' outside it.
             If Not rect.Contains(location) AndAlso _
-              Not Me.GetGrabBoxRec(rect, GrabPosition.MiddleLeft).Contains(location) AndAlso _
-              Not Me.GetGrabBoxRec(rect, GrabPosition.MiddleRight).Contains(location) Then
+              Not Me.GetGrabBoxRec(rect, GrabPosition.MitteLinks).Contains(location) AndAlso _
+              Not Me.GetGrabBoxRec(rect, GrabPosition.MitteRechts).Contains(location) Then
                 Return False
             End If
 

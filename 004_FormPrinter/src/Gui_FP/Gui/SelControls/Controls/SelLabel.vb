@@ -40,7 +40,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
                                                                                                                   Math.Max(s.Height, Me.MinimumSize.Height)))
                                                            End Function)
         newCoreData.CanHandle90DgreesAngle = True
-        InitializeComponents(owner, newCoreData, AppWorkspace.AppWorkspace.DrawPriority.Field)
+        InitializeComponents(owner, newCoreData, AppWorkspace.AppWorkspace.DrawPriority.Level2)
         MoveBackableContent_Save()
       End If
     End Sub
@@ -421,7 +421,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
     End Sub
 
     Public Overrides Sub RenderGrabBox(ByVal e As RenderEventArgs)
-      Dim grabBoxRect As RectangleF = Me.GetGrabBoxRec(Me.ScaledRect, GrabPosition.RotateLowerLeft)
+      Dim grabBoxRect As RectangleF = Me.GetGrabBoxRec(Me.ScaledRect, GrabPosition.Rotate)
       Dim grabBox As New Rectangle(CInt(grabBoxRect.Left), CInt(grabBoxRect.Top), CInt(grabBoxRect.Width), CInt(grabBoxRect.Height))
       e.Graphics.FillRectangle(Brushes.White, grabBox)
       e.Graphics.DrawRectangle(Pens.Black, grabBox)
@@ -490,7 +490,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
       If Me.EditValue Then
         ' While editing, mouse actions do nothing and show the default cursor, so the label cannot
         ' be dragged under the text box.
-        Return New SelObjAction(Me, AppWorkspace.AppWorkspace.Action.None, Cursors.Default, CursorPriority.Min, Me.MouseOverObj(e), Me.Selected)
+        Return New SelObjAction(Me, AppWorkspace.AppWorkspace.Action.None, Cursors.Default, CursorPriority.Lowest, Me.MouseOverObj(e), Me.Selected)
       Else
         Return MyBase.GetAction(e)
       End If
@@ -501,7 +501,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
       Select Case grabBox
         ' Relies on the enum order. Every resize handle in this range is empty because size
         ' follows the text, and only the rotate handle is left.
-        Case GrabPosition.TopLeft To GrabPosition.LeftBottom
+        Case GrabPosition.ObenLinks To GrabPosition.MitteLinks
           Return Rectangle.Empty
         Case Else
           Return MyBase.GetGrabBoxRec(refRect, grabBox)
@@ -515,7 +515,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
         ' The rotate handle lies outside the rect, so it is hit-tested as part of the object.
         Return objrect.Contains(pt) OrElse
-               GetGrabBoxRec(objrect, GrabPosition.RotateLowerLeft).Contains(pt)
+               GetGrabBoxRec(objrect, GrabPosition.Rotate).Contains(pt)
       Else
         Return MyBase.MouseOverObj(e)
       End If

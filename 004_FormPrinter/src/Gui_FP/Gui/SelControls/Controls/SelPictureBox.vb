@@ -49,7 +49,7 @@ Public Class SelPictureBox
 
             InitializeComponents(owner,
                                  New CoreSelectableControl(rect),
-                                 AppWorkspace.AppWorkspace.DrawPriority.Control)
+                                 AppWorkspace.AppWorkspace.DrawPriority.Level2)
 
             ' Takes the starting content as the move-back baseline, so CanMoveBack starts false
             ' for the image.

@@ -32,7 +32,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             Me.fixedCharWidthRenderingService = New FixedCharWidthRenderService(New FixedTextSizeRenderServiceAdapter(Me, Me))
             ' Subclasses can pass False and run InitializeComponents themselves.
             If doInitializeComponents Then
-                InitializeComponents(ownerPage, New SelectableControlBase.CoreSelectableControl(rect), AppWorkspace.AppWorkspace.DrawPriority.Mittel)
+                InitializeComponents(ownerPage, New SelectableControlBase.CoreSelectableControl(rect), AppWorkspace.AppWorkspace.DrawPriority.Level2)
                 MoveBackableContent_Save()
             End If
         End Sub
@@ -828,9 +828,9 @@ Namespace Gui_FP.Gui.SelControls.Controls
                 If SnapingActivated AndAlso splittedTb.Owner IsNot Nothing Then
                     'Snaping nur fürs Textfeld durchführen
                     Dim textBefore = RectangleF.FromLTRB(Me.Rect.Left, Me.Rect.Top, oldChangePoint.X, Me.Rect.Bottom)
-                    Dim snapedTextBefore = CType(GetSnaping(New AppWorkspace.Objects.SelRectangle.CoreRectangle(textBefore), AppWorkspace.AppWorkspace.Action.ScaleRight, False), AppWorkspace.Objects.SelectableFigure.CoreFigure).Rect
+                    Dim snapedTextBefore = CType(GetSnaping(New AppWorkspace.Objects.SelRectangle.CoreRectangle(textBefore), AppWorkspace.AppWorkspace.Action.ResizeRightLine, False), AppWorkspace.Objects.SelectableFigure.CoreFigure).Rect
                     Dim textAfter = RectangleF.FromLTRB(newChangePoint.X, splittedTb.Rect.Top, splittedTb.Rect.Right, splittedTb.Rect.Bottom)
-                    Dim snapedTextAfter = CType(splittedTb.GetSnaping(New AppWorkspace.Objects.SelRectangle.CoreRectangle(textAfter), AppWorkspace.AppWorkspace.Action.ScaleLeft, False), AppWorkspace.Objects.SelectableFigure.CoreFigure).Rect
+                    Dim snapedTextAfter = CType(splittedTb.GetSnaping(New AppWorkspace.Objects.SelRectangle.CoreRectangle(textAfter), AppWorkspace.AppWorkspace.Action.ResizeLeftLine, False), AppWorkspace.Objects.SelectableFigure.CoreFigure).Rect
                     Dim deltaBefore As Single = snapedTextBefore.Right - textBefore.Right
                     Dim deltaAfter As Single = snapedTextAfter.Left - textAfter.Left
                     ' A delta of 0 means no snap happened. It is replaced by 100000 so that the
@@ -972,7 +972,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
         Private charWidthBeforeSplit As Single = -1
         Public Overrides Sub RenderGrabBox(e As AppWorkspace.AppWorkspace.RenderEventArgs)
             If CharWidth > -1 Then
-                Dim riGrabBoxRec = GetGrabBoxRec(ScaledRect, AppWorkspace.Objects.SelectableObject.GrabPosition.HorizontalRight)
+                Dim riGrabBoxRec = GetGrabBoxRec(ScaledRect, AppWorkspace.Objects.SelectableObject.GrabPosition.MitteRechts)
                 With e.Graphics
                     'Backfigur
                     .FillRectangle(Brushes.Orange, New RectangleF(riGrabBoxRec.Left + 1, riGrabBoxRec.Top + 1, riGrabBoxRec.Width - 2, riGrabBoxRec.Height - 2))
@@ -1236,21 +1236,21 @@ Namespace Gui_FP.Gui.SelControls.Controls
                e.Location(Me).X < Rect.Right - minSplit AndAlso
                e.Location(Me).Y >= Me.Top AndAlso
                e.Location(Me).Y <= Rect.Bottom Then
-                Return New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.MoveChangePointTwin, SplitCursor, AppWorkspace.AppWorkspace.CursorPriority.OwnContainer, True, Selected)
+                Return New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.CustomAction1, SplitCursor, AppWorkspace.AppWorkspace.CursorPriority.High, True, Selected)
             Else
                 Dim res = MyBase.GetAction(e)
 
                 'Width change for fixedCharWidth
                 If Selected AndAlso res.MouseOverObj Then
                     Dim scaledMouseLocation = e.ScaledLocation(Me)
-                    If GetGrabBoxRec(ScaledRect, AppWorkspace.Objects.SelectableObject.GrabPosition.HorizontalRight).Contains(scaledMouseLocation) Then
-                        res = New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.MoveChangePointDedicate, Cursors.NoMoveHoriz, AppWorkspace.AppWorkspace.CursorPriority.OwnContainer, res.MouseOverObj, res.SelectedAtRequest)
+                    If GetGrabBoxRec(ScaledRect, AppWorkspace.Objects.SelectableObject.GrabPosition.MitteRechts).Contains(scaledMouseLocation) Then
+                        res = New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.CustomAction2, Cursors.NoMoveHoriz, AppWorkspace.AppWorkspace.CursorPriority.High, res.MouseOverObj, res.SelectedAtRequest)
                     End If
                 End If
 
                 'EditValue gültigen Cursor anzeigen
-                If EditValue AndAlso res.RotatedAction = AppWorkspace.AppWorkspace.Action.MoveObject Then
-                    res = New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.None, Cursors.Default, AppWorkspace.AppWorkspace.CursorPriority.None, res.MouseOverObj, res.SelectedAtRequest)
+                If EditValue AndAlso res.RotatedAction = AppWorkspace.AppWorkspace.Action.MoveAll Then
+                    res = New AppWorkspace.AppWorkspace.SelObjAction(Me, AppWorkspace.AppWorkspace.Action.None, Cursors.Default, AppWorkspace.AppWorkspace.CursorPriority.Lowest, res.MouseOverObj, res.SelectedAtRequest)
                 End If
                 Return res
             End If
@@ -1259,7 +1259,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
         Protected Overrides Function GetNewCoreBase(RotatedDiff As PointF, RotatedAction As AppWorkspace.AppWorkspace.Action, ComanderObjRotatePoint As PointF) As AppWorkspace.Objects.SelectableObject.CoreBase
             ' The dedicated fixed-width handle is handed to the base as ScaleRight, so dragging it
             ' changes only the width.
-            Return MyBase.GetNewCoreBase(RotatedDiff, CInt(IIf(RotatedAction = AppWorkspace.AppWorkspace.Action.MoveChangePointDedicate, AppWorkspace.AppWorkspace.Action.ScaleRight, RotatedAction)), ComanderObjRotatePoint)
+            Return MyBase.GetNewCoreBase(RotatedDiff, CInt(IIf(RotatedAction = AppWorkspace.AppWorkspace.Action.CustomAction2, AppWorkspace.AppWorkspace.Action.ResizeRightLine, RotatedAction)), ComanderObjRotatePoint)
         End Function
         Protected Overrides Function GetSnaping(idea As AppWorkspace.Objects.SelectableObject.CoreBase, rotatedAction As AppWorkspace.AppWorkspace.Action, Optional actionRaisedByKey As Boolean = False) As AppWorkspace.Objects.SelectableObject.CoreBase
 
@@ -1283,13 +1283,13 @@ Namespace Gui_FP.Gui.SelControls.Controls
                         .Rect = New RectangleF(.Rect.Left, .Rect.Top, .Rect.Width, .Rect.Height + newBottom)
                     Else
                         If SnapingActivated Then
-                            If rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerTopLeft OrElse
-                                rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleTop OrElse
-                                rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerTopRight Then
+                            If rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeTopAll OrElse
+                                rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeTopLine OrElse
+                                rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeRightAll Then
                                 .Rect = New RectangleF(.Rect.Left, .Rect.Top + hDelta, .Rect.Width, .Rect.Height - hDelta)
-                            ElseIf rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerBottomRight OrElse
-                                rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleBottom OrElse
-                                rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerBottomLeft Then
+                            ElseIf rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeBottomAll OrElse
+                                rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeBottomLine OrElse
+                                rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeLeftAll Then
                                 .Rect = New RectangleF(.Rect.Left, .Rect.Top, .Rect.Width, .Rect.Height - hDelta)
                             End If
                         End If
@@ -1307,9 +1307,9 @@ Namespace Gui_FP.Gui.SelControls.Controls
                     ' needs. When a left edge is dragged the left side moves and the right edge
                     ' stays.
                     Dim wDiff As Single = CharWidthTbWidth(beginActionCharWidth, newMaxLength) - .Rect.Width
-                    If rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerBottomLeft Or rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleLeft Or rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerTopLeft Then
+                    If rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeLeftAll Or rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeLeftLine Or rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeTopAll Then
                         .Rect = New RectangleF(.Rect.Left - wDiff, .Rect.Top, .Rect.Width + wDiff, .Rect.Height)
-                    ElseIf rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerTopRight Or rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleRight Or rotatedAction = AppWorkspace.AppWorkspace.Action.ScaleCornerBottomRight Then
+                    ElseIf rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeRightAll Or rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeRightLine Or rotatedAction = AppWorkspace.AppWorkspace.Action.ResizeBottomAll Then
                         .Rect = New RectangleF(.Rect.Left, .Rect.Top, .Rect.Width + wDiff, .Rect.Height)
                     End If
                     MaxLength = newMaxLength
@@ -1326,14 +1326,14 @@ Namespace Gui_FP.Gui.SelControls.Controls
             ' top, bottom and corner handles are hidden, so the height cannot be dragged.
             If CharWidth = -1 Then Return MyBase.GetGrabBoxRec(refRect, grabBox)
             Select Case grabBox
-                Case AppWorkspace.Objects.SelectableObject.GrabPosition.CornerTopLeft,
-                     AppWorkspace.Objects.SelectableObject.GrabPosition.VerticalTop,
-                     AppWorkspace.Objects.SelectableObject.GrabPosition.CornerTopRight,
-                     AppWorkspace.Objects.SelectableObject.GrabPosition.CornerBottomRight,
-                     AppWorkspace.Objects.SelectableObject.GrabPosition.VerticalBottom,
-                     AppWorkspace.Objects.SelectableObject.GrabPosition.CornerBottomLeft
+                Case AppWorkspace.Objects.SelectableObject.GrabPosition.ObenLinks,
+                     AppWorkspace.Objects.SelectableObject.GrabPosition.ObenMitte,
+                     AppWorkspace.Objects.SelectableObject.GrabPosition.ObenRechts,
+                     AppWorkspace.Objects.SelectableObject.GrabPosition.UntenRechts,
+                     AppWorkspace.Objects.SelectableObject.GrabPosition.UntenMitte,
+                     AppWorkspace.Objects.SelectableObject.GrabPosition.UntenLinks
                     Return Rectangle.Empty
-                Case AppWorkspace.Objects.SelectableObject.GrabPosition.HorizontalRight
+                Case AppWorkspace.Objects.SelectableObject.GrabPosition.MitteRechts
                     'GrabBox ans Ende des verkleinerbaren Bereiches schieben.
 
                     Return New RectangleF(refRect.X + refRect.Width + _moveFixedCharWidthGrabPadding, (refRect.Y + (refRect.Height / 2)) - (GrabRecSize / 2), GrabRecSize, GrabRecSize)
@@ -1407,12 +1407,12 @@ Namespace Gui_FP.Gui.SelControls.Controls
             If EditValue Then EditValue = False
 
             'FixedCharWidth change
-            If e.ObjAction.RotatedAction = AppWorkspace.AppWorkspace.Action.MoveChangePointDedicate Then
+            If e.ObjAction.RotatedAction = AppWorkspace.AppWorkspace.Action.CustomAction2 Then
                 snapeFixedCharWidthByMouse = True
                 BeginSnapFixedCharWidth()
             End If
 
-            If e.CommanderObj Is Me AndAlso DirectCast(e.ObjAction, AppWorkspace.AppWorkspace.SelObjCursor).MouseOverObj AndAlso e.ObjAction.RotatedAction = AppWorkspace.AppWorkspace.Action.MoveChangePointTwin Then
+            If e.CommanderObj Is Me AndAlso DirectCast(e.ObjAction, AppWorkspace.AppWorkspace.SelObjCursor).MouseOverObj AndAlso e.ObjAction.RotatedAction = AppWorkspace.AppWorkspace.Action.CustomAction1 Then
                 OpenUndoContainer("Textfeld teilen")
                 charWidthBeforeSplit = CharWidth
                 ' The new box is a clone with empty text; it is positioned before it is added to
@@ -1433,9 +1433,9 @@ Namespace Gui_FP.Gui.SelControls.Controls
             If splittedTb IsNot Nothing Then UpdateSplitPosition(e.Location(Me).X)
 
             If Selected Then
-                If e.ObjAction.RotatedAction = AppWorkspace.AppWorkspace.Action.MoveChangePointDedicate Then
+                If e.ObjAction.RotatedAction = AppWorkspace.AppWorkspace.Action.CustomAction2 Then
                     ' Keeps the width change from the fixed-width handle inside the allowed area.
-                    TmpCoreData = GetCorrectedOutOfArreaGeometry(Me.TmpCoreData, AppWorkspace.AppWorkspace.Action.ScaleRight, False)
+                    TmpCoreData = GetCorrectedOutOfArreaGeometry(Me.TmpCoreData, AppWorkspace.AppWorkspace.Action.ResizeRightLine, False)
                 End If
             End If
 
@@ -1565,7 +1565,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
                         ' Alt+Shift+Left/Right changes the length by one character and resizes the
                         ' width with the cell width captured when Alt was pressed. Left stops at
                         ' 1. Exit Sub keeps the base from handling the same key.
-                        Width = CType(GetCorrectedOutOfArreaGeometry(New AppWorkspace.Objects.SelRectangle.CoreRectangle(New RectangleF(Left, Top, CharWidthTbWidth(Me.beginActionCharWidth, newMaxLength), Height)), AppWorkspace.AppWorkspace.Action.ScaleRight, True), AppWorkspace.Objects.SelectableFigure.CoreFigure).Rect.Width
+                        Width = CType(GetCorrectedOutOfArreaGeometry(New AppWorkspace.Objects.SelRectangle.CoreRectangle(New RectangleF(Left, Top, CharWidthTbWidth(Me.beginActionCharWidth, newMaxLength), Height)), AppWorkspace.AppWorkspace.Action.ResizeRightLine, True), AppWorkspace.Objects.SelectableFigure.CoreFigure).Rect.Width
                         MaxLength = newMaxLength
                         CloseUndoContainer()
                         Exit Sub
@@ -1588,7 +1588,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
                     CloseUndoContainer()
                     sizerCore.Rect = New RectangleF(sizerCore.Rect.Left, sizerCore.Rect.Top, CharWidthTbWidth(beginCharWidth), sizerCore.Rect.Height)
-                    Return New AppWorkspace.Objects.SelectableObject.ActionCore(AppWorkspace.AppWorkspace.Action.ScaleRight, sizerCore)
+                    Return New AppWorkspace.Objects.SelectableObject.ActionCore(AppWorkspace.AppWorkspace.Action.ResizeRightLine, sizerCore)
                 End If
             End If
             Return MyBase.Object_KeyDownInternal(sender, e, Faktor)

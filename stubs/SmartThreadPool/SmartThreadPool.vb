@@ -1,0 +1,83 @@
+' Stand-in for the SmartThreadPool library (namespace Amib.Threading), which NuGet does not serve here.
+' Only what FilePreview calls: a pool whose worker threads run in a chosen apartment (STPStartInfo)
+' and QueueWorkItem(Action). Work items run in queue order on up to MaxWorkerThreads background threads.
+Imports System.Collections.Generic
+Imports System.Threading
+
+Namespace Amib.Threading
+
+   Public Class STPStartInfo
+      Public Property ApartmentState As ApartmentState = ApartmentState.Unknown
+      Public Property MaxWorkerThreads As Integer = 4
+      Public Property IdleTimeout As Integer = 60000
+   End Class
+
+   Public Class SmartThreadPool
+      Implements IDisposable
+
+      Private ReadOnly startInfo As STPStartInfo
+      Private ReadOnly queue As New Queue(Of Action)
+      Private ReadOnly workers As New List(Of Thread)
+      Private idleWorkers As Integer
+      Private disposed As Boolean
+
+      Public Sub New()
+         Me.New(New STPStartInfo())
+      End Sub
+
+      Public Sub New(startInfo As STPStartInfo)
+         Me.startInfo = startInfo
+      End Sub
+
+      Public Sub QueueWorkItem(action As Action)
+         SyncLock queue
+            If disposed Then Throw New ObjectDisposedException(NameOf(SmartThreadPool))
+            queue.Enqueue(action)
+            If idleWorkers = 0 AndAlso workers.Count < Math.Max(1, startInfo.MaxWorkerThreads) Then
+               Dim t As New Thread(AddressOf WorkerLoop) With {.IsBackground = True, .Name = "SmartThreadPool"}
+               If startInfo.ApartmentState <> ApartmentState.Unknown Then t.SetApartmentState(startInfo.ApartmentState)
+               workers.Add(t)
+               t.Start()
+            Else
+               Monitor.Pulse(queue)
+            End If
+         End SyncLock
+      End Sub
+
+      Private Sub WorkerLoop()
+         Do
+            Dim item As Action
+            SyncLock queue
+               While queue.Count = 0
+                  If disposed Then
+                     workers.Remove(Thread.CurrentThread)
+                     Return
+                  End If
+                  idleWorkers += 1
+                  Dim signalled = Monitor.Wait(queue, startInfo.IdleTimeout)
+                  idleWorkers -= 1
+                  If Not signalled AndAlso queue.Count = 0 Then
+                     workers.Remove(Thread.CurrentThread)
+                     Return
+                  End If
+               End While
+               item = queue.Dequeue()
+            End SyncLock
+            Try
+               item()
+            Catch ex As Exception
+               ' Like the library, an exception of a work item does not end the worker.
+               Diagnostics.Trace.WriteLine(ex)
+            End Try
+         Loop
+      End Sub
+
+      Public Sub Dispose() Implements IDisposable.Dispose
+         SyncLock queue
+            disposed = True
+            queue.Clear()
+            Monitor.PulseAll(queue)
+         End SyncLock
+      End Sub
+   End Class
+End Namespace
