@@ -189,7 +189,7 @@ Partial Public Class AppWorkspace
             End Get
         End Property
 
-        Public Sub ConfirmItems(ByVal GroupKey As String, ByVal Items() As MenuDataItem)
+        Public Sub ConfirmItems(ByVal GroupKey As String, ByVal ParamArray Items() As MenuDataItem)
             ' A group is created on first use and appended after the existing groups.
             If Not Me.MenuGroups.Contains(GroupKey) Then Me.MenuGroups.Add(New MenuDataGroup(GroupKey))
 

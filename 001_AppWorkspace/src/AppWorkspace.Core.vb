@@ -71,7 +71,6 @@ Partial Public Class AppWorkspace
       If _SelectedPage Is Nothing OrElse Not Pages.Contains(_SelectedPage) Then
          SetSelectedPage(Pages.FirstOrDefault, ViewAlign.Top, 0)
       End If
-      InvalidateThumbnailImage(Pages.ToArray)
       RaiseEvent PageListChanged(Me, EventArgs.Empty)
    End Sub
 

@@ -1,4 +1,5 @@
 Imports FormPrinter.App.Common.IOTools
+Imports FormPrinter.App.Common.Filesystem
 Imports FormPrinter.App.Common.License
 Imports FormPrinter.App.Common.Interactions
 Imports FormPrinter.Gui_FP.Gui.FPWindows.MainForm
@@ -110,7 +111,7 @@ Public Module Context
 			If value <> Modus Then
 				Dim lastModus = Modus
 
-				[Global].FlagChangeZoomFlag = (Not Modus(Modie.Print) AndAlso value <> 0) And Modie.Print
+				Gui_FP.Gui.SelControls.[Global].FlagChangeZoomFlag = (Not Modus(Modie.Zoom) AndAlso value <> 0) And Modie.Zoom
 				' Alle nicht Selectable Control löschen
 				If Workspace.SelectedPage IsNot Nothing AndAlso Not Workspace.SelectedPage Is Nothing Then
 					' ToArray takes a snapshot, so removing objects from the page does not change
@@ -153,7 +154,7 @@ Public Module Context
 				Next
 
 				' The zoom flag stays raised only while the objects receive the new mode.
-				[Global].FlagChangeZoomFlag = False
+				Gui_FP.Gui.SelControls.[Global].FlagChangeZoomFlag = False
 
 				Workspace.ClipboardObjectEnable = Modus(Modie.Edit) AndAlso Not Modus(Modie.ConfigDataConnectRelation)
 				Workspace.AutoMoveViewPoint = Modus(Modie.Edit)
@@ -403,24 +404,9 @@ Public Module Context
 
 	Public Sub SetForegroundWindowEx(ByVal window As Form)
 		Try
-			Dim CurrentThreadID As IntPtr, TargetThreadID As IntPtr
-			Dim hWnd As IntPtr = window.Handle
-
-			CurrentThreadID = SafeNativeMethods.GetWindowThreadProcessId(UnsafeNativeMethods.GetForegroundWindow(), IntPtr.Zero)
-			TargetThreadID = SafeNativeMethods.GetWindowThreadProcessId(hWnd, IntPtr.Zero)
-
-			If CurrentThreadID = TargetThreadID Then
-				UnsafeNativeMethods.SetForegroundWindow(hWnd)
-			Else
-				' Attaching the input of both threads lets SetForegroundWindow take effect while
-				' another thread owns the foreground window. The threads are detached again
-				' afterwards.
-				NativeMethods.AttachThreadInput(TargetThreadID, CurrentThreadID, True)
-
-				UnsafeNativeMethods.SetForegroundWindow(hWnd)
-
-				NativeMethods.AttachThreadInput(TargetThreadID, CurrentThreadID, False)
-			End If
+			' The user32 calls (AttachThreadInput/SetForegroundWindow) are not available here;
+			' Activate brings the window to the front the managed way.
+			window.Activate()
 		Catch ex As Exception
 		End Try
 	End Sub

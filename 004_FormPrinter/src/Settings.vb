@@ -197,8 +197,10 @@ Partial Public Class Settings
         PrinterPaperFeedOnTheBack = 16
         ShowIntroductionToolTip = 32
         ''' <summary>
-        ''' No member uses 64, so a new flag needs a single bit that no member uses yet.
+        ''' Beim Schließen auch bei Änderungen ohne Inhalt (z.B. nur Druckeinstellungen) nachfragen.
+        ''' A new flag needs a single bit that no member uses yet.
         ''' </summary>
+        WarnByAllUnsavedFormularChanges = 64
         MsgWrongPrintFormat = 128
         SendImplizitErrorReport = 256
         ''' <summary>Nach einem Export soll der Export in einem Viewer geöffnet werden</summary>
@@ -320,14 +322,16 @@ Partial Public Class Settings
 
     Public Property SkinKey As String
         Get
-            Return Gui_FP.Gui.Theme.[Global].Style.AktStyle.SkinKey
+            Return _SkinKey
         End Get
         Set(ByVal value As String)
-            Dim newStyle As Gui_FP.Gui.Theme.StyleManagement.Skin = Gui_FP.Gui.Theme.[Global].Style(value)
-            ' An unknown key throws before the global style changes. A known key switches the
-            ' style at once, not only on the next Save.
-            If newStyle Is Nothing Then Throw New ArgumentException("Dieser Skinkey ist unbekannt")
-            Gui_FP.Gui.Theme.[Global].Style.AktStyle = newStyle
+            ' An unknown key throws before the stored key changes. A known key switches the
+            ' style at once (StartupTasks follows PropertyChanged), not only on the next Save.
+            If Not Gui_FP.Gui.Theme.[Global].Style.Styles.Any(Function(skin) String.Equals(skin.SkinKey, value, StringComparison.OrdinalIgnoreCase)) Then Throw New ArgumentException("Dieser Skinkey ist unbekannt")
+            If value <> _SkinKey Then
+                _SkinKey = value
+                OnPropertyChanged(NameOf(SkinKey))
+            End If
         End Set
     End Property
 
@@ -536,6 +540,11 @@ Partial Public Class Settings
             _UsedDataConnectSpreadsheet = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' Benannte Verbindungszeichenfolgen der Datenbank-Anbindung (Name -> ODBC-ConnectionString)
+    ''' </summary>
+    Public ReadOnly Property DbConnectionStrings As IDictionary(Of String, String) = New Dictionary(Of String, String)
 
     Public Property WindowState As FormWindowState
         Get
@@ -766,6 +775,8 @@ Partial Public Class Settings
                 For Each Item As App.Common.Print.CustomPaperSizeMeta In CustomPaperSizes
                     xml.Element(Tag_CustomPaperSizes).Add(New XElement("Element", New XAttribute("Papername", Item.PaperName), New XAttribute("Printername", Item.PrinterName)))
                 Next
+
+                SaveAdditionalProperties(xml)
 
                 xml.Element(Tag_DataConnect).@LastMergeDruckeinweisung = CStr(LastMergeDruckeinweisung)
                 ' Nothing is stored as 0.

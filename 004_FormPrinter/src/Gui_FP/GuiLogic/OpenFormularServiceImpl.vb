@@ -57,7 +57,7 @@ Public Class OpenFormularServiceImpl
 	Private Shared Sub UnzipIfNecessary(downloadedFilePath As String, saveDirectory As String)
 		Dim urlEnding As String = downloadedFilePath.SubstringAfterLastIndexOfCharacter(".").ToLower()
 		If urlEnding = "zip" Then
-			ZipStorer.Unzip(downloadedFilePath, saveDirectory)
+			IO.Compression.ZipFile.ExtractToDirectory(downloadedFilePath, saveDirectory)
 			File.Delete(downloadedFilePath)
 		End If
 	End Sub

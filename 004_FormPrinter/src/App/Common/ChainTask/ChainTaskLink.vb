@@ -45,5 +45,12 @@ Public MustInherit Class ChainTaskLink(Of TData, TArg, TResult)
     Protected Sub New(inner As IChainTask(Of TData, TArg, TResult))
         MyBase.New(inner)
     End Sub
+
+    ''' <summary>
+    ''' Passes the call on to inner unchanged; links override it and call MyBase.Perform.
+    ''' </summary>
+    Public Overrides Function Perform(data As TData, arg As TArg) As TResult
+        Return inner.Perform(data, arg)
+    End Function
 End Class
 End Namespace

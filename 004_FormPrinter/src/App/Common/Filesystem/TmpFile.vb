@@ -28,7 +28,7 @@ Namespace App.Common.Filesystem
         Public Sub New()
             ' The state file sits next to the executable, so every running copy of the program
             ' shares this one file.
-            TmpFilePath = My.Application.Info.DirectoryPath & "/FormPrinter.tmp"
+            TmpFilePath = Global.FormPrinter.My.Application.Info.DirectoryPath & "/FormPrinter.tmp"
 
             If HasInstanced Then Throw New Exception("Die TmpFile-Klasse darf nur einmal instanziert werden")
 
@@ -51,7 +51,7 @@ Namespace App.Common.Filesystem
 
                 Try
                     If IO.File.Exists(TmpFilePath) Then
-                        Return XElement.Parse(My.Computer.FileSystem.ReadAllText(TmpFilePath))
+                        Return XElement.Parse(Global.FormPrinter.My.Computer.FileSystem.ReadAllText(TmpFilePath))
                     End If
                 Catch ex As Exception
                     ' A read or parse error is treated like a missing file, so a corrupt file
@@ -65,7 +65,7 @@ Namespace App.Common.Filesystem
                 Try
                     ' This overwrites the whole file. Write errors are swallowed, and the old
                     ' content stays.
-                    My.Computer.FileSystem.WriteAllText(TmpFilePath, value.ToString(), False)
+                    Global.FormPrinter.My.Computer.FileSystem.WriteAllText(TmpFilePath, value.ToString(), False)
                 Catch ex As Exception
                 End Try
             End Set
@@ -87,7 +87,7 @@ Namespace App.Common.Filesystem
                 ' current process counts too.
                 For Each p As Process In Process.GetProcesses
 
-                    If p.ProcessName = My.Application.Info.Title Then
+                    If p.ProcessName = Global.FormPrinter.My.Application.Info.Title Then
                         If CountOfMyAppInstance < 1 Then
                             CountOfMyAppInstance += 1
                         Else

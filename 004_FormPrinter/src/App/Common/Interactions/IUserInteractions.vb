@@ -25,6 +25,14 @@ Namespace App.Common.Interactions
 		''' This is more related to a known exception than to a developer's error.
 		''' </remarks>
 		Critical
+		''' <summary>Same as <see cref="Normal"/> (name used by the callers).</summary>
+		Info = Normal
+		''' <summary>Same as <see cref="Normal"/> (name used by the callers).</summary>
+		Information = Normal
+		''' <summary>Same as <see cref="Warning"/> (name used by the callers).</summary>
+		Warn = Warning
+		''' <summary>Same as <see cref="Critical"/> (name used by the callers).</summary>
+		[Error] = Critical
 	End Enum
 
 	''' <summary>
@@ -46,7 +54,8 @@ Namespace App.Common.Interactions
 		''' </summary>
 		''' <param name="msg">The message to display</param>
 		''' <param name="level">The <see cref="NotificationLevel"/> of this message.</param>
-		Sub InformUserWithAbort(msg As String, level As NotificationLevel)
+		''' <returns>True if the user confirmed with OK, False if he aborted.</returns>
+		Function InformUserWithAbort(msg As String, level As NotificationLevel) As Boolean
 
 		''' <summary>
 		''' Ask the user and display a "yes- and no-button" to the question. 
@@ -54,7 +63,7 @@ Namespace App.Common.Interactions
 		''' <param name="question">The question to the user</param>
 		''' <param name="level">The <see cref="NotificationLevel"/> of this question.</param>
 		''' <returns>True if the user confirmed!</returns>
-		Function AskUser(question As String, level As NotificationLevel) As Boolean
+		Function AskUser(question As String, Optional level As NotificationLevel = NotificationLevel.Normal) As Boolean
 
 		''' <summary>
 		''' Ask the user the question and allow to abort.

@@ -312,9 +312,8 @@ Namespace App.Common.Utils
         End Function
 
         ''' <summary>
-        ''' As an iterator, the Nothing checks run on the first MoveNext, not at the call. Count()
-        ''' walks both sequences completely before zipping, so each is enumerated twice and an
-        ''' endless sequence never yields. The result has the length of the shorter sequence.
+        ''' Combines the elements of two sequences pairwise using the given function,
+        ''' until one of the sequences ends.
         ''' </summary>
         <DebuggerStepThrough()>
         <Extension()>
@@ -322,27 +321,19 @@ Namespace App.Common.Utils
                                                             ByVal second As IEnumerable(Of TSecond), _
                                                             ByVal func As Func(Of TFirst, TSecond, TResult)) _
                                                             As IEnumerable(Of TResult)
-            '|-> Nothing Check
+            ' As an iterator, these checks run at the first MoveNext, not when Zip is called.
             If first Is Nothing Then Throw New ArgumentNullException("first")
             If second Is Nothing Then Throw New ArgumentNullException("second")
-            If func Is Nothing Then Throw New ArgumentNullException("selector")
-
-            '|-> Anzahl an Iterationen bestimmen
-            Dim firstCount = first.Count()
-            Dim secondCount = second.Count()
-            Dim loops As Integer = MathEx.Min(firstCount, secondCount)
-
-            '|-> "zippen, zippen, zippen" - Zitat von DJ Otzi
-            Dim e1 = first.GetEnumerator()
-            Dim e2 = second.GetEnumerator()
-
-            '|-> Enumeration, weil das schöne "Z" von Yield (ein Kleinerer kommt nicht vorbei ) geklaut ist
-            For i = 1 To loops
-                e1.MoveNext()
-                e2.MoveNext()
-
-                Yield func.Invoke(e1.Current, e2.Current)
-            Next
+            If func Is Nothing Then Throw New ArgumentNullException("func")
+            Using firstEnumerator = first.GetEnumerator()
+                Using secondEnumerator = second.GetEnumerator()
+                    ' With AndAlso, second is not advanced once first ends; an empty side yields
+                    ' nothing.
+                    While firstEnumerator.MoveNext() AndAlso secondEnumerator.MoveNext()
+                        Yield func(firstEnumerator.Current, secondEnumerator.Current)
+                    End While
+                End Using
+            End Using
         End Function
 
         <Extension()>

@@ -46,6 +46,23 @@ Public Class SystemUtils
 		Return query.ToArray()
 	End Function
 
+	''' <summary>
+	''' Versionen der installierten .NET-(Core-)Laufzeiten (Microsoft.NETCore.App), wie sie der
+	''' Installer in der Registry ablegt. Ohne Eintrag eine leere Liste.
+	''' </summary>
+	Public Shared Function GetInstalledDotNetCoreVersions() As IEnumerable(Of Version)
+		Dim arch = If(Environment.Is64BitOperatingSystem, "x64", "x86")
+		Using key = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry32).OpenSubKey($"SOFTWARE\dotnet\Setup\InstalledVersions\{arch}\sharedfx\Microsoft.NETCore.App")
+			If key Is Nothing Then Return New Version() {}
+			Dim versions As New List(Of Version)
+			For Each name In key.GetValueNames()
+				Dim v As Version = Nothing
+				If Version.TryParse(name.Split("-"c)(0), v) Then versions.Add(v)
+			Next
+			Return versions
+		End Using
+	End Function
+
 
 #Region "Check registry NDP nodes to list what .NET is installed"
 

@@ -1,4 +1,4 @@
-Imports FormPrinter.App.ImgAnalyse
+Imports FormPrinter.App.Core.AutoRecognition.ImgAnalyse
 Imports FormPrinter.Gui_FP
 Imports FormPrinter.Gui_FP.Gui
 

@@ -1011,9 +1011,9 @@ Namespace App.Core.DataModel
             Catch ex As DataConnectException
                 ex.Data("FormularProject.DataConnectXml") = dataConnectNodeClone
                 ex.Data("FormularProject.dataFileDirectoryPath") = directoryPath
-                Return New Warning() {New Warning(WarningReason.CouldNotLoadDataConnect, ex)}
+                Return New Warning() {New Warning(WarningReason.CouldNotLoadDataConnect, {ex})}
             Catch ex As Exception
-                Return New Warning() {New Warning(WarningReason.CouldNotLoadDataConnect, ex)}
+                Return New Warning() {New Warning(WarningReason.CouldNotLoadDataConnect, {ex})}
             End Try
             Return New Warning() {}
         End Function
@@ -1147,7 +1147,7 @@ Namespace App.Core.DataModel
                 ' project file is written.
                 If Not saveWarnings.Any(Function(v) v.Reason = WarningReason.CouldNotSaveDataConnect) AndAlso (DataConnect IsNot Nothing AndAlso Not DataConnect.IsReadOnly) Then DataConnect.SaveConnectionSource()
             Catch ex As Exception
-                saveWarnings.Add(New Warning(WarningReason.CouldNotSaveDataConnect, ex))
+                saveWarnings.Add(New Warning(WarningReason.CouldNotSaveDataConnect, {ex}))
             End Try
         End Sub
 
@@ -1180,7 +1180,7 @@ Namespace App.Core.DataModel
                     ex.Data("FormularProject.DataConnectXml") = dcConnectionEleNode
                     ex.Data("FormularProject.dataFileDirectoryPath") = directorySavePath
 
-                    warnings.Add(New Warning(WarningReason.CouldNotSaveDataConnect, ex))
+                    warnings.Add(New Warning(WarningReason.CouldNotSaveDataConnect, {ex}))
 
                     'Remove empty data connect node on failure
                     If Not dcConnectionEleNode.Attributes.Any Then
@@ -1282,7 +1282,7 @@ Namespace App.Core.DataModel
             ' All entries are rewritten, in the enumeration order of the set.
             calibrationsNode.RemoveAllEntriesOfItem("Calibration")
             Dim nr = 0
-            For Each calibration In calibrationSet
+            For Each calibration As CalibrationMatrix In calibrationSet
                 Dim calibrationNode As AppWorkspace.SerXMLFileFormat = calibrationsNode.GetOrAddElementAt("Calibration", nr)
                 calibration.WriteToXml(calibrationNode)
                 nr += 1

@@ -75,7 +75,13 @@ Namespace App.Core.Database
             Using connection As OdbcConnection = OpenConnection()
                 ' ToArray runs inside the Using so the rows are read before the connection closes;
                 ' OfType drops TABLE_NAME values that are not strings.
-                Return connection.GetSchema("Tables").AsEnumerable().Select(Function(x) x("TABLE_NAME")).OfType(Of String).ToArray()
+                Try
+                    Return connection.GetSchema("Tables").AsEnumerable().Select(Function(x) x("TABLE_NAME")).OfType(Of String).ToArray()
+                Catch ex As ArgumentNullException
+                    ' Mono's System.Data lacks the ODBC metadata that GetSchema reads; the tables
+                    ' are then listed by the server.
+                    Return ExecuteSelectStatement(New OdbcCommand("SHOW TABLES", connection)).AsEnumerable().Select(Function(x) x(0)).OfType(Of String).ToArray()
+                End Try
             End Using
         End Function
 

@@ -3,8 +3,8 @@ Imports FormPrinter.App.Common
 Namespace App.Core.Diag
 
 ''' <summary>
-''' Posts the XML as the form field "ErrorXML". Only HTTP 200 counts as success. Any exception gives
-''' False.
+''' Posts the XML as the form field "ErrorXML". Only a 2xx answer counts as success. Any exception
+''' gives False.
 ''' </summary>
 Public Class NetworkReportTarget : Implements IReportTarget
 
@@ -12,9 +12,12 @@ Public Class NetworkReportTarget : Implements IReportTarget
 
     Try
       ' Variante Internet
-      Dim response = Network.POSTtoPhp.SendPOSTtoPHP(Network.Weblinks.PHP_ReportError,
-          New Network.POSTtoPhp.POSTParameter("ErrorXML", errorData))
-      Return response.StatusCode = Net.HttpStatusCode.OK
+      ' The address comes from the settings (Weblinks). A status other than 2xx throws.
+      Using client As New Net.WebClient()
+        client.UploadValues(Configuration.Weblinks.PHP_ReportError,
+            New Collections.Specialized.NameValueCollection From {{"ErrorXML", errorData}})
+      End Using
+      Return True
     Catch ex As Exception
       Return False
     End Try

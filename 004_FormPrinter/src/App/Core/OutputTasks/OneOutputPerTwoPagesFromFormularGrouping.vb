@@ -50,8 +50,8 @@ Public Class OneOutputPerTwoPagesFromFormularGrouping(Of TArg, TResult)
             pwcs.Add(data.ElementAtOrDefault(i))
             ' The last page of an odd count is output alone.
             If i < pages.Count - 1 Then
-                Dim idx1 = Me._formularPages.IndexOf(data.ElementAtOrDefault(i).Page)
-                Dim idx2 = Me._formularPages.IndexOf(data.ElementAtOrDefault(i + 1).Page)
+                Dim idx1 = Me._formularPages.ToList().IndexOf(data.ElementAtOrDefault(i).Page)
+                Dim idx2 = Me._formularPages.ToList().IndexOf(data.ElementAtOrDefault(i + 1).Page)
                 ' Equal positions, such as the same formular page twice, are not paired.
                 If idx2 > idx1 Then
                     pwcs.Add(data.ElementAtOrDefault(i + 1))

@@ -8,7 +8,7 @@ Namespace App.Core.OutputTasks
         ''' context's RenderTarget.
         ''' </summary>
         Public Shared Function Create(Of TData, TResult)(inner As IChainTask(Of TData, IRenderable, TResult)) As IChainTask(Of TData, PrintRenderContext, TResult)
-            Return ChainTaskFactory.WithTransformedArgument(Of TData, IRenderable, TResult, PrintRenderContext)(inner, Function(arg As PrintRenderContext) arg.RenderTarget)
+            Return ChainTaskFactory.WithTransformatedArgument(Of TData, IRenderable, TResult, PrintRenderContext)(inner, Function(arg As PrintRenderContext) arg.RenderTarget)
         End Function
 
     End Class

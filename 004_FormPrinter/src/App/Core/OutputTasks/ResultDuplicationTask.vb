@@ -21,7 +21,7 @@ Public Class ResultDuplicationDelegator(Of TData, TArg, TResult)
 #Region "Constructors"
 
     Public Sub New(inner As IChainTask( _
-        Of IEnumerable(Of PageWithContent), TArg, IEnumerable(Of TResult)), formular As FormularProject)
+        Of IEnumerable(Of TData), TArg, IEnumerable(Of TResult)), formular As FormularProject)
         MyBase.New(inner)
         _formular = formular
         _resultDuplicationTask = New ResultDuplicationTask(Of TData, TArg, TResult)(lockableInner)

@@ -145,7 +145,7 @@ Public Class DatabaseViewModel
 			End Using
 		Catch ex As Exception
 			Context.MainForm.Cursor = Cursors.Default
-			Context.Interactions.InformUser($"Beim Auswählen eines Datensatzes ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", Interactions.NotificationLevel.Error)
+			Context.Interactions.InformUser($"Beim Auswählen eines Datensatzes ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", App.Common.Interactions.NotificationLevel.Error)
 			Logger.Error("Fehler beim Auswählen eines Datensatzes", ex)
 		End Try
 	End Sub
@@ -164,7 +164,7 @@ Public Class DatabaseViewModel
 			Context.MainForm.Cursor = Cursors.Default
 		Catch ex As Exception
 			Context.MainForm.Cursor = Cursors.Default
-			Context.Interactions.InformUser($"Beim Hinzufügen des Datensatzes ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", Interactions.NotificationLevel.Error)
+			Context.Interactions.InformUser($"Beim Hinzufügen des Datensatzes ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", App.Common.Interactions.NotificationLevel.Error)
 			Logger.Error("Fehler beim Hinzufügen eines Datensatzes", ex)
 		End Try
 	End Sub
@@ -179,9 +179,9 @@ Public Class DatabaseViewModel
 			Dim doSave As Boolean
 			Try
 				If CurrentRow.RowState = DataRowState.Added Then
-					doSave = Context.Interactions.AskUserWithAbort("Möchten Sie den neuen Datensatz speichern?", Interactions.NotificationLevel.Warning)
+					doSave = Context.Interactions.AskUserWithAbort("Möchten Sie den neuen Datensatz speichern?", App.Common.Interactions.NotificationLevel.Warning)
 				Else
-					doSave = Context.Interactions.AskUserWithAbort("Möchten Sie die vorgenommenen Änderungen im aktuellen Datensatz speichern?", Interactions.NotificationLevel.Warning)
+					doSave = Context.Interactions.AskUserWithAbort("Möchten Sie die vorgenommenen Änderungen im aktuellen Datensatz speichern?", App.Common.Interactions.NotificationLevel.Warning)
 				End If
 			Catch e As Utils.AbortException
 				Return False
@@ -254,11 +254,11 @@ Public Class DatabaseViewModel
 	Public Sub Delete()
 		' A new row is not in the database yet, so it cannot be deleted.
 		If HasSelectedRecord = False OrElse CurrentRow.RowState = DataRowState.Added Then
-			Context.Interactions.InformUser("Es ist kein Datensatz ausgewählt oder der aktuelle Datensatz ist neu", Interactions.NotificationLevel.Error)
+			Context.Interactions.InformUser("Es ist kein Datensatz ausgewählt oder der aktuelle Datensatz ist neu", App.Common.Interactions.NotificationLevel.Error)
 			Return
 		End If
 		Try
-			If Context.Interactions.InformUserWithAbort($"Wollen Sie den Datensatz ""{RecordTitle}"" wirklich löschen? Die Aktion kann nicht rückgängig gemacht werden.", Interactions.NotificationLevel.Warning) = False Then
+			If Context.Interactions.InformUserWithAbort($"Wollen Sie den Datensatz ""{RecordTitle}"" wirklich löschen? Die Aktion kann nicht rückgängig gemacht werden.", App.Common.Interactions.NotificationLevel.Warning) = False Then
 				Return
 			End If
 			Context.MainForm.Cursor = Cursors.WaitCursor
@@ -270,7 +270,7 @@ Public Class DatabaseViewModel
 			Context.MainForm.Cursor = Cursors.Default
 		Catch ex As Exception
 			Context.MainForm.Cursor = Cursors.Default
-			Context.Interactions.InformUser($"Beim Löschen des Datensatzes ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", Interactions.NotificationLevel.Error)
+			Context.Interactions.InformUser($"Beim Löschen des Datensatzes ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", App.Common.Interactions.NotificationLevel.Error)
 			Logger.Error("Fehler beim Löschen eines Datensatzes", ex)
 		End Try
 	End Sub
@@ -301,12 +301,12 @@ Public Class DatabaseViewModel
 				Context.MainForm.Cursor = Cursors.Default
 				Return True
 			Else
-				Context.Interactions.InformUser($"Speichervorgang abgebrochen.", Interactions.NotificationLevel.Information)
+				Context.Interactions.InformUser($"Speichervorgang abgebrochen.", App.Common.Interactions.NotificationLevel.Information)
 				Return False
 			End If
 		Catch ex As Exception
 			Context.MainForm.Cursor = Cursors.Default
-			Context.Interactions.InformUser($"Beim Speichern ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", Interactions.NotificationLevel.Error)
+			Context.Interactions.InformUser($"Beim Speichern ist der folgende Fehler aufgetreten: {vbCrLf}{vbCrLf}{ex.Message}", App.Common.Interactions.NotificationLevel.Error)
 			If TypeOf ex IsNot FormatException Then
 				Logger.Error("Fehler beim Speichern", ex)
 			End If
@@ -320,7 +320,7 @@ Public Class DatabaseViewModel
 	
 	Private Function EnsureNoUnwantedNewRow() As Boolean
 		If _newRowMaybeAlreadySaved AndAlso HasSelectedRecord AndAlso _currentRow.RowState = DataRowState.Added Then
-			Return Context.Interactions.InformUserWithAbort("Der neue Datensatz wurde möglicherweise schon gespeichert. Jetzt tatsächlich einen neuen Datensatz speichern?", Interactions.NotificationLevel.Warning)
+			Return Context.Interactions.InformUserWithAbort("Der neue Datensatz wurde möglicherweise schon gespeichert. Jetzt tatsächlich einen neuen Datensatz speichern?", App.Common.Interactions.NotificationLevel.Warning)
 		Else
 			Return True
 		End If
@@ -328,7 +328,7 @@ Public Class DatabaseViewModel
 
 	Private Function EnsureCurrentRecordNotNullForSave() As Boolean
 		If _currentRow Is Nothing Then
-			If Context.Interactions.AskUser("Aktuell ist kein Datensatz ausgewählt. Soll der Inhalt als neuer Datensatz gespeichert werden?", Interactions.NotificationLevel.Information) = False Then
+			If Context.Interactions.AskUser("Aktuell ist kein Datensatz ausgewählt. Soll der Inhalt als neuer Datensatz gespeichert werden?", App.Common.Interactions.NotificationLevel.Information) = False Then
 				Return False
 			End If
 			Logger.Info("Erzeuge leere Row (beim Speichern)")

@@ -111,7 +111,7 @@ Partial   Public Class Optionen
         CB_Druckqualität.SelectedIndex = Context.Config.PrintingResolution
 
         CB_Scanninterface.Items.Clear()
-        CB_Scanninterface.Items.AddRange(GuiLogic.ScanFacade.AvailableScanInterfaces)
+        CB_Scanninterface.Items.AddRange(App.Common.Scan.ScanFacade.AvailableScanInterfaces.ToArray())
         CB_Scanninterface.SelectedItem = Context.Config.UsedScanInterface
 
         CB_Scaneinweisung.Checked = Context.Config(FlagProperties.ShowScanneinweisung)

@@ -219,7 +219,7 @@ Namespace Gui_FP.Gui.FPWindows
         End Property
 
         Private Function GetColumnIndexByColumnName(columnName As String) As Integer
-            Return GetAvailableColumns.ToArray.IndexOf(columnName)
+            Return Array.IndexOf(GetAvailableColumns.ToArray, columnName)
         End Function
 
 

@@ -1,6 +1,6 @@
 Namespace Gui_FP.Gui.FPWindows
 Partial Class SetupWindowPrintResultOptimization
-	Inherits SetupWindow.SetupWindowBase
+	Inherits Gui.SetupWindow.SetupWindowBase
 
 	'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
 	'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  

@@ -206,7 +206,14 @@ Public Class Updates
 
     ''' Returns only the Updates, which can install without run the new full Installation of the .NET-Framework.
     Private Shared Function GetInstallableWithoutNewInstallation(updates As IEnumerable(Of XElement)) As IEnumerable(Of XElement)
-        Dim installedDotNetVersions = SystemUtils.GetInstalledFrameworkVersions()
+        Dim installedDotNetVersions As IEnumerable(Of String)
+        Try
+            installedDotNetVersions = SystemUtils.GetInstalledFrameworkVersions()
+        Catch ex As Exception
+            ' No Windows registry to read (e.g. under Mono): no framework version counts as installed.
+            logger.Info("Installierte .NET-Framework-Versionen konnten nicht ermittelt werden", ex)
+            installedDotNetVersions = {}
+        End Try
         Dim installedDotNetCoreVersions = SystemUtils.GetInstalledDotNetCoreVersions()
 
         Dim DotNetCoreSlowUpdates = updates.
@@ -484,10 +491,10 @@ Public Class Updates
                 If File.Exists(Context.UpdaterPath) Then File.Delete(Context.UpdaterPath)
 
                 'Download the new updater
-                Down.DownloadFile("http://software.example/" & updateLogFile.Elements("updater_path_zip").First.Value, updateUpdaterZipPath)
+                Down.DownloadFile(Weblinks.UrlSoftware & updateLogFile.Elements("updater_path_zip").First.Value, updateUpdaterZipPath)
 
                 'Unzip them to the current location. It overwrites this files!
-                ZipStorer.Unzip(updateUpdaterZipPath, AppDomain.CurrentDomain.BaseDirectory)
+                Unzip(updateUpdaterZipPath, AppDomain.CurrentDomain.BaseDirectory)
 
                 If Not File.Exists(Context.UpdaterPath) Then Throw New FileNotFoundException("""FormPrinterUpdater.exe"" existiert nicht.")
 
@@ -509,7 +516,7 @@ Public Class Updates
 
                     Dim ZipFilePath As String = NewFolder & "\" & FileName
                     Down.DownloadFile(FileX.Value(0), ZipFilePath) 'Datei herunterladen
-                    ZipStorer.Unzip(ZipFilePath, ZipFolder) 'Datei entpacken
+                    Unzip(ZipFilePath, ZipFolder) 'Datei entpacken
                 Else
                     'Downloade Datei direkt nach ZipFolder (FilePath).
                     Down.DownloadFile(FileX.Value(0), FilePath)
@@ -586,6 +593,21 @@ Public Class Updates
             End Try
         End Try
 
+    End Sub
+
+    ''' Extracts all files of the zip into the folder and overwrites existing files.
+    Private Shared Sub Unzip(zipPath As String, targetFolder As String)
+        Using archive = Compression.ZipFile.OpenRead(zipPath)
+            For Each entry In archive.Entries
+                Dim targetPath = Path.Combine(targetFolder, entry.FullName)
+                If entry.Name = "" Then
+                    Directory.CreateDirectory(targetPath)
+                Else
+                    Directory.CreateDirectory(Path.GetDirectoryName(targetPath))
+                    Compression.ZipFileExtensions.ExtractToFile(entry, targetPath, True)
+                End If
+            Next
+        End Using
     End Sub
 #End Region
 End Class

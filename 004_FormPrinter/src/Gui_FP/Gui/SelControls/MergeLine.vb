@@ -2,7 +2,6 @@ Imports FormPrinter.App.Core
 Imports FormPrinter.App.Core.ActionSystem
 Imports FormPrinter.App.Core.OutputTasks
 Imports FormPrinter.App.Formular
-Imports AppWorkspace = AppWorkspace.AppWorkspace
 Imports DockStyle = AppWorkspace.AppWorkspace.DockStyle
 Imports AppWorkspace.Objects
 Imports System.Drawing.Drawing2D
@@ -20,7 +19,7 @@ Public Class MergeLine
     ''' <summary>
     ''' Thumbnails skip this line completely; every other render is passed to SelLine.
     ''' </summary>
-    Public Overrides Sub RenderObject(e As AppWorkspace.RenderEventArgs)
+    Public Overrides Sub RenderObject(e As AppWorkspace.AppWorkspace.RenderEventArgs)
         If e.IsThumbnail Then
             Return
         End If

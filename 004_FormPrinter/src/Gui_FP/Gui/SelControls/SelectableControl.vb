@@ -83,17 +83,17 @@ Namespace Gui_FP.Gui.SelControls
 
                     ' This is read before the base setter runs, so a change into or out of
                     ' NotUserWriteable can be detected afterwards.
-                    Dim oldNotUserWriteable As Boolean = MyBase.Item(SelectableControlBase.Modie.NotUserWriteable)
+                    Dim oldNotUserWriteable As Boolean = MyBase.Item(SelectableControlBase.Modie.ConfigDataConnectRelation)
 
                     MyBase.Modus = value
                     UpdateControlVisible()
 
                     If (Focused) Then
-                        If (oldNotUserWriteable AndAlso Not MyBase.Item(SelectableControlBase.Modie.NotUserWriteable)) Then
+                        If (oldNotUserWriteable AndAlso Not MyBase.Item(SelectableControlBase.Modie.ConfigDataConnectRelation)) Then
 
                             RefControl.Focus()
 
-                        ElseIf ((Not oldNotUserWriteable) AndAlso MyBase.Item(SelectableControlBase.Modie.NotUserWriteable)) Then
+                        ElseIf ((Not oldNotUserWriteable) AndAlso MyBase.Item(SelectableControlBase.Modie.ConfigDataConnectRelation)) Then
 
                             CheckLostFocusUndoAction()
 
@@ -305,7 +305,7 @@ Namespace Gui_FP.Gui.SelControls
         Protected Overridable Function ControlIsVisible() As Boolean
             ' The live control shows only outside edit mode, only while writeable, and only after
             ' the first render.
-            Return (Not Edit AndAlso Not Me(Modie.NotUserWriteable) AndAlso ControlInitalized)
+            Return (Not Edit AndAlso Not Me(Modie.ConfigDataConnectRelation) AndAlso ControlInitalized)
         End Function
 
         Protected Overrides Sub Object_AppWorkspaceChanged(sender As Object, e As AppWorkspace.AppWorkspace.AppWorkspacePage.AppWorkspaceChangedEventArgs)
@@ -381,7 +381,7 @@ Namespace Gui_FP.Gui.SelControls
         Protected Overrides Sub RedrawIfNecessary(Optional ByVal redrawThumbnail As Boolean = True)
             ' In edit or read-only mode the item draws its own content. Otherwise the live control
             ' shows it, so only the thumbnail is invalidated.
-            If (Edit OrElse Me(Modie.NotUserWriteable)) Then
+            If (Edit OrElse Me(Modie.ConfigDataConnectRelation)) Then
                 MyBase.RedrawIfNecessary(redrawThumbnail)
             Else
                 MyBase.InvalidateThumbnail()
@@ -427,7 +427,7 @@ Namespace Gui_FP.Gui.SelControls
         Private Sub ControlLeave(sender As Object, e As System.EventArgs)
             ' After Leave the item stays focused only if it was focused and is in NotUserWriteable
             ' mode.
-            Focused = Focused AndAlso Me(Modie.NotUserWriteable)
+            Focused = Focused AndAlso Me(Modie.ConfigDataConnectRelation)
         End Sub
 
         Private Sub ControlKeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)

@@ -152,7 +152,7 @@ Namespace Gui_FP.Gui.SelControls
 			End Set
 		End Property
 
-		Default Public Property Modus(ByVal flag As Modie) As Boolean
+		Default Public Property Item(ByVal flag As Modie) As Boolean
 			Get
 				Return (Modus And flag) <> 0
 			End Get

@@ -26,7 +26,7 @@ Public Class SetupWindowBase
 
 
     ''' <summary> MARGINS Struktur </summary>
-    Private _margins As NativeMethods.MARGINS
+    Private _margins As Theme.SetupWindowStyle.MARGINS
 
     ''' <summary> Bereits angezeigte Seiten. </summary>
     Private ReadOnly shownPages As New HashSet(Of SetupPage)
@@ -34,7 +34,7 @@ Public Class SetupWindowBase
     ''' <summary>
     ''' Statische ReferenzLogik zur Erzeugung von temporären Dateien.
     ''' </summary>
-    Public Shared Property TmpFileManager As App.Common.IOTools.TmpFileManager.TmpFileManager
+    Public Shared Property TmpFileManager As App.Common.Filesystem.TmpFileManager.TmpFileManager
 
     ''' <summary> Die zugeordnete SetupFile. </summary>
     Protected ReadOnly Property SetupFile As SetupWindowFile
@@ -131,14 +131,14 @@ Public Class SetupWindowBase
     Private Sub InitializeGlasWindowAndTitleLabel(scaleFactor As Single)
         Dim aeroEnabled = Not DesignMode And
                           Environment.OSVersion.Version.Major >= 6 AndAlso
-                          NativeMethods.DwmIsCompositionEnabled() AndAlso
+                          IsCompositionEnabled() AndAlso
                           (Application.VisualStyleState = VisualStyles.VisualStyleState.ClientAreaEnabled Or
                            Application.VisualStyleState = VisualStyles.VisualStyleState.ClientAndNonClientAreasEnabled)
 
         If aeroEnabled Then
             P_Header.BackColor = Color.Black ' black needed by DwmExtendFrameIntoClientArea, also blend the top panel backcolor with TintColour and color transparency
 
-            _margins = New NativeMethods.MARGINS()
+            _margins = New Theme.SetupWindowStyle.MARGINS()
             ' The glass reaches down to the bottom of the header, 40 px at designer size.
             _margins.Top = P_Header.Bottom
             _margins.Left = 0
@@ -146,16 +146,16 @@ Public Class SetupWindowBase
             _margins.Bottom = 0
 
 
-            NativeMethods.DwmExtendFrameIntoClientArea(Handle, _margins)
+            Theme.SetupWindowStyle.DwmExtendFrameIntoClientArea(Handle, _margins)
 
             ' Disable icon and window text rendering on Vista
-            Dim options = New NativeMethods.WTA_OPTIONS
-            options.Flags = NativeMethods.WTNCA_NODRAWCAPTION Or NativeMethods.WTNCA_NODRAWICON
+            Dim options = New Theme.SetupWindowStyle.WTA_OPTIONS
+            options.Flags = Theme.SetupWindowStyle.WTNCA_NODRAWCAPTION Or Theme.SetupWindowStyle.WTNCA_NODRAWICON
             ' Mask selects which flags apply, and Flags turns them on, so caption and icon are
             ' both suppressed.
-            options.Mask = NativeMethods.WTNCA_NODRAWCAPTION Or NativeMethods.WTNCA_NODRAWICON
+            options.Mask = Theme.SetupWindowStyle.WTNCA_NODRAWCAPTION Or Theme.SetupWindowStyle.WTNCA_NODRAWICON
 
-            NativeMethods.SetWindowThemeAttribute(Handle, NativeMethods.WindowThemeAttributeType.WTA_NONCLIENT, options, CUInt(Marshal.SizeOf(GetType(NativeMethods.WTA_OPTIONS))))
+            Theme.SetupWindowStyle.SetWindowThemeAttribute(Handle, Theme.SetupWindowStyle.WindowThemeAttributeType.WTA_NONCLIENT, options, CUInt(Marshal.SizeOf(GetType(Theme.SetupWindowStyle.WTA_OPTIONS))))
         End If
 
         InitializeTitleLabel(aeroEnabled, scaleFactor)
@@ -200,14 +200,22 @@ Public Class SetupWindowBase
     End Sub
 
     Private Shared Function GetThemedLabel() As Control
-        Dim label = New VistaControls.ThemeText.ThemedLabel
-        With label
-            .ShadowEnabled = True
-            .TextAlignVertical = VisualStyles.VerticalAlignment.Center
-            .GlowSize = 6
-        End With
+        ' Das ThemedLabel (VistaControls) ist hier nicht verfügbar: einfaches Label, vertikal zentriert.
+        Dim label = New Label With {.TextAlign = ContentAlignment.MiddleLeft}
 
         Return label
+    End Function
+
+    ''' <summary>
+    ''' Fehlt dwmapi.dll (z.B. unter Mono), gibt es keine Aero-Glas-Darstellung; Titel und Seiten
+    ''' werden dann ohne Glas angezeigt.
+    ''' </summary>
+    Private Shared Function IsCompositionEnabled() As Boolean
+        Try
+            Return Theme.SetupWindowStyle.DwmIsCompositionEnabled()
+        Catch ex As Exception
+            Return False
+        End Try
     End Function
 
     ''' <summary> Workaround for Boarderless Forms to Resize </summary>

@@ -39,7 +39,7 @@ Friend Class WIA2
     Implements IScanInterface.ScanImage
         ' Checks for the interop assembly in the application folder. A missing file is reported as
         ' a non-fatal missing component.
-        If Not IO.File.Exists(My.Application.Info.DirectoryPath & "/Interop.WIA.dll") Then
+        If Not IO.File.Exists(Global.FormPrinter.My.Application.Info.DirectoryPath & "/Interop.WIA.dll") Then
             Throw New ScanException(
                 InterfaceCode,
                 ScanExceptionCategory.FormPrinterComponentMissing,

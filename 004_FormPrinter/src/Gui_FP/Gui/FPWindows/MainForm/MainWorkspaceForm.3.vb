@@ -81,6 +81,8 @@ Partial Public NotInheritable Class MainWorkspaceForm
             Application.DoEvents()
             startupTasks.StartupTasksBackground.RunAyncronous()
             startupTasks.StartupTasksAfterGuiVisible.Run()
+            ' Vorschaubilder (Launcher) erst erzeugen, wenn das Fenster steht.
+            FilePreview.EnableUpdateFilePreview.Set()
             If loadFileByStartup Then
                 Formular_Open(path)
                 If dsIndex IsNot Nothing Then
@@ -296,7 +298,7 @@ Partial Public NotInheritable Class MainWorkspaceForm
             Context.Config.Save_async()
             ' Opened projects start in Control mode, new ones in Edit mode.
             Context.Modus = SelectableControlBase.Modie.Default
-            AWS_Main.FocusFirstControl()
+            AppWorkspace.Objects.SelectableObject.NavigateToFirstObj(Context.Formular.Pages)
             Return True
         Catch ex As ObjectDisposedException
             Return False

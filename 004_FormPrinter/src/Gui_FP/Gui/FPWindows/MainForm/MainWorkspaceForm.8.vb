@@ -283,7 +283,6 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         ''' Zeigt gesperrte Funktionen der aktuellen Lizenz an.
         ''' </summary>
         Private Sub UpdateLicenseApereance()
-            TSM_ActivateLicense.Visible = Context.LicenseManager IsNot Nothing
             TSM_Datenbankanbindung.Visible = Context.LicenseManager.HasPermission(Features.DatabaseConnection) OrElse Context.LicenseManager.OfferDemo(Features.DatabaseConnection)
             PB_LicenseAutoRecognition.Visible = Not Context.LicenseManager.HasPermission(Features.AutoRegognition)
             UpdateTitle()
@@ -597,6 +596,25 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
 
 #End Region
 
+#Region "Export"
+
+        ''' <summary>
+        ''' Zusatz-Steuerelement des PDF-Speicherdialogs: PDF nach dem Export öffnen.
+        ''' </summary>
+        Private Function Formular_Export_PDF_CreateCustomControls() As Control
+            Return New CheckBox With {
+                .Text = "PDF nach dem Export öffnen",
+                .AutoSize = True,
+                .Checked = Context.Config(Settings.FlagProperties.ShowPdfAfterExport)
+            }
+        End Function
+
+        Private Sub Formular_Export_PDF_GetResultFromCustomControls(customControl As Control)
+            Context.Config(Settings.FlagProperties.ShowPdfAfterExport) = DirectCast(customControl, CheckBox).Checked
+        End Sub
+
+#End Region
+
 #Region "Neue Elemente"
 
         ''' <summary>
@@ -637,6 +655,15 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             e.MenuData.ConfirmItems("BasicOperationGroup", {
                 New AppWorkspace.AppWorkspace.MenuData.MenuDataItem("AddPage", New ToolStripMenuItem(TSM_PS_neueSeite.Text, TSM_PS_neueSeite.Image), Sub(itm) AddHandler itm.Click, Sub() Formular_NewPage()),
                 New AppWorkspace.AppWorkspace.MenuData.MenuDataItem("DeletePage", New ToolStripMenuItem(TSM_PS_löschen.Text, TSM_PS_löschen.Image) With {.Enabled = PS_PageSlider.CanDeletePages}, Sub(itm) AddHandler itm.Click, Sub() PS_PageSlider.DeleteSelectedPages())})
+        End Sub
+
+        ''' <summary>
+        ''' Kontextmenü des Workspace: Formular bearbeiten (an/aus).
+        ''' </summary>
+        Private Sub AWS_Main_CreateContextMenu(sender As Object, e As AppWorkspace.AppWorkspace.ContextMenuEventArgs) Handles AWS_Main.CreateContextMenu
+            If e.Button <> MouseButtons.Right OrElse Context.Formular Is Nothing Then Return
+            Dim item As New ToolStripMenuItem(TSM_Formular_Bearbeiten_Context.Text, Nothing, Nothing, TSM_Formular_Bearbeiten_Context.ShortcutKeys) With {.Checked = Context.Modus(SelectableControlBase.Modie.Edit)}
+            e.MenuData.ConfirmItems("ApplicationGroup", {New AppWorkspace.AppWorkspace.MenuData.MenuDataItem("EditFormular", item, Sub(itm) AddHandler itm.Click, Sub() SwitchModusEdit())})
         End Sub
 
         Private Sub PS_PageSlider_DrawCanvasBackground(sender As Object, e As PaintEventArgs) Handles PS_PageSlider.DrawCanvasBackground
@@ -947,14 +974,11 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         End Sub
 
         ''' <summary>
-        ''' Tastenkürzel des Hauptfensters, die kein Menüeintrag abdeckt.
+        ''' Tastenkürzel des Hauptfensters, die kein Menüeintrag des Hauptmenüs abdeckt.
         ''' </summary>
         Private Sub ProcessShortCuts(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
             If e.Control AndAlso Not e.Alt Then
                 Select Case e.KeyCode
-                    Case Keys.R
-                        If Context.Formular IsNot Nothing Then ResetFormularContent()
-                        e.Handled = True
                     Case Keys.D1, Keys.D2, Keys.D3
                         ' Werkzeuge nur, solange die Auto-Erkennung gezeigt wird
                         If Context.Modus(SelectableControlBase.Modie.Edit) AndAlso GP_NE_SelectedTab = NEAT_Tab.AutoDetection Then
@@ -963,10 +987,8 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         End If
                 End Select
             ElseIf e.KeyData = Keys.F5 AndAlso Context.Formular IsNot Nothing AndAlso Context.Formular.HasDataConnect Then
+                ' F5 des Datensatz-Menüs (das Menü gehört zu keinem Steuerelement)
                 Context.Formular.RefreshCurrentRecord()
-                e.Handled = True
-            ElseIf e.KeyData = Keys.Delete AndAlso PS_PageSlider.Focused AndAlso PS_PageSlider.CanDeletePages Then
-                PS_PageSlider.DeleteSelectedPages()
                 e.Handled = True
             End If
         End Sub

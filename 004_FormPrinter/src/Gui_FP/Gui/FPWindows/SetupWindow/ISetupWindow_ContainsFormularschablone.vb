@@ -22,5 +22,10 @@ Namespace Gui_FP.Gui.FPWindows.SetupWindow
 		''' Gets a bool if the user can modify <see cref="SaveCompressed"/>.
 		''' </summary>
 		ReadOnly Property CanModifySaveCompressed() As Boolean
+
+		''' <summary>
+		''' The page format the form templates are made for.
+		''' </summary>
+		ReadOnly Property Format() As App.Common.Utils.USize
 	End Interface
 End Namespace

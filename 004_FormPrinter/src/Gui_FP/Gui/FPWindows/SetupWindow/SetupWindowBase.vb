@@ -11,6 +11,11 @@ Public Class SetupWindowBase
 
 	Protected ReadOnly Property SetupFile As SetupWindowFile
 
+	''' <summary>
+	''' The page on show; each window overrides it with the selected page of its own tab control.
+	''' </summary>
+	Protected Overridable Property SelectedTab As TabPageExtended
+
 	#Region "Ctor"
 	Public Sub New()
 		MyBase.New()
@@ -95,7 +100,7 @@ Public Class SetupWindowBase
 	Private Sub InitializeGlasWindowAndTitleLabel(ByVal ScaleFactor As Single)
 		Dim AeroEnabled As Boolean = Not Me.DesignMode And _
 				(Environment.OSVersion.Version.Major >= 6) AndAlso _
-				Theme.SetupWindowStyle.DwmIsCompositionEnabled() AndAlso _
+				IsCompositionEnabled() AndAlso _
 				((Application.VisualStyleState = VisualStyles.VisualStyleState.ClientAreaEnabled) Or _
 				(Application.VisualStyleState = VisualStyles.VisualStyleState.ClientAndNonClientAreasEnabled))
 
@@ -161,13 +166,21 @@ Public Class SetupWindowBase
 	End Sub
 
 	Private Function GetThemedLabel() As Windows.Forms.Control
-		Dim l As New VistaControls.ThemeText.ThemedLabel
-		With l
-			.ShadowEnabled = True
-			.TextAlignVertical = System.Windows.Forms.VisualStyles.VerticalAlignment.Center
-			.GlowSize = 6
-		End With
+		' Das ThemedLabel (VistaControls) ist hier nicht verfügbar: einfaches Label, vertikal zentriert.
+		Dim l As New Label With {.TextAlign = ContentAlignment.MiddleLeft}
 		Return l
+	End Function
+
+	''' <summary>
+	''' Fehlt dwmapi.dll (z.B. unter Mono), gibt es keine Aero-Glas-Darstellung; Titel und Seiten
+	''' werden dann ohne Glas angezeigt.
+	''' </summary>
+	Private Shared Function IsCompositionEnabled() As Boolean
+		Try
+			Return Theme.SetupWindowStyle.DwmIsCompositionEnabled()
+		Catch ex As Exception
+			Return False
+		End Try
 	End Function
 	#End Region
 

@@ -40,7 +40,7 @@ Public Class SetupWindowFile_Format
 
         ' Format must hold a value here. Converting a Nullable that is Nothing to USize throws
         ' InvalidOperationException.
-        FormularReference.Format = DirectCast(Format, USize)
+        FormularReference.Format = Format.Value
     End Sub
 End Class
 End Namespace

@@ -42,7 +42,7 @@ Public Class SetupWindowFile_Formularschablone
         End Get
     End Property
 
-    Public ReadOnly Property Format() As USize
+    Public ReadOnly Property Format() As USize Implements ISetupWindow_ContainsFormularschablone.Format
         Get
             ' Taken from the page's canvas size; this step cannot change it.
             Return New USize(PageReference.CanvasSize)

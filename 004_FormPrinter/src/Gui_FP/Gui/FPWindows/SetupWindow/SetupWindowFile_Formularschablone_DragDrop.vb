@@ -34,7 +34,7 @@ Public Class SetupWindowFile_Formularschablone_DragDrop
         End With
     End Function
 
-    Public ReadOnly Property Format() As USize
+    Public ReadOnly Property Format() As USize Implements ISetupWindow_ContainsFormularschablone.Format
         Get
             Return New USize(PageReference.CanvasSize)
         End Get

@@ -69,7 +69,7 @@ Public Class SetupWindowFile_NewFormular
     ''' Hides the nullable base property. Reading it while Format is Nothing throws
     ''' InvalidOperationException.
     ''' </summary>
-    Public Shadows ReadOnly Property Format() As USize
+    Public Shadows ReadOnly Property Format() As USize Implements ISetupWindow_ContainsFormularschablone.Format
         Get
             Return MyBase.Format
         End Get

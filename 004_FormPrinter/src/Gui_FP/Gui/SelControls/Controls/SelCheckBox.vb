@@ -22,7 +22,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 			' The size is always forced to 19x19, and the sizing function keeps any later rect at
 			' that size while keeping its location.
 			If initializeComponents Then
-				InitializeComponents(owner, New CoreSelectableControl(New RectangleF(rect.Location, GetPreferedSize()),
+				Me.InitializeComponents(owner, New CoreSelectableControl(New RectangleF(rect.Location, GetPreferedSize()),
 																	  Function(rectToCheck) _
 																	  New RectangleF(rectToCheck.Location, GetPreferedSize())), AppWorkspace.AppWorkspace.DrawPriority.Level3)
 				' Takes the initial Checked state as the baseline for revert.

@@ -688,7 +688,7 @@ ReturnValueHasntSetWarning:
                     ' The live picker is on the workspace only while the field is not deleted and
                     ' is either not editable or in edit mode. Otherwise it is removed, and the
                     ' snapshot is drawn instead.
-                    If Not Me(Modie.Deleted) AndAlso (Not Me.Edit OrElse EditValue) Then
+                    If Owner IsNot Nothing AndAlso (Not Me.Edit OrElse EditValue) Then
                         If Not .Contains(Me.RefControl) Then
                             .Add(Me.RefControl)
                             ' Only the location is set here; the size is not applied through this
@@ -705,7 +705,7 @@ ReturnValueHasntSetWarning:
         Protected Overrides Function ControlIsVisible() As Boolean
             ' The picker's parenting is brought up to date on every visibility query.
             SetRefControlOwner()
-            Return (Me.EditValue Or Not Me.Edit) AndAlso Not Me(Modie.Deleted) AndAlso ControlInitalized
+            Return (Me.EditValue Or Not Me.Edit) AndAlso Owner IsNot Nothing AndAlso ControlInitalized
         End Function
 
 #End Region ' SelControl

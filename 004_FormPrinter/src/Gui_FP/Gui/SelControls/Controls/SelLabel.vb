@@ -40,7 +40,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
                                                                                                                   Math.Max(s.Height, Me.MinimumSize.Height)))
                                                            End Function)
         newCoreData.CanHandle90DgreesAngle = True
-        InitializeComponents(owner, newCoreData, AppWorkspace.AppWorkspace.DrawPriority.Level2)
+        Me.InitializeComponents(owner, newCoreData, AppWorkspace.AppWorkspace.DrawPriority.Level2)
         MoveBackableContent_Save()
       End If
     End Sub
@@ -77,7 +77,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
     Public Overrides ReadOnly Property TabStop() As Boolean
       Get
-        Return Me(Modie.FormPrinterDatafieldConnectible)
+        Return Me(Modie.ConfigDataConnectRelation)
       End Get
     End Property
 
@@ -509,7 +509,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
     End Function
 
     Protected Overrides Function MouseOverObj(ByVal e As AppWorkspace.AppWorkspace.ObjMouseEventBase) As Boolean
-      If Not Me(Modie.PreventSelectAtMouseOverTest) Then
+      If Not Me(Modie.ConfigDataConnectRelation) Then
         Dim objrect = Me.ScaledRect
         Dim pt = e.ScaledLocation(Me)
 

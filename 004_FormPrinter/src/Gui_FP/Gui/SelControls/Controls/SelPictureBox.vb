@@ -47,7 +47,7 @@ Public Class SelPictureBox
 
         If initializeComponents Then
 
-            InitializeComponents(owner,
+            Me.InitializeComponents(owner,
                                  New CoreSelectableControl(rect),
                                  AppWorkspace.AppWorkspace.DrawPriority.Level2)
 
@@ -90,7 +90,7 @@ Public Class SelPictureBox
 
     Public Overrides ReadOnly Property TabStop As Boolean
         Get
-            Return Me(Modie.NoObjectTabStop)
+            Return Me(Modie.ConfigDataConnectRelation)
         End Get
     End Property
 

@@ -149,7 +149,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
                     End If
                 Else
                     'Um fehlerhafte Markierung sicherheitshalber entfernen
-                    If Not Me(Modie.IsTemplateElement) Then
+                    If Not Edit Then
                         ' On losing focus the caret goes to the start and the box scrolls back, so
                         ' the beginning of the text is shown; template elements keep their
                         ' selection.
@@ -297,7 +297,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             ' AndAlso binds tighter than OrElse: the editor is shown when the base allows it and
             ' the box is focused or has no fixed cell width, or else when it is a template element
             ' being edited after initialisation.
-            Return MyBase.ControlIsVisible() AndAlso (Focused OrElse CharWidth = -1) OrElse (EditValue AndAlso Me(Modie.IsTemplateElement) AndAlso ControlInitalized)
+            Return MyBase.ControlIsVisible() AndAlso (Focused OrElse CharWidth = -1) OrElse (EditValue AndAlso Edit AndAlso ControlInitalized)
         End Function
         Protected Sub CutAutoSyncValue_Text()
             URItemText.CutAutoSyncValue()
@@ -1038,7 +1038,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             End Using
 
             'TextBox-Viewer
-            If CharWidth > 0 AndAlso (Not Me(Modie.IsInputElement) OrElse Not Focused) Then
+            If CharWidth > 0 AndAlso (Edit OrElse Not Focused) Then
                 Dim fillBrush As SolidBrush = myBrushes.GetSolidBrush(Color.FromArgb(borderColor, Color.Red))
                 Dim pixelSize As Single = Math.Max(1, Math.Round(e.ScaleFactor.X))
                 Dim textBoxRectScaled As Rectangle = Rectangle.FromLTRB(
@@ -1151,7 +1151,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
         Private Sub RenderContentInternal(context As IRenderable, textContent As ITextContentProvider, renderForContent As Boolean)
             ' The free-width renderer is used when there is no fixed cell width, or when a focused
             ' input element is drawn for the screen and not for content output.
-            If CharWidth = -1 OrElse Not renderForContent AndAlso Me(Modie.IsInputElement) AndAlso Focused Then
+            If CharWidth = -1 OrElse Not renderForContent AndAlso Not Edit AndAlso Focused Then
                 Dim charWidthIgnorantRenderingService As New SimpleTextRenderService(textContent, True)
                 Call charWidthIgnorantRenderingService.RenderContent(context, textContent.Text)
             Else
@@ -1170,7 +1170,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
         Protected Overrides Sub RedrawIfNecessary(Optional redrawThumbnail As Boolean = True)
             ' A fixed-width box that is not a template element is always fully redrawn, including
             ' its cell dividers.
-            If Not Me(Modie.IsTemplateElement) AndAlso CharWidthFixed Then
+            If Not Edit AndAlso CharWidthFixed Then
                 Redraw(True)
             Else
                 MyBase.RedrawIfNecessary(redrawThumbnail)
@@ -1231,7 +1231,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             Dim minSplit As Integer = MinSplitWidth + 5
             ' The middle band, at least one minimum split width plus 5 away from both edges, is
             ' the split area for a selectable box.
-            If Me(Modie.IsSelectable) AndAlso
+            If Me(Modie.SplitTb) AndAlso
                e.Location(Me).X > Me.Left + minSplit AndAlso
                e.Location(Me).X < Rect.Right - minSplit AndAlso
                e.Location(Me).Y >= Me.Top AndAlso

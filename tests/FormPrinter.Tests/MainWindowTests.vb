@@ -1,0 +1,287 @@
+Imports System.Threading
+Imports AppWorkspace
+Imports FormPrinter.App.Common.License
+Imports FormPrinter.App.Core.DataModel
+Imports FormPrinter.App.Core.License
+Imports FormPrinter.Gui_FP.Bootstrap
+Imports FormPrinter.Gui_FP.Gui.FPWindows.MainForm
+Imports FormPrinter.Gui_FP.Gui.SelControls
+Imports FormPrinter.Gui_FP.Gui.SelControls.Controls
+
+''' <summary>
+''' The main window as Main builds it (StartupTasks before the GUI, then Application.Run on its own
+''' UI thread); each test drives it through its menus, toolbar and strips.
+''' </summary>
+Public Class MainWindowFixture
+   Implements IDisposable
+
+   Public ReadOnly Property Form As MainWorkspaceForm
+   Private ReadOnly uiThread As Thread
+
+   Public Sub New()
+      Dim ready As New ManualResetEventSlim(False)
+      Dim startError As Exception = Nothing
+      uiThread = New Thread(
+         Sub()
+            Try
+               Dim tasks As New StartupTasks()
+               tasks.StartupTasksBeforeGuiVisible.Run()
+               _Form = tasks.MainForm
+               AddHandler _Form.Shown, Sub() ready.Set()
+               Application.Run(_Form)
+            Catch ex As Exception
+               startError = ex
+               ready.Set()
+            End Try
+         End Sub)
+      uiThread.SetApartmentState(ApartmentState.STA)
+      uiThread.IsBackground = True
+      uiThread.Start()
+      ready.Wait(TimeSpan.FromSeconds(60))
+      If startError IsNot Nothing Then Throw New InvalidOperationException("Hauptfenster konnte nicht gestartet werden", startError)
+      ' The program runs as Free; the tests try the licensed jobs as the demo of the needed edition,
+      ' as TestFeatureInDemoModus does when the user chooses to test.
+      Ui(Sub()
+            CloseOtherForms()
+            Context.LicenseManager.SetLicense(DemoLicense.CreateForEdition(Editions.ProfessionalEdition))
+         End Sub)
+   End Sub
+
+   ''' <summary>Runs the action on the window's thread; modal dialogs it opens are cancelled.</summary>
+   Public Sub Ui(action As Action)
+      Dim err As Exception = Nothing
+      Form.Invoke(
+         Sub()
+            Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
+            AddHandler closer.Tick, Sub() CloseOtherForms()
+            closer.Start()
+            Try
+               action()
+            Catch ex As Exception
+               err = ex
+            Finally
+               closer.Dispose()
+            End Try
+         End Sub)
+      If err IsNot Nothing Then Throw New Exception(err.Message, err)
+   End Sub
+
+   Private Sub CloseOtherForms()
+      For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot Form).ToArray()
+         f.DialogResult = DialogResult.Cancel
+         f.Close()
+      Next
+   End Sub
+
+   ''' <summary>A new form with one empty page, in edit mode (what the new-form wizard leaves).</summary>
+   Public Function NewFormularWithPage() As AppWorkspace.AppWorkspace.AppWorkspacePage
+      Context.Formular = Nothing
+      Context.Formular = New FormularProject(Context.LicenseManager, New FormularAttributes)
+      Dim page As New AppWorkspace.AppWorkspace.AppWorkspacePage(Context.Formular.Format, Context.CanvasMargin)
+      Context.Formular.Pages.Add(page)
+      Form.Workspace.SelectedPage = page
+      Context.Formular.UndoRedoManager.SetMarkedVersion()
+      Context.Modus(SelectableControlBase.Modie.Edit) = True
+      Return page
+   End Function
+
+   ''' <summary>Drags the entry of the "Neue Elemente" list onto the page, as the user does.</summary>
+   Public Function DropNewElement(Of T As SelectableControlBase)() As T
+      Dim entry = Form.LB_newElement.Items.Cast(Of MainWorkspaceForm.SelControlToolboxEntry)().Single(Function(e) e.ElementType Is GetType(T))
+      Dim screenPoint = Form.Workspace.PointToScreen(New Point(60, 60))
+      Dim data As New DataObject(entry)
+      RaiseProtected(Form.Workspace, "OnDragDrop", New DragEventArgs(data, 0, screenPoint.X, screenPoint.Y, DragDropEffects.Move, DragDropEffects.Move))
+      Return Form.Workspace.SelectedPage.Objects.OfType(Of T)().Last()
+   End Function
+
+   Public Shared Sub RaiseProtected(target As Control, method As String, e As EventArgs)
+      GetType(Control).GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+   End Sub
+
+   Public Sub Dispose() Implements IDisposable.Dispose
+      Try
+         Ui(Sub()
+               Context.Formular = Nothing
+               Form.Close()
+            End Sub)
+      Catch
+      End Try
+   End Sub
+End Class
+
+Public Class MainWindowTests
+   Implements IClassFixture(Of MainWindowFixture)
+
+   Private ReadOnly fx As MainWindowFixture
+
+   Public Sub New(fixture As MainWindowFixture)
+      fx = fixture
+   End Sub
+
+   Private ReadOnly Property Form As MainWorkspaceForm
+      Get
+         Return fx.Form
+      End Get
+   End Property
+
+   <Fact>
+   Public Sub TextBoxDroppedOnPage_TypedText_IsUndoneAndRedone()
+      fx.Ui(Sub()
+               Dim page = fx.NewFormularWithPage()
+               Dim tb = fx.DropNewElement(Of SelTextBox)()
+               Assert.Single(page.Objects.OfType(Of SelTextBox)())
+
+               ' Typing happens in the form's fill mode, in the field's own text box.
+               Context.Modus(SelectableControlBase.Modie.Edit) = False
+               DirectCast(tb, SelectableControl).RefControl.Text = "Hallo"
+               tb.Focused = False
+               Assert.Equal("Hallo", tb.Text)
+
+               Form.TSM_Undo.PerformClick()
+               Assert.Equal("", tb.Text)
+               Form.TSM_Redo.PerformClick()
+               Assert.Equal("Hallo", tb.Text)
+
+               ' The drop itself is one step too.
+               Form.TSM_Undo.PerformClick()
+               Form.TSM_Undo.PerformClick()
+               Assert.Empty(page.Objects.OfType(Of SelTextBox)())
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub UndoToolbarDropDown_UndoesTheChosenNumberOfSteps()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               fx.DropNewElement(Of SelTextBox)()
+               fx.DropNewElement(Of SelCheckBox)()
+               Assert.True(Form.TSB_Undo.Enabled)
+               Form.TSB_Undo.ShowDropDown()
+               Assert.True(Form.TSB_Undo.DropDownItems.Count >= 2)
+               Form.TSB_Undo.DropDownItems(1).PerformClick()
+               Assert.Empty(Form.Workspace.SelectedPage.Objects.OfType(Of SelectableControlBase)())
+               Assert.True(Form.TSB_Redo.Enabled)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub PageAddedAndDeleted_ThroughMenuAndPageSlider()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Form.TSM_NewPage.PerformClick()
+               Assert.Equal(2, Context.Formular.Pages.Count)
+               Assert.Same(Context.Formular.Pages(1), Form.Workspace.SelectedPage)
+
+               ' The slider follows the workspace: the new page is the selected one there too.
+               Assert.Same(Context.Formular.Pages(1), Form.PS_PageSlider.SelectedItems.LastSelectedPage)
+               Form.TSM_PS_löschen.PerformClick()
+               Assert.Equal(1, Context.Formular.Pages.Count)
+
+               Form.TSM_Undo.PerformClick()
+               Assert.Equal(2, Context.Formular.Pages.Count)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub FieldCutAndPasted_ComesBackWithItsText()
+      fx.Ui(Sub()
+               Dim page = fx.NewFormularWithPage()
+               Dim tb = fx.DropNewElement(Of SelTextBox)()
+               tb.Text = "Feld"
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(tb)
+               Form.Workspace.Focus()
+
+               Form.TSM_Cut.PerformClick()
+               Assert.Empty(page.Objects.OfType(Of SelTextBox)())
+
+               Form.Workspace.Focus()
+               Form.TSM_Paste.PerformClick()
+               Dim pasted = page.Objects.OfType(Of SelTextBox)().Single()
+               Assert.NotSame(tb, pasted)
+               Assert.Equal("Feld", pasted.Text)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub DatePickerFormat_FromTheFieldStrip_IsWrittenToAllSelectedPickersInOneStep()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim first = fx.DropNewElement(Of SelDateTimePicker)()
+               Dim second = fx.DropNewElement(Of SelDateTimePicker)()
+               Dim oldFormat = first.Format
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(first)
+               Form.Workspace.SelectedObjects.Add(second)
+               Assert.True(Form.FLP_Format.Visible)
+
+               Form.TB_DTP_Format.Text = "yyyy-MM-dd"
+               Assert.Equal("yyyy-MM-dd", first.Format)
+               Assert.Equal("yyyy-MM-dd", second.Format)
+
+               Form.TSM_Undo.PerformClick()
+               Assert.Equal(oldFormat, first.Format)
+               Assert.Equal(oldFormat, second.Format)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub FieldStrip_ShowsOnlyThePropertiesOfTheSelectedKind()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim tb = fx.DropNewElement(Of SelTextBox)()
+               Dim cb = fx.DropNewElement(Of SelCheckBox)()
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(tb)
+               Assert.True(Form.FLP_MaxLength.Visible)
+               Assert.False(Form.FLP_Format.Visible)
+
+               ' A check box mixed in: no text-box-only properties, no font.
+               Form.Workspace.SelectedObjects.Add(cb)
+               Assert.False(Form.FLP_MaxLength.Visible)
+               Assert.True(Form.CB_SkipForPrintAndExport.Visible)
+
+               ' Nothing selected: the strip is hidden.
+               Form.Workspace.SelectedObjects.Clear()
+               Assert.False(Form.FLP_ElementProperties.Visible)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub Zoom_ThroughContext_MovesSliderLabelAndWorkspace_AndIsClamped()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Context.ScaleFactor = 2
+               Assert.Equal(2.0F, Form.Workspace.LogicScaleFactor)
+               Assert.Equal(2.0F, Form.ZC_Zoom.Value)
+               Assert.Equal("200 %", Form.l_Zoom.Text)
+
+               Context.ScaleFactor = 10
+               Assert.Equal(Context.ZoomRange.UpperBound, Form.Workspace.LogicScaleFactor)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub EditMode_TogglesLeftBarAndMenuCheck()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Form.TSM_EditFormular.PerformClick()
+               Assert.False(Context.Modus(SelectableControlBase.Modie.Edit))
+               Assert.False(Form.TSB_EditFormular.Checked)
+               Form.TSB_EditFormular.PerformClick()
+               Assert.True(Context.Modus(SelectableControlBase.Modie.Edit))
+               Assert.True(Form.TSM_EditFormular.Checked)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub WithoutFormular_FormularCommandsAreDisabled()
+      fx.Ui(Sub()
+               Context.Formular = Nothing
+               Assert.False(Form.TSM_Save.Enabled)
+               Assert.False(Form.TSM_NewPage.Enabled)
+               Assert.False(Form.TSM_Undo.Enabled)
+               Assert.Equal(Context.ProgrammName, Form.Text)
+            End Sub)
+   End Sub
+End Class
