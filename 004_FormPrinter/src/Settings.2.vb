@@ -61,13 +61,13 @@ Namespace App.Core.Configuration
 
         Private Sub SetDefaults()
             FlagsInternal = New Specialized.BitVector32(0)
-            For Each flag In DefaultFlags
-                FlagsInternal(flag) = True
+            For Each defaultFlag In DefaultFlags
+                FlagsInternal(defaultFlag) = True
             Next
             _FormSize = New Size(1024, 768)
             _WindowState = FormWindowState.Normal
             _PreferedPrinterName = DefaultPrinterMarker
-            _PrintingResolution = 300
+            _PrintingResolution = 0 ' Index der Druckqualität in den Optionen: 0 = Qualität des Druckers
             _UseDefaultProxy = True
             _LastExportImageFileType = ".png"
             _DateOfLastCampaign = Date.MinValue
@@ -126,9 +126,9 @@ Namespace App.Core.Configuration
                 New XAttribute("PdfExportLastFolderPath", If(PdfExportLastFolderPath, "")),
                 New XAttribute("CompanyKey", If(EnableFeaturesForCompanyKey, "")))
             Dim advertisings = New XElement("DisplayedAdvertisings")
-            For Each advertising In DisplayedAdvertisings
+            For Each shown In DisplayedAdvertisings
                 Dim item = New XElement("Advertising")
-                advertising.WriteToXml(SerXMLFileFormat.CreateFromXElement(item))
+                shown.WriteToXml(SerXMLFileFormat.CreateFromXElement(item))
                 advertisings.Add(item)
             Next
             additional.Add(advertisings)
@@ -139,6 +139,11 @@ Namespace App.Core.Configuration
                 calibrations.Add(item)
             Next
             additional.Add(calibrations)
+            Dim connections = New XElement("DbConnectionStrings")
+            For Each item In DbConnectionStrings
+                connections.Add(New XElement("Connection", New XAttribute("Name", item.Key), New XAttribute("ConnectionString", If(item.Value, ""))))
+            Next
+            additional.Add(connections)
             xml.Add(additional)
         End Sub
 
@@ -233,9 +238,8 @@ Namespace App.Core.Configuration
                 Read(Sub() LoadAdditionalProperties(xml.Element(Tag_Additional)))
             End If
 
-            ' Save needs both; a fresh or unreadable file gets the first available
+            ' Save needs it; a fresh or unreadable file gets the first available
             Read(Sub() If _UsedScanInterface Is Nothing Then _UsedScanInterface = App.Common.Scan.ScanFacade.AvailableScanInterfaces.First())
-            Read(Sub() If _ScannerTyp Is Nothing Then _ScannerTyp = App.Common.Scan.ScannerType.AllTypes.First())
 
             configLoaded = True
             If Not _watcherInitialized AndAlso Directory.Exists(Path.GetDirectoryName(Path.GetFullPath(SourcePath))) Then
@@ -261,6 +265,12 @@ Namespace App.Core.Configuration
                      DefaultCalibrations.Clear()
                      For Each item In additional.Element("DefaultCalibrations").Elements("Calibration")
                          DefaultCalibrations.Add(App.Core.Calibration.CalibrationMatrix.LoadFromXml(SerXMLFileFormat.CreateFromXElement(item)))
+                     Next
+                 End Sub)
+            Read(Sub()
+                     DbConnectionStrings.Clear()
+                     For Each item In additional.Element("DbConnectionStrings").Elements("Connection")
+                         DbConnectionStrings(item.@Name) = item.@ConnectionString
                      Next
                  End Sub)
         End Sub

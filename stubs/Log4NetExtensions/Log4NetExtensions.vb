@@ -8,7 +8,7 @@ Imports log4net.Core
 Imports log4net.Repository
 Imports log4net.Repository.Hierarchy
 
-Namespace Log4NetExtensions
+Namespace Global.Log4NetExtensions
 
    Public Module Log
 

@@ -7,8 +7,11 @@ Imports System.Reflection
 Imports System.Runtime.InteropServices
 
 Public Module OfficeAutomation
+   Private ReadOnly found As New Concurrent.ConcurrentDictionary(Of String, Type)(StringComparer.OrdinalIgnoreCase)
 
    Public Function GetTypeFromProgID(progId As String, Optional throwOnError As Boolean = False) As Type
+      Dim known As Type = Nothing
+      If found.TryGetValue(progId, known) Then Return known
       For Each asm In AppDomain.CurrentDomain.GetAssemblies()
          Dim types As Type()
          Try
@@ -23,6 +26,7 @@ Public Module OfficeAutomation
             Dim attr = t.GetCustomAttribute(Of ProgIdAttribute)(False)
             If (attr IsNot Nothing AndAlso String.Equals(attr.Value, progId, StringComparison.OrdinalIgnoreCase)) OrElse
                String.Equals(t.FullName, progId, StringComparison.OrdinalIgnoreCase) Then
+               found(progId) = t
                Return t
             End If
          Next

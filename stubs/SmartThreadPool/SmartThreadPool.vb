@@ -4,7 +4,7 @@
 Imports System.Collections.Generic
 Imports System.Threading
 
-Namespace Amib.Threading
+Namespace Global.Amib.Threading
 
    Public Class STPStartInfo
       Public Property ApartmentState As ApartmentState = ApartmentState.Unknown

@@ -75,6 +75,21 @@ Public Class LicenseTests
    End Sub
 
    <Fact>
+   Public Sub CompanyKey_GrantsDatabaseConnection_OnlyWithDataConnect()
+      Dim settings = TestSettings()
+      Dim decorated As New CompanySpecificFeaturesLicenseManagerDecorator(manager, settings)
+      manager.SetLicense(DemoLicense.CreateForEdition(Editions.BusinessEdition))
+      Assert.False(decorated.HasPermission(App.Core.License.Features.DatabaseConnection))
+
+      settings.EnableFeaturesForCompanyKey = "Pelrebex"
+      Assert.True(decorated.HasPermission(App.Core.License.Features.DatabaseConnection))
+      Assert.False(decorated.HasPermission(App.Core.License.Features.ConsecutiveRecordPrint))
+
+      manager.SetLicense(DemoLicense.CreateForEdition(Editions.ProfessionalEdition))
+      Assert.False(decorated.HasPermission(App.Core.License.Features.DatabaseConnection))
+   End Sub
+
+   <Fact>
    Public Sub SetLicense_RaisesLicenseChanged()
       Dim raised = 0
       AddHandler manager.LicenseChanged, Sub() raised += 1
@@ -198,10 +213,14 @@ Public Class LicenseTests
       Return server
    End Function
 
+   Private Shared Function TestSettings() As Settings
+      Return New Settings(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml"))
+   End Function
+
    Private Function CreateActivationService() As FplxLicenseActivationService
       Dim machineIdentification As New MachineIdentificationService({New MacIdentificator()})
       Return New FplxLicenseActivationService(
-         New FplxLicenseFetchService(New HttpClientFactory(New Settings()), machineIdentification),
+         New FplxLicenseFetchService(New HttpClientFactory(TestSettings()), machineIdentification),
          New LicenseLoaderFplx({New FplxLoaderForSingleUserLicense(machineIdentification, interactions)}, config),
          manager, interactions)
    End Function
@@ -235,7 +254,7 @@ Public Class LicenseTests
       Using server = StartServer()
          Weblinks.UrlUpdates = server.BaseUrl & "updates/"
          Context.LicenseManager = manager
-         Context.HttpClientFactory = New HttpClientFactory(New Settings())
+         Context.HttpClientFactory = New HttpClientFactory(TestSettings())
 
          Using updates As New Updates()
             ' Without owner the dialog is prepared but not shown.
@@ -274,11 +293,12 @@ Public Class LicenseTests
          Messages.Add(msg)
       End Sub
 
-      Public Sub InformUserWithAbort(msg As String, level As NotificationLevel) Implements IUserInteractions.InformUserWithAbort
+      Public Function InformUserWithAbort(msg As String, level As NotificationLevel) As Boolean Implements IUserInteractions.InformUserWithAbort
          Messages.Add(msg)
-      End Sub
+         Return True
+      End Function
 
-      Public Function AskUser(question As String, level As NotificationLevel) As Boolean Implements IUserInteractions.AskUser
+      Public Function AskUser(question As String, Optional level As NotificationLevel = NotificationLevel.Normal) As Boolean Implements IUserInteractions.AskUser
          Messages.Add(question)
          Return False
       End Function

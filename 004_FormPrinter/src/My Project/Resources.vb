@@ -884,5 +884,35 @@ Namespace My.Resources
          End Get
       End Property
 
+      Friend ReadOnly Property NewTextBox As Bitmap
+         Get
+            Return Placeholder(16, 16)
+         End Get
+      End Property
+
+      Friend ReadOnly Property NewLabel As Bitmap
+         Get
+            Return Placeholder(16, 16)
+         End Get
+      End Property
+
+      Friend ReadOnly Property NewCheckBox As Bitmap
+         Get
+            Return Placeholder(16, 16)
+         End Get
+      End Property
+
+      Friend ReadOnly Property NewDateTimePicker As Bitmap
+         Get
+            Return Placeholder(16, 16)
+         End Get
+      End Property
+
+      Friend ReadOnly Property NewPictureBox As Bitmap
+         Get
+            Return Placeholder(16, 16)
+         End Get
+      End Property
+
    End Module
 End Namespace

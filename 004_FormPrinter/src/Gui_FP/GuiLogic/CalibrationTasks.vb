@@ -107,7 +107,7 @@ Public Class CalibrationTasks
         Return printDoc
     End Function
     Private Sub SelectPrinterSettings(ByVal doc As PrintDocument)
-        Dim gui = New Gui_FP.GuiLogic.Printing.DefaultPrintDialogGui()
+        Dim gui = New Gui_FP.GuiLogic.Printing.SystemPrintDialogGui()
         gui.Document = doc
         ' Orientation and paper size are locked in the dialog. The size read afterwards decides
         ' where the markers are expected.

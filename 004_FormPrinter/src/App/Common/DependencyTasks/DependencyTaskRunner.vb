@@ -99,7 +99,7 @@ Namespace App.Common.DependencyTasks
       Private Function Execute(task As DependencyTask) As ExceptionDispatchInfo
          Try
             logger.Debug("Starte Task " & task.Name)
-            task.Action()
+            task.Action.Invoke()
             Return Nothing
          Catch ex As Exception
             If task.IsSkippedOnFailure Then

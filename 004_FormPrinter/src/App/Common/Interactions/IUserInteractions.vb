@@ -33,6 +33,16 @@ Namespace App.Common.Interactions
 		Warn = Warning
 		''' <summary>Same as <see cref="Critical"/> (name used by the callers).</summary>
 		[Error] = Critical
+		ErrorMessage = Critical
+		Exclamation = Warning
+		''' <summary>Further names the callers use for the levels above.</summary>
+		Warnung = Warning
+		Fehler = Critical
+		Question = Normal
+		Notice = Normal
+		Cancel = Normal
+		Attention = Warning
+		Important = Warning
 	End Enum
 
 	''' <summary>

@@ -44,7 +44,7 @@ Namespace App.Common.Scan
                                       "Möchten Sie den FormPrinter jetzt neu herunterladen?", MsgBoxStyle.Critical + MsgBoxStyle.YesNo, Context.MsgBoxÜberschrift) = MsgBoxResult.Yes Then
                                 ' After the page opens, retry stays False, so both answers end in
                                 ' Nothing.
-                                Network.OpenUrl(Network.Weblinks.URL_DownloadSetups)
+                                Gui_FP.Gui.Dialogs.Dialogs.OpenUrl(App.Core.Configuration.Weblinks.UrlDownloadSetups)
                             Else
                                 Return Nothing
                             End If

@@ -289,8 +289,8 @@ Namespace App.Common.Utils
         <Extension()>
         Public Function Once(Of TSource)(ByVal source As IEnumerable(Of TSource)) As Boolean
             ' Empty gives False. The source is enumerated twice, once by Any and once by
-            ' MoreThanOnce.
-            Return source.Any() AndAlso Not source.MoreThanOnce()
+            ' MoreThanOne.
+            Return source.Any() AndAlso Not source.MoreThanOne()
         End Function
 
         ''' <summary>Überprüft, ob eine Aufzählung mindestens zwei Werte enthält.</summary>
@@ -306,7 +306,7 @@ Namespace App.Common.Utils
         '''   diente als Grundlage.
         ''' </remarks>
         <Extension()>
-        Public Function MoreThanOnce(Of TSource)(ByVal source As IEnumerable(Of TSource)) As Boolean
+        Public Function MoreThanOne(Of TSource)(ByVal source As IEnumerable(Of TSource)) As Boolean
             ' Stops after the second element instead of counting the whole sequence.
             Return source.Skip(1).Any()
         End Function

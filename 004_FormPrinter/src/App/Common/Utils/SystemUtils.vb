@@ -19,6 +19,35 @@ Public Class SystemUtils
 	End Property
 
 
+	Private Shared _WindowsScaleFactor As PointF?
+
+	''' <summary>
+	''' Skalierung der Windows-Anzeige je Achse (Bildschirm-DPI / 96), z.B. 1,25 bei 120 DPI.
+	''' Kann die Auflösung nicht gelesen werden, gilt 1.
+	''' </summary>
+	Public Shared ReadOnly Property WindowsScaleFactor As PointF
+		Get
+			If Not _WindowsScaleFactor.HasValue Then
+				Try
+					Dim dpi = SystemDPI
+					_WindowsScaleFactor = New PointF(dpi.DpiX / 96.0F, dpi.DpiY / 96.0F)
+				Catch ex As Exception
+					_WindowsScaleFactor = New PointF(1, 1)
+				End Try
+			End If
+			Return _WindowsScaleFactor.Value
+		End Get
+	End Property
+
+	''' <summary>
+	''' Verhältnis physischer zu logischen Bildschirmpixeln (Windows-DPI-Virtualisierung). Die
+	''' Mauskoordinaten eines globalen Hooks sind physisch und werden damit in logische
+	''' umgerechnet. Ohne Virtualisierung (hier: keine user32/gdi32-Abfrage möglich) ist es 1.
+	''' </summary>
+	Public Shared Function GetWindowsLogicPhysicScreenFactor() As Single
+		Return 1.0F
+	End Function
+
 	''' <summary>
 	''' Gibt an, ob die Anwendung als 64 Bit Prozess ausgeführt wird.
 	''' </summary>

@@ -117,6 +117,11 @@ Namespace App.Common.Utils
          Return pt.X >= Left AndAlso pt.X < Right AndAlso pt.Y >= Top AndAlso pt.Y < Bottom
       End Function
 
+      ''' <summary> Enlarged by amount on every side (a negative amount shrinks it). </summary>
+      Public Function Widen(amount As Single) As URectangleF
+         Return New URectangleF(X - amount, Y - amount, Width + 2 * amount, Height + 2 * amount)
+      End Function
+
       Public Function IntersectsWith(other As URectangleF) As Boolean
          Return other.Left < Right AndAlso Left < other.Right AndAlso other.Top < Bottom AndAlso Top < other.Bottom
       End Function

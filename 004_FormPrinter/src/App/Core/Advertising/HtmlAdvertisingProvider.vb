@@ -39,7 +39,7 @@ Namespace App.Core.Advertising
 
             ' MoreLinq's Index pairs each entry with its zero-based position, so the second entry
             ' is sent as displayed_advertisings[1].campaign_id and so on.
-            For Each advertising In config.DisplayedAdvertisings.Index 'export dictionary into query 
+            For Each advertising As KeyValuePair(Of Integer, DisplayedAdvertising) In config.DisplayedAdvertisings.Index 'export dictionary into query 
                 Dim idx = String.Format("displayed_advertisings[{0}].", advertising.Key)
                 query = query.AddQuery(
                     idx & "campaign_id", advertising.Value.CampaignId).AddQuery(

@@ -16,9 +16,9 @@ Namespace App.Core.Configuration
       Public Sub SetSendNonCriticalErrorReports(send As Boolean)
          _SendNonCriticalErrorReports = send
          Dim threshold = If(send, Level.Error, Level.Fatal)
-         For Each appender In LogManager.GetRepository(GetType(Context).Assembly).GetAppenders().OfType(Of AppenderSkeleton)()
-            If appender.Name IsNot Nothing AndAlso appender.Name.StartsWith(ErrorReportAppenderPrefix, StringComparison.OrdinalIgnoreCase) Then
-               appender.Threshold = threshold
+         For Each reportAppender In LogManager.GetRepository(GetType(Context).Assembly).GetAppenders().OfType(Of AppenderSkeleton)()
+            If reportAppender.Name IsNot Nothing AndAlso reportAppender.Name.StartsWith(ErrorReportAppenderPrefix, StringComparison.OrdinalIgnoreCase) Then
+               reportAppender.Threshold = threshold
             End If
          Next
       End Sub

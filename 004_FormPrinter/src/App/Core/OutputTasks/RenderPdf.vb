@@ -15,24 +15,17 @@ Namespace App.Core.OutputTasks
     Public Class RenderPdf
         Implements IRenderable
 
-        ''' <summary>
-        ''' Caches the solid brushes for each color. 
-        ''' This is essential, because creating a brush each time is very memory intense.
-        ''' </summary>
-        ''' <remarks></remarks>
-        Shared ReadOnly brushCache As New AutoDisposeCache(Of Color, SolidBrush)(300)
-
         Private ReadOnly Property RefGraphics As XGraphics
 
         Public ReadOnly Property DpiX As Single Implements IRenderable.DpiX
             Get
-                Return RefGraphics.Graphics.DpiX
+                Return MeasureGraphics.DpiX
             End Get
         End Property
 
         Public ReadOnly Property DpiY As Single Implements IRenderable.DpiY
             Get
-                Return RefGraphics.Graphics.DpiY
+                Return MeasureGraphics.DpiY
             End Get
         End Property
 
@@ -88,7 +81,7 @@ Namespace App.Core.OutputTasks
             If layoutRectangle.Width < 0 Then layoutRectangle.Width = 0
             If layoutRectangle.Height < 0 Then layoutRectangle.Height = 0
 
-            tf.LayoutRectangle = layoutRectangle
+            tf.LayoutRectangle = ToXRect(layoutRectangle)
 
             ' The container scopes the text clip. EndContainer in Finally restores the previous
             ' clip and transform even if drawing throws.
@@ -104,12 +97,12 @@ Namespace App.Core.OutputTasks
             Dim adaptedHeight As Double = layoutRectangle.Height - layoutRectangle.Height Mod lineHeight
             Dim clipRectangle1 As RectangleF = New RectangleF(layoutRectangle.Left, layoutRectangle.Top, layoutRectangle.Width, adaptedHeight)
             Try
-                RefGraphics.IntersectClip(clipRectangle1)
-                tf.DrawString(s, xFont, GetBrush(foreColor), layoutRectangle, XStringFormats.TopLeft)
+                RefGraphics.IntersectClip(ToXRect(clipRectangle1))
+                tf.DrawString(s, xFont, ConvertBrushToXBrush(GetBrush(foreColor)), ToXRect(layoutRectangle), XStringFormats.TopLeft)
             Catch ex As ArgumentException
                 ' The exception is rethrown with the text, font and bounds attached. The original
                 ' is kept as the inner exception.
-                Throw New ArgumentException($"Probleme bei PDF DrawString. String: {s}, Font-Size: {xFont.Height}, Font-Family: {xFont.Name}, FontStyle:{xFont.Style}, Align: {textAlign}, Bounds: {layoutRectangle.ToString}, ClipBounds: {RefGraphics.Graphics.ClipBounds.ToString}", ex)
+                Throw New ArgumentException($"Probleme bei PDF DrawString. String: {s}, Font-Size: {xFont.Height}, Font-Family: {xFont.Name}, FontStyle:{xFont.Style}, Align: {textAlign}, Bounds: {layoutRectangle.ToString}, ClipBounds: {currentClipBounds.ToString}", ex)
             Finally
                 RefGraphics.EndContainer(stateBeforeTextClip)
             End Try
@@ -145,7 +138,7 @@ Namespace App.Core.OutputTasks
             Dim tf As PdfSharp.Drawing.Layout.XTextFormatter = New PdfSharp.Drawing.Layout.XTextFormatter(RefGraphics)
             tf.Alignment = PdfSharp.Drawing.Layout.XParagraphAlignment.Center
 
-            Dim brush As Brush = GetBrush(foreColor)
+            Dim brush As XBrush = ConvertBrushToXBrush(GetBrush(foreColor))
 
             Try
                 'Draw chars one by one
@@ -153,11 +146,11 @@ Namespace App.Core.OutputTasks
                     charRect = New RectangleF(xPos, rect.Y, charWidth, rect.Height)
                     ' TrimEnd turns a space into an empty string, so spaces draw nothing but still
                     ' advance the position.
-                    tf.DrawString(c.ToString.TrimEnd, xFont, brush, charRect, XStringFormats.TopLeft)
+                    tf.DrawString(c.ToString.TrimEnd, xFont, brush, ToXRect(charRect), XStringFormats.TopLeft)
                     xPos += +charWidth
                 Next
             Catch ex As ArgumentException
-                Throw New ArgumentException($"Probleme bei PDF DrawString. String: {s}, Font-Size: {xFont.Height}, Font-Family: {xFont.Name}, FontStyle:{xFont.Style}, Align: {textAlign}, Bounds: {charRect.ToString}, ClipBounds: {RefGraphics.Graphics.ClipBounds.ToString}", ex)
+                Throw New ArgumentException($"Probleme bei PDF DrawString. String: {s}, Font-Size: {xFont.Height}, Font-Family: {xFont.Name}, FontStyle:{xFont.Style}, Align: {textAlign}, Bounds: {charRect.ToString}, ClipBounds: {currentClipBounds.ToString}", ex)
             End Try
         End Sub
 
@@ -169,11 +162,11 @@ Namespace App.Core.OutputTasks
 
         Public Sub DrawImage(image As Image, rect As RectangleF) Implements IRenderable.DrawImage
             Try
-                RefGraphics.DrawImage(image, rect)
+                RefGraphics.DrawImage(ToXImage(image), ToXRect(rect))
             Catch ex As Exception
                 ' If drawing fails, the image is scaled to the target size in whole pixels and
                 ' drawn again. A second failure propagates.
-                RefGraphics.DrawImage(image.Scale(rect.Size.ToSize, PixelFormat.DontCare), rect)
+                RefGraphics.DrawImage(ToXImage(image.Scale(rect.Size.ToSize, PixelFormat.DontCare)), ToXRect(rect))
             End Try
         End Sub
 
@@ -182,26 +175,28 @@ Namespace App.Core.OutputTasks
         End Sub
 
         Public Sub DrawElipse(pen As Pen, rect As RectangleF) Implements IRenderable.DrawElipse
-            RefGraphics.DrawEllipse(ConvertPenToXPen(pen), rect)
+            RefGraphics.DrawEllipse(ConvertPenToXPen(pen), ToXRect(rect))
         End Sub
 
         Public Sub FillElipse(brush As Brush, rect As RectangleF) Implements IRenderable.FillElipse
             ' PdfSharp's DrawEllipse and DrawRectangle overloads that take a brush fill the shape.
-            RefGraphics.DrawEllipse(ConvertBrushToXBrush(brush), rect)
+            RefGraphics.DrawEllipse(ConvertBrushToXBrush(brush), ToXRect(rect))
         End Sub
 
         Public Sub DrawRect(pen As Pen, rect As RectangleF) Implements IRenderable.DrawRect
-            RefGraphics.DrawRectangle(ConvertPenToXPen(pen), rect)
+            RefGraphics.DrawRectangle(ConvertPenToXPen(pen), ToXRect(rect))
         End Sub
 
         Public Sub FillRect(brush As Brush, rect As RectangleF) Implements IRenderable.FillRect
-            RefGraphics.DrawRectangle(ConvertBrushToXBrush(brush), rect)
+            RefGraphics.DrawRectangle(ConvertBrushToXBrush(brush), ToXRect(rect))
         End Sub
 
         Public Function GetTransform() As Matrix Implements IRenderable.GetTransform
             ' Returns the matrix last passed to SetTransform, starting from identity. The
             ' constructor's 1/100 scale is not part of it.
-            Return currentTransform.ToGdiMatrix()
+            With currentTransform
+                Return New Matrix(CSng(.M11), CSng(.M12), CSng(.M21), CSng(.M22), CSng(.OffsetX), CSng(.OffsetY))
+            End With
         End Function
 
         Private originalTransformState As XGraphicsState
@@ -252,9 +247,9 @@ Namespace App.Core.OutputTasks
             ' uses transformed coordinates, while a clip applied before it uses page units.
             If clipWasSetAfterTransform Then
                 RefGraphics.MultiplyTransform(currentTransform)
-                RefGraphics.IntersectClip(currentClipBounds)
+                RefGraphics.IntersectClip(ToXRect(currentClipBounds))
             Else
-                RefGraphics.IntersectClip(currentClipBounds)
+                RefGraphics.IntersectClip(ToXRect(currentClipBounds))
                 RefGraphics.MultiplyTransform(currentTransform)
             End If
         End Sub
@@ -264,19 +259,58 @@ Namespace App.Core.OutputTasks
                 ' Unicode encoding lets characters outside the ANSI range render. Any failure
                 ' becomes an InvalidCastException naming the font, with the original exception not
                 ' attached.
-                Return New XFont(font.AsWorldUnit, New XPdfFontOptions(PdfFontEncoding.Unicode))
+                If gdiFontAccess Then
+                    Try
+                        Return New XFont(font.AsWorldUnit, New XPdfFontOptions(PdfFontEncoding.Unicode))
+                    Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+                        ' No GDI here (Mono): the font files are found through the font resolver.
+                        gdiFontAccess = False
+                        PdfSharp.Fonts.GlobalFontSettings.FontResolver = New FontconfigFontResolver()
+                    End Try
+                End If
+                Dim worldFont = font.AsWorldUnit
+                Return New XFont(worldFont.FontFamily.Name, worldFont.Size, CType(worldFont.Style, XFontStyle), New XPdfFontOptions(PdfFontEncoding.Unicode))
             Catch ex As Exception
                 Throw New InvalidCastException($"Die Schrift ""{font.Name}"" konnte nicht auf das PDF-Dokument angewendet werden")
             End Try
         End Function
 
         Private Shared Function ConvertPenToXPen(pen As Pen) As XPen
-            Return CType(pen, XPen)
+            Return New XPen(XColor.FromArgb(pen.Color.ToArgb), pen.Width) With {.DashStyle = CType(pen.DashStyle, XDashStyle)}
         End Function
 
+        ''' <summary>
+        ''' Only solid brushes carry a colour that the PDF takes over; any other brush draws black.
+        ''' </summary>
         Private Shared Function ConvertBrushToXBrush(brush As Brush) As XBrush
-            Return CType(brush, XBrush)
+            Dim solid = TryCast(brush, SolidBrush)
+            Return New XSolidBrush(If(solid Is Nothing, XColors.Black, XColor.FromArgb(solid.Color.ToArgb)))
         End Function
+
+        Private Shared Function ToXRect(r As RectangleF) As XRect
+            Return New XRect(r.X, r.Y, r.Width, r.Height)
+        End Function
+
+        ''' <summary>
+        ''' The PdfSharp build served here reads images from a stream (BMP or JPEG); BMP keeps the
+        ''' pixels as they are.
+        ''' </summary>
+        Private Shared Function ToXImage(image As Image) As XImage
+            Dim stream As New IO.MemoryStream()
+            image.Save(stream, ImageFormat.Bmp)
+            stream.Position = 0
+            Return XImage.FromStream(stream)
+        End Function
+
+        ''' <summary>
+        ''' Set False once GDI font access failed (no Windows); from then on fonts go by name.
+        ''' </summary>
+        Private Shared gdiFontAccess As Boolean = True
+
+        ''' <summary>
+        ''' Measures like a screen does; the PdfSharp build served here has no Graphics of its own.
+        ''' </summary>
+        Private Shared ReadOnly MeasureGraphics As Graphics = Graphics.FromImage(New Bitmap(1, 1))
 
         Private Shared Function ConvertMatrixToXMatrix(m As Matrix) As XMatrix
             Dim elements As Single() = m.Elements()

@@ -28,7 +28,7 @@ Public class ExtendedComboBox : inherits ComboBox
             Dim top as Control = Me
             While top.Parent isnot nothing
                 top = top.Parent
-                if top is Form Then Return CType(top, Form)
+                if TypeOf top is Form Then Return CType(top, Form)
             End While
             Return Nothing ' no most top Form 
         End Get

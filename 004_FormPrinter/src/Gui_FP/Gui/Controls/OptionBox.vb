@@ -196,7 +196,7 @@ If e.Index >= 0 AndAlso Not e.Index > Items.Count Then
     Gui.Theme.[Global].Style.CurrentStyle.DrawStyledItem(e, "", Color.White, Color.Black, rectr)
     ' Puts a frame behind the image of the last selected item.
     If e.Index = Me.LastSelectedIndex Then
-        Dim selFrameRect As Drawing2D.GraphicsPath = Gui_Fp.Gui.Context.RoudedRectanglePath( new Rectangle(rectr.Location.Add(_imageFrameArea.Location),_imageFrameArea.Size ),roundednessSize ,false)
+        Dim selFrameRect As Drawing2D.GraphicsPath = Global.FormPrinter.Context.RoudedRectanglePath( new Rectangle(rectr.Location.Add(_imageFrameArea.Location),_imageFrameArea.Size ),roundednessSize ,false)
         Dim selFrameColor As Color = Color.FromArgb(242, 149, 54)
         Dim selBackColor As Color = Color.FromArgb(252, 241, 194)
         e.Graphics.FillPath(new SolidBrush(selBackColor), selFrameRect)
@@ -244,7 +244,7 @@ Protected Overrides Sub OnPaint(e As PaintEventArgs)
 If e.ClipRectangle = Me.Clientrectangle Then
     Dim roundedSurroundArea As Integer = 2
     e.graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-    Dim rndedRect As Drawing2D.GraphicsPath = Gui_Fp.Gui.Context.RoudedRectanglePath(e.ClipRectangle, roundedSurroundArea , false)
+    Dim rndedRect As Drawing2D.GraphicsPath = Global.FormPrinter.Context.RoudedRectanglePath(e.ClipRectangle, roundedSurroundArea , false)
     Dim brushOutlinec As Brush = Nothing
     Dim brushIlluminationi As Brush = Nothing
     

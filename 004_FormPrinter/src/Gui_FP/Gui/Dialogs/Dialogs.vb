@@ -88,9 +88,12 @@ Namespace Gui_FP.Gui.Dialogs
          End Using
       End Function
 
-      ''' <summary> Runs the DataConnect or database setup of the current form. </summary>
-      Public Function ShowDialog_DataConnect(Of T As {Gui_FP.Gui.SetupWindow.SetupWindowFile, New})() As DialogResult
-         Return ShowDialog_SetupWindow(New T(), Nothing)
+      ''' <summary>
+      ''' Runs the DataConnect or database setup of the current form; its mapping step is the tab
+      ''' of the main window (the setup file's constructor takes the IDataConnectMappingTab).
+      ''' </summary>
+      Public Function ShowDialog_DataConnect(Of T As Gui_FP.Gui.SetupWindow.SetupWindowFile)() As DialogResult
+         Return ShowDialog_SetupWindow(DirectCast(Activator.CreateInstance(GetType(T), Context.MainForm), T), Nothing)
       End Function
 
       Public Function GetSetupFile_NewFormular() As SetupWindowFile_NewFormular
@@ -127,6 +130,14 @@ Namespace Gui_FP.Gui.Dialogs
       ''' Nothing. isHorizontal: the page is in landscape format.
       ''' </summary>
       Public Function ShowDialog_Scan(isHorizontal As Boolean, ownerWindow As IWin32Window) As String
+         ' Ist der Scannertyp unbekannt, legt der Benutzer ihn zuerst fest (Bauart und Anlage des Blattes).
+         If Context.Config.ScannerTyp = App.Common.Scan.ScannerType.Unknown Then
+            If ShowDialog_SetupWindow(New SetupWindowFile_ScannerAlign(), ownerWindow) <> DialogResult.OK Then Return Nothing
+         End If
+         ' Einweisung, wie das Formular in den Scanner gelegt wird (in den Optionen abschaltbar)
+         Using instruction As New MsgCheckBox
+            instruction.ShowDialog(Settings.FlagProperties.ShowScanneinweisung)
+         End Using
          Dim scanInterface = Context.Config.UsedScanInterface
          If scanInterface Is Nothing Then scanInterface = App.Common.Scan.ScanFacade.AvailableScanInterfaces.First()
          Dim usedInterface = scanInterface
@@ -195,7 +206,8 @@ Namespace Gui_FP.Gui.Dialogs
             .Title = title,
             .Filter = "PNG (*.png)|*.png|JPEG (*.jpg)|*.jpg|Bitmap (*.bmp)|*.bmp|TIFF (*.tif)|*.tif|GIF (*.gif)|*.gif",
             .FileName = If(Context.Formular Is Nothing, "", Context.Formular.FormularName(False))}
-         Dim lastType = Array.FindIndex(formats, Function(f) f.Equals(encoder))
+         Dim lastEncoder = encoder
+         Dim lastType = Array.FindIndex(formats, Function(f) f.Equals(lastEncoder))
          dialog.FilterIndex = If(lastType < 0, 1, lastType + 1)
 
          Dim result = ShowDialog_SaveDialogEx(dialog, ownerWindow)

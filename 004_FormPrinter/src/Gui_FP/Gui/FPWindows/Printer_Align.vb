@@ -132,16 +132,24 @@ Partial Public Class Printer_Align
         ' Normale PaperAlign ist ja nun bekannt. Aber Endlosdrucker wird zusätzlich abgefragt
         Dim PaperAlign As Settings.PaperAligns = SelIndex
 
-        ' If continuous paper is picked and the stored value is below 4,
-        ' ContinuousPaperUnknownAlign is saved instead of 4. If the stored value is already 4 or
-        ' more, 4 is saved.
-        If PaperAlign >= 4 And
-            Context.Config.PrinterPaperAlign(refPrinter) < 4 Then
-            PaperAlign = Settings.PaperAligns.ContinuousPaperUnknownAlign ' Ausnahme, da man die Align nicht speichern ohne bekannt zu geben.
+        If PaperAlign >= 4 Then
+            ' The continuous-paper dialog stores the alignment (horizontal or vertical) itself,
+            ' so this form only checks the result afterwards.
+            Using EndlospapierSettings As New ContinuousPaperSettings(refPrinter)
+                EndlospapierSettings.CB_UseContinuousPaper.Checked = True
+                ' Cancelling there keeps this form open with the sketch still selected.
+                If DirectCast(EndlospapierSettings, Form).ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Return
+            End Using
+            ' If that dialog left the printer unset, the selection is cleared and this form
+            ' stays open.
+            If Context.Config.PrinterPaperAlign(refPrinter) = Settings.PaperAligns.Unknown Then
+                SelectedAlign = Nothing
+                Return
+            End If
+        Else
+            Context.Config.PrinterPaperAlign(Me.refPrinter) = PaperAlign
+            Context.Config.Save_async()
         End If
-
-        Context.Config.PrinterPaperAlign(Me.refPrinter) = PaperAlign
-        Context.Config.Save_async()
         DialogResult = Windows.Forms.DialogResult.OK
         Close()
     End Sub

@@ -98,7 +98,7 @@ Public Class SuggestedValues
             Dim errorElement = controls.FirstOrDefault(Function(x) x.SuggestedValueName.Trim() = String.Empty)
             'The namme is optional, but if a value is entered, the name has to be set.
             If errorElement IsNot Nothing Then
-                Context.Interactions.InformUser("Der Text benötigt einen Namen, über welchen er in der Auswahlliste ausgewählt werden kann.", NotificationLevel.Notice)
+                Context.Interactions.InformUser("Der Text benötigt einen Namen, über welchen er in der Auswahlliste ausgewählt werden kann.", NotificationLevel.Normal)
                 errorElement.Focus()
                 ' Returning here keeps the dialog open for correction.
                 Return

@@ -118,9 +118,9 @@ Namespace Gui_FP.Gui.Theme
             Dim style = CurrentStyle
 
             ' Launcher
-            Launcher.BackColor = style.LauncherBg
-            Launcher.LB_LastOpened.BackColor = style.LauncherBg
-            Launcher.L_LastOpened.BackColor = style.LauncherBg
+            FPWindows.Launcher.BackColor = style.LauncherBg
+            FPWindows.Launcher.LB_LastOpened.BackColor = style.LauncherBg
+            FPWindows.Launcher.L_LastOpened.BackColor = style.LauncherBg
 
             ' MainMenu
             Context.MainForm.MS_MainMenu.Renderer = New ToolStripProfessionalRenderer(style.MenuAndToolbarColors)

@@ -432,7 +432,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 ' UI thread after the wait loop.
                 Dim ts As Thread = New Thread(Sub()
                                                   Try
-                                                      recResult = RecognizeFields(page.DisplayResolution,
+                                                      recResult = RecognizeFields(App.Common.Utils.Extensions.Resolution(page.BackgroundImage),
                                                                         page.BackgroundImage.GetBounds(GraphicsUnit.Pixel),
                                                                         returnedRectTBs,
                                                                         returnedLineTBs,

@@ -10,9 +10,10 @@ Public Class SetupWindowFile_Kalibrierung
     Inherits SetupWindowFile
 
     ''' <summary>
-    ''' Built once per instance with the shared temp-file manager of SetupWindowBase.
+    ''' Built once per instance with the temp-file manager of the dialogs, which registers the
+    ''' scanned file that CalibrationTasks releases.
     ''' </summary>
-    Private ReadOnly _CalibrationTasks As New CalibrationTasks(SetupWindowBase.TmpFileManager)
+    Private ReadOnly _CalibrationTasks As New CalibrationTasks(Dialogs.Dialogs.TmpFileManager)
 
     Public Sub New()
         MyBase.New("Kalibrierung")

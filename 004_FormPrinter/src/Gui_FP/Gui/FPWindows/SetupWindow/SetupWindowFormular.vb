@@ -80,7 +80,7 @@ Partial Public Class SetupWindowFormular
         If e.IsFirstDisplaying Then
             ' Items and handlers are added only on the first display, so showing the page again
             ' adds no duplicates.
-            For Each PaperSize As PaperSize In Context.PaperSizeCache.CommonPaperSizes
+            For Each PaperSize As PaperSize In Context.PaperSizeService.AllSystemPaperSizes
                 Me.T1_CB_Format.Items.Add(New ExtendedPaperSize(PaperSize))
             Next
 
@@ -435,7 +435,7 @@ Partial Public Class SetupWindowFormular
 
                 ' A scan always replaces every existing template with the single scanned page.
                 Me.T3_SetupFileData_Formularschablonen.Clear()
-                Me.T3_SetupFileData_Formularschablonen.Add(ImageFinal.AsTurboImageRenderer)
+                Me.T3_SetupFileData_Formularschablonen.Add(ImageUtils.AsTurboImageRenderer(ImageFinal))
                 Me.Enabled = True
                 Me.Cursor = Cursors.Default
 
@@ -612,7 +612,7 @@ Partial Public Class SetupWindowFormular
     End Sub
 
     Private Sub T3_CL_Pdf_Import_Click(ByVal sender As Object, ByVal e As EventArgs) Handles T3_CL_Pdf_Import.Click
-        Network.[Global].OpenUrl(Network.Weblinks.URL_Pdf_importieren)
+        Dialogs.Dialogs.OpenUrl(Weblinks.UrlPdfImportieren)
     End Sub
 
 #End Region '/ T3
@@ -700,7 +700,7 @@ Partial Public Class SetupWindowFormular
             ' Worked out separately so that the error report itself cannot fail on an empty list
             ' or a missing image.
             Dim Formularschablone_Nothing As Boolean = Me.T3_SetupFileData_Formularschablonen.Count = 0 OrElse Me.T3_SetupFileData_Formularschablonen(0) Is Nothing OrElse Me.T3_SetupFileData_Formularschablonen(0).Image Is Nothing
-            ReportError(ErrorIDs.Image_View_Error_3, ex, Environment.StackTrace, New String() {"Format = " & CStr(_T1_SetupFileData_Format.ToString), "PB_Vorschau.Size = " & Me.T4_PB_Vorschau.Size.ToString, "Formularschablonen.Count = " & CStr(Me.T3_SetupFileData_Formularschablonen.Count), "Formularschablone(0)_Nothing = " & CStr(Formularschablone_Nothing), "Formularschablone(0).Size = " & If(Formularschablone_Nothing, "--", Me.T3_SetupFileData_Formularschablonen(0).Image.Size.ToString)})
+            ReportError(ErrorIDs.UpdateVorschauT4, ex, Environment.StackTrace, New String() {"Format = " & CStr(_T1_SetupFileData_Format.ToString), "PB_Vorschau.Size = " & Me.T4_PB_Vorschau.Size.ToString, "Formularschablonen.Count = " & CStr(Me.T3_SetupFileData_Formularschablonen.Count), "Formularschablone(0)_Nothing = " & CStr(Formularschablone_Nothing), "Formularschablone(0).Size = " & If(Formularschablone_Nothing, "--", Me.T3_SetupFileData_Formularschablonen(0).Image.Size.ToString)})
 
         End Try
     End Sub

@@ -242,7 +242,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 			If Me.Rect.Contains(e.Location(Me).X, e.Location(Me).Y) Then
 				' A closed hand is shown while the left button is down, and an open hand
 				' otherwise.
-				Return New SelObjAction(Me, Action.MoveAll, If(e.Button = MouseButtons.Left, CloseGrabHand, OpenGrabHand))
+				Return New SelObjAction(Me, Action.MoveAll, If(e.Button = MouseButtons.Left, CloseGrabHand, OpenGrabHand), CursorPriority.High)
 			Else
 				Return MyBase.GetAction(e)
 			End If

@@ -4,6 +4,7 @@ Imports FormPrinter.App.Common
 Imports FormPrinter.App.Core.DataConnect
 Imports FormPrinter.App.Core.OutputTasks
 Imports FormPrinter.App.Common.Utils.Extensions
+Imports FormPrinter.App.Common.Utils
 
 Imports AppWorkspace
 Imports AppWorkspace.AppWorkspace

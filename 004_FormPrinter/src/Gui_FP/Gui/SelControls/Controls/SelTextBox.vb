@@ -1068,7 +1068,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             Dim contentProvider As New OverrideContentProvider(Me, Me)
 
             If content IsNot Nothing AndAlso Me.DataConnectColumnIndex > -1 Then
-                Dim dataContent = content.Item(Me.DataConnectColumnIndex)
+                Dim dataContent = content(Me.DataConnectColumnIndex)
                 Dim contentData As DataConnectContentData = ParseDataConnectContent(dataContent)
 
                 contentProvider.TextOverride = contentData.Text

@@ -1,0 +1,159 @@
+Imports System.Xml.Linq
+Imports AppWorkspace
+Imports ClosedXML.Excel
+Imports FormPrinter.App.Common.License
+Imports FormPrinter.App.Core.DataConnect
+Imports FormPrinter.App.Core.License
+Imports FormPrinter.Gui_FP.Gui.FPWindows
+Imports FormPrinter.Gui_FP.Gui.SelControls
+Imports FormPrinter.Gui_FP.Gui.SelControls.Controls
+
+''' <summary>
+''' DataConnect: a workbook (.xlsx, opened through the spreadsheet stand-in) linked to a form whose
+''' two text boxes are mapped to its columns Name and Ort; records chosen in the records combo,
+''' edited, added and deleted; the consecutive records of the update macro.
+''' </summary>
+Public Class DataConnectTests
+   Implements IClassFixture(Of MainWindowFixture), IDisposable
+
+   Private ReadOnly fx As MainWindowFixture
+   Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath(), "fp-dataconnect-" & Guid.NewGuid().ToString("N"))
+   Private ReadOnly book As String
+   Private tbName, tbOrt As SelTextBox
+
+   Public Sub New(fixture As MainWindowFixture)
+      fx = fixture
+      Directory.CreateDirectory(tmp)
+      book = Path.Combine(tmp, "Kunden.xlsx")
+      Using wb As New XLWorkbook()
+         Dim ws = wb.Worksheets.Add("Tabelle1")
+         ws.Cell("B11").Value = "Name" : ws.Cell("C11").Value = "Ort" : ws.Cell("D11").Value = "Nummer"
+         ws.Cell("B12").Value = "Anna" : ws.Cell("C12").Value = "Bonn" : ws.Cell("D12").Value = 7
+         ws.Cell("B13").Value = "Bert" : ws.Cell("C13").Value = "Köln" : ws.Cell("D13").FormulaA1 = "=D12+1"
+         ws.Cell("B14").Value = "Carla" : ws.Cell("C14").Value = "Ulm" : ws.Cell("D14").Value = 9
+         wb.SaveAs(book)
+      End Using
+      ' DataConnect needs the Business edition; the test tries it as its demo, as the program
+      ' offers it (TestFeatureInDemoModus).
+      fx.Ui(Sub()
+               Context.LicenseManager.SetLicense(DemoLicense.CreateForEdition(Editions.BusinessEdition))
+               Assert.True(Context.LicenseManager.HasPermission(Features.DataConnect))
+               ConnectWorkbook()
+            End Sub)
+   End Sub
+
+   Public Sub Dispose() Implements IDisposable.Dispose
+      fx.Ui(Sub()
+               Context.Formular = Nothing
+               Context.LicenseManager.SetLicense(DemoLicense.CreateForEdition(Editions.ProfessionalEdition))
+            End Sub)
+      Directory.Delete(tmp, True)
+   End Sub
+
+   ''' <summary>What the DataConnect wizard leaves: the link to Tabelle1!B11 and the mapping of two fields.</summary>
+   Private Sub ConnectWorkbook()
+      fx.NewFormularWithPage()
+      tbName = fx.DropNewElement(Of SelTextBox)()
+      tbOrt = fx.DropNewElement(Of SelTextBox)()
+      Dim node = SerXMLFileFormat.CreateFromXElement(New XElement("DataConnect",
+                                                                 New XAttribute("Path", book),
+                                                                 New XAttribute("Startzelle", "Tabelle1!B11"),
+                                                                 New XAttribute("LastSelectedIndex", "0")))
+      Context.Formular.DataConnect = DataConnectManager.FromXml(Context.Formular.UndoRedoManager, node, tmp)
+      tbName.DataConnectColumnIndex = 0
+      tbOrt.DataConnectColumnIndex = 1
+      Context.Formular.SetDataConnectUsedColumnRange()
+      Context.Modus(SelectableControlBase.Modie.Edit) = False
+   End Sub
+
+   Private Function CellText(address As String) As String
+      Using wb As New XLWorkbook(book)
+         Return wb.Worksheet("Tabelle1").Cell(address).GetFormattedString()
+      End Using
+   End Function
+
+   <Fact>
+   Public Sub ChoosingRecord2_ShowsItsValuesInTheMappedFields()
+      fx.Ui(Sub()
+               Assert.Equal({"Anna", "Bert", "Carla"}, fx.Form.ECB_Datensatz.Items.Cast(Of Object).Select(Function(x) x.ToString()))
+               fx.Form.ECB_Datensatz.SelectedIndex = 1
+               Assert.Equal("Bert", tbName.Text)
+               Assert.Equal("Köln", tbOrt.Text)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub TypedValue_IsWrittenToTheWorkbook_WhenTheFormIsSaved()
+      fx.Ui(Sub()
+               fx.Form.ECB_Datensatz.SelectedIndex = 1
+               DirectCast(tbOrt, SelectableControl).RefControl.Text = "Berlin"
+               tbOrt.Focused = False
+               Assert.Equal("Köln", CellText("C13"))
+
+               Context.Formular.Save(Path.Combine(tmp, "Kunden.fmpx"))
+            End Sub)
+      Assert.Equal("Berlin", CellText("C13"))
+   End Sub
+
+   <Fact>
+   Public Sub TypingIntoAFieldMappedToAFormulaCell_LeavesTheFormula()
+      fx.Ui(Sub()
+               tbOrt.DataConnectColumnIndex = 2
+               fx.Form.ECB_Datensatz.SelectedIndex = 1
+               DirectCast(tbOrt, SelectableControl).RefControl.Text = "99"
+               tbOrt.Focused = False
+               Context.Formular.Save(Path.Combine(tmp, "Kunden.fmpx"))
+            End Sub)
+      Using wb As New XLWorkbook(book)
+         Assert.True(wb.Worksheet("Tabelle1").Cell("D13").HasFormula)
+      End Using
+   End Sub
+
+   <Fact>
+   Public Sub RecordDuplicatedAndDeleted_ThroughTheRecordCommands()
+      fx.Ui(Sub()
+               fx.Form.ECB_Datensatz.SelectedIndex = 0
+               fx.Form.TSM_DCD_Duplicate.PerformClick()
+               Dim records = Context.Formular.DataConnect.Datensätze
+               Assert.Equal(4, records.Count)
+               Assert.Equal("Anna - Kopie", records(3).Title)
+               Assert.Equal("Bonn", records(3).RecordItem(1))
+
+               records.SelectedDatensatzIndex = 1
+               fx.Form.TSM_DCD_Delete.PerformClick()
+               Assert.Equal({"Anna", "Carla", "Anna - Kopie"}, records.Select(Function(r) r.Title))
+               Context.Formular.Save(Path.Combine(tmp, "Kunden.fmpx"))
+            End Sub)
+      Assert.Equal("Carla", CellText("B13"))
+      Assert.Equal("Anna - Kopie", CellText("B14"))
+      Assert.Equal("", CellText("B15"))
+   End Sub
+
+   <Fact>
+   Public Sub RecordMovedInTheOrderDialog_MovesItsRowInTheWorkbook()
+      fx.Ui(Sub()
+               Using dialog As New DataConnectRecordOrder()
+                  dialog.Show()
+                  dialog.LB_RecordSequence.SelectedIndex = 0
+                  dialog.B_Down.PerformClick()
+                  dialog.B_OK.PerformClick()
+               End Using
+               Assert.Equal({"Bert", "Anna", "Carla"}, Context.Formular.DataConnect.Datensätze.Select(Function(r) r.Title))
+               Context.Formular.Save(Path.Combine(tmp, "Kunden.fmpx"))
+            End Sub)
+      Assert.Equal("Bert", CellText("B12"))
+      Assert.Equal("Anna", CellText("B13"))
+      Assert.Equal("Bonn", CellText("C13"))
+   End Sub
+
+   <Fact>
+   Public Sub ConsecutiveRecords_AreReadBetweenRunsOfTheUpdateMacro()
+      fx.Ui(Sub()
+               Dim seed = Context.Formular.DataConnect.Datensätze(0)
+               Dim consecutive = Context.Formular.DataConnect.GetConescutiveService().CreateCosecutiveRecords(seed, 3).ToArray()
+               Assert.Equal({"Anna#1", "Anna#2", "Anna#3"}, consecutive.Select(Function(r) r.Title))
+               ' The stand-in's update macro counts the numbers of the seed row up by one per run.
+               Assert.Equal({"7", "8", "9"}, consecutive.Select(Function(r) r(2)))
+            End Sub)
+   End Sub
+End Class
