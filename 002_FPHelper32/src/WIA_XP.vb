@@ -40,16 +40,13 @@ Public Class WIA_XP
                Catch ex As Threading.ThreadStartException
                End Try
                For Each selectSource In wiaImageList
-                   ' The items arrive as plain COM objects and need wrapping as ItemClass before
-                   ' Transfer can be called.
-                   singleWiaImage = CType(Runtime.InteropServices.Marshal.CreateWrapperOfType(selectSource, GetType(WIALib.ItemClass)), WIALib.ItemClass)
+                   singleWiaImage = CType(selectSource, WIALib.ItemClass)
                    ' Only the first returned item is transferred into a single temporary file.
-                   ' Any further items are just released.
+                   ' Any further items are skipped.
                    If tmpFile Is Nothing Then
                        tmpFile = Utils.GetTmpFilePath()
                        singleWiaImage.Transfer(tmpFile, False)
                    End If
-                   Runtime.InteropServices.Marshal.ReleaseComObject(selectSource)
                Next
                If String.IsNullOrEmpty(tmpFile) Then
                    Throw New OperationException(Program.ErrorId.Scan_ImageSaveError, "Das gescannte Bild konnte nicht gespeichert werden")
@@ -64,13 +61,8 @@ Public Class WIA_XP
            Catch ex As FileLoadException
                Throw New OperationException(Program.ErrorId.Scan_ExternalFixableError, "Beim Scannen ist der folgende Fehler aufgetreten: " & ex.Message)
            Finally
-               ' This runs on every exit path, including the early Return Nothing, so each
-               ' acquired COM object is released and a running wait dialog is aborted.
-               If Not wiaManager Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(wiaManager)
-               If Not wiaImage Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(wiaImage)
-               If Not singleWiaImage Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(singleWiaImage)
-               If Not wiaDevs Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(wiaDevs)
-               If Not wiaImageList Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(wiaImageList)
+               ' This runs on every exit path, including the early Return Nothing, so a running
+               ' wait dialog is aborted.
                If t.IsAlive Then t.Abort()
            End Try
            Return tmpFile

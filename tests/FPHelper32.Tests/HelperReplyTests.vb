@@ -3,8 +3,8 @@ Imports System.Xml.Linq
 ''' <summary>
 ''' FPHelper32 started as FormPrinter starts it (App/Common/Bridge32/Bridge32Service.vb): one
 ''' argument "Group.Command", the working directory of the caller, and the reply taken from the
-''' last non-empty line of standard output. Scans go through the scanner stand-in (stubs/NTwain),
-''' which copies the image named by FP_SCANNER_IMAGE.
+''' last non-empty line of standard output. Scans go through the scanner stand-ins (stubs/NTwain,
+''' stubs/WIA), which copy the image named by FP_SCANNER_IMAGE.
 ''' </summary>
 Public Class HelperReplyTests
    Implements IDisposable
@@ -75,6 +75,20 @@ Public Class HelperReplyTests
    <Fact>
    Public Sub TwainScanWithoutScannerAnswersNoScanner()
       Assert.StartsWith("ERROR 102", SendToHelper("Scan.TWAIN"))
+   End Sub
+
+   <Fact>
+   Public Sub WiaXpScanGivesNewImageFileOrNoScanner()
+      Dim image = Path.Combine(workDir, "page.png")
+      Using bmp As New Bitmap(40, 20)
+         bmp.Save(image, Imaging.ImageFormat.Png)
+      End Using
+      Dim reply = SendToHelper("Scan.WIA_XP", image)
+      Assert.StartsWith("OK ", reply)
+      Dim scanned = reply.Substring(2).Trim()
+      Assert.Equal(Path.Combine(workDir, "tmp"), Path.GetDirectoryName(scanned))
+      Assert.Equal(File.ReadAllBytes(image), File.ReadAllBytes(scanned))
+      Assert.StartsWith("ERROR 102", SendToHelper("Scan.WIA_XP"))
    End Sub
 
    <Fact>

@@ -165,7 +165,8 @@ Public Class SetupTests
                End Using
                Dim template = DirectCast(page.BackgroundImage, Bitmap)
                Assert.NotNull(template)
-               Assert.Equal(New Size(1240, 1754), template.Size)
+               ' cut to the page format at the 150 dpi of the scan
+               Assert.Equal(New Size(CInt(Math.Round(page.CanvasSize.Width * 1.5)), CInt(Math.Round(page.CanvasSize.Height * 1.5))), template.Size)
                Dim px = template.GetPixel(300, 200)
                Assert.True(px.B > 180 AndAlso px.R < 80, "Vorlage: " & px.ToString())
             End Sub)

@@ -43,7 +43,7 @@ Namespace App.Common.Utils
             Catch ex As SystemException
                 '|-> Hier werden alle recht selten auftretende Ausnahmen aufgefangen
                 '|-> Fehlerbericht erstellen
-                ErrorReport.ReportError(ErrorReport.ErrorIDs.ERR_GENERIC_ERROR_MESAGE, _
+                ErrorReport.ReportError(ErrorReport.ErrorIDs.ImageManipulationError, _
                                         ex, Environment.StackTrace, _
                                         If(img Is Nothing, Nothing, String.Format("Bildgröße: {0}, {1}", img.Width, img.Height)))
                 ' Throw without an argument keeps the original stack trace. The

@@ -23,6 +23,20 @@ Public Class ResultOpenerDelegator(Of TData)
 
 #Region "Methods"
 
+    Public Sub New(inner As IChainTask(Of TData, VoidValue, IEnumerable(Of FilePath)),
+                   openAfterCreationBehavior As OpenBehaviour,
+                   interactions As IUserInteractions)
+        MyBase.New(inner)
+        If interactions Is Nothing Then Throw New ArgumentNullException(NameOf(interactions))
+        _openAfterCreationBehavior = openAfterCreationBehavior
+        _interactions = interactions
+        ' Both openers wrap lockableInner, so the files are written by the one inner task and
+        ' opened once it has closed.
+        _executeResultOpener = New ExecuteResultOpener(Of TData)(lockableInner, AddressOf _interactions.InformUser)
+        _explorerResultOpener = New ExplorerResultOpener(Of TData)(lockableInner)
+        RegisterDelegatorOptions(_executeResultOpener, _explorerResultOpener)
+    End Sub
+
     Protected Overrides Function SelectOptionForPerform(data As TData, arg As VoidValue) _
         As IChainTask(Of TData, VoidValue, IEnumerable(Of FilePath))
 

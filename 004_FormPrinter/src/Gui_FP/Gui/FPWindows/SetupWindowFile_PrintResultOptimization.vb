@@ -445,7 +445,19 @@ Public Class SetupWindowFile_PrintResultOptimization
         ElseIf HasAdjustChanges AndAlso Not HasCalibrationCalculationError Then
             _formular.SetCalibrationHiddenAndTrySaveSilently(CalculateCalibrationMatrix())
         End If
-        ' Die Textstellen wieder an ihre Ausgangsposition (sie sind nur Kopien für die Anzeige)
+        ResetAdjustContents()
+    End Sub
+
+    Public Overrides Sub AbortSetup()
+        MyBase.AbortSetup()
+        ResetAdjustContents()
+    End Sub
+
+    ''' <summary>
+    ''' Das Verschieben einer Textstelle verschiebt auch deren Element im Formular: zurück an die
+    ''' Ausgangsposition.
+    ''' </summary>
+    Private Sub ResetAdjustContents()
         For Each content In usedAdjustContents.Values
             content.Location = content.OriginalLocation
         Next

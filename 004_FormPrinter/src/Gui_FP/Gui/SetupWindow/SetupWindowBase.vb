@@ -49,7 +49,7 @@ Public Class SetupWindowBase
         InitializeComponent()
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        P_CurrentPage.AutoScrollMinSize = New Drawing.Size(0, 399 * WindowsScaleFactor.Y)
+        P_CurrentPage.AutoScrollMinSize = New Drawing.Size(0, 399 * SystemUtils.WindowsScaleFactor.Y)
         Size = Size.Intersect(Screen.GetWorkingArea(Me).Size)
     End Sub
 
@@ -73,7 +73,7 @@ Public Class SetupWindowBase
 
         ' Because of On Error Resume Next, a failure in the glass or label setup still lets the
         ' first page be shown.
-        InitializeGlasWindowAndTitleLabel(WindowsScaleFactor.Y)
+        InitializeGlasWindowAndTitleLabel(SystemUtils.WindowsScaleFactor.Y)
 
         DisplayCurrentSetupFilePage()
     End Sub

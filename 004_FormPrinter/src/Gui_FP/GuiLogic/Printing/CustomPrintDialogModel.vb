@@ -264,7 +264,8 @@ Namespace Gui_FP.GuiLogic.Printing
 
         Public Property PrintRecordsIndividually As Boolean
             Get
-                ' Only ConfirmEveryRecord reads as True. Setting False writes ConfirmOnce, but
+                ' Only ConfirmEveryRecord reads as True. Setting False writes NeverConfirm (all
+                ' records confirmed at once, the grouping then leaves them together), but
                 ' when the getter already reads False nothing is written, so any other stored mode
                 ' stays.
                 Return _printInStageDataProvider.PrintRecordsInStageConfiguration =
@@ -273,7 +274,7 @@ Namespace Gui_FP.GuiLogic.Printing
             Set(value As Boolean)
                 If Not PrintRecordsIndividually = value Then
                     _printInStageDataProvider.PrintRecordsInStageConfiguration = If(
-                        value, PrintRecordsInStageMode.ConfirmEveryRecord, PrintRecordsInStageMode.ConfirmOnce)
+                        value, PrintRecordsInStageMode.ConfirmEveryRecord, PrintRecordsInStageMode.NeverConfirm)
                     OnPropertyChanged("PrintRecordsIndividually")
                 End If
             End Set
