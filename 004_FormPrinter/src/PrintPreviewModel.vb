@@ -17,7 +17,7 @@ Module SelControlsExtensions
 
     Sub FocusFirstControl(source As AppWorkspace.AppWorkspace)
         'Fokus auf erstes Element setzen (TabIndex = 0)
-        Dim selectableControls = source.Pages.SelObjects(Of SelectableControlBase)().Where(Function(v) v.TabStop)
+        Dim selectableControls = AppWorkspaceExtensions.SelObjects(Of SelectableControlBase)(source.Pages).Where(Function(v) v.TabStop)
 
         'prüfen ob zwei Elemente mit gleichem TabIndex vorhanden sind
         Dim doubledIndexes =

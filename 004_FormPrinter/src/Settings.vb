@@ -209,6 +209,8 @@ Partial Public Class Settings
         ShowFolderAfterImageExport = 1024
         ScannerCalibrationSuggested = 2048
         CalibrationLocationMessageDisplayed = 4096
+        ''' <summary>Beim PDF-Export alle Datensätze in eine Datei schreiben (sonst eine Datei je Datensatz)</summary>
+        ExportAllRecordsInOneFile = 8192
     End Enum
 
     Public Const DefaultScannerName As String = "DefaultScanner"

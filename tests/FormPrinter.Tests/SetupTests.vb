@@ -19,7 +19,6 @@ Public Class SetupTests
 
    Private ReadOnly fx As MainWindowFixture
    Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath(), "fp-setup-" & Guid.NewGuid().ToString("N"))
-   Private Shared ReadOnly A4 As New USize(827, 1169)
 
    Public Sub New(fixture As MainWindowFixture)
       fx = fixture
@@ -33,70 +32,13 @@ Public Class SetupTests
    End Sub
 
    ''' <summary>
-   ''' The calibration page as the calibration print draws it (marker renderer of CalibrationTasks),
-   ''' "scanned" at 150 dpi on a scan bed a bit wider than the paper, the sheet lying shifted by offset.
-   ''' </summary>
-   Private Shared Function ScannedCalibrationSheet(markers As MarkerGroup, offset As UPointF) As Bitmap
-      Dim page As New CalibrationPageData(A4, markers, New ScanCalibrationProperties())
-      Dim scan As New Bitmap(1275, 1754, Imaging.PixelFormat.Format24bppRgb)
-      scan.SetResolution(150, 150)
-      Using g = Graphics.FromImage(scan)
-         g.Clear(Color.White)
-         g.ScaleTransform(1.5F, 1.5F)
-         g.TranslateTransform(offset.X, offset.Y)
-         Dim renderer As New CalibrationMarkerRenderer(Of ICalibrationPageData)(New ChainTaskVoidResultTail(Of ICalibrationPageData, IRenderable))
-         renderer.Perform(page, New RenderGraphics(g))
-      End Using
-      Return scan
-   End Function
-
-   Private Shared Function ExpectedMarkers() As MarkerGroup
-      Return MarkerGroup.FromRectangle(New URectangleF(UPointF.Empty, A4).Widen(-New ScanCalibrationProperties().MarkerMargin))
-   End Function
-
-   <Fact>
-   Public Sub ScannedCalibrationSheet_YieldsCorrectionOfKnownOffset_AndCorrectsScans()
-      Dim markers = ExpectedMarkers()
-      Dim device As New ScannerDevice(CalibrationDevice.ScannerLeft, ScannerType.FlatbedTopLeft)
-      Using scan = ScannedCalibrationSheet(markers, New UPointF(12, -7))
-         Dim correction = New ScannerCalibration(device, New ScannedImageMarkerFinder()).GenerateScannerCalibration(scan, A4, markers)
-
-         Assert.Equal("DefaultScanner", correction.Name)
-         Assert.Equal(-12, correction.Offset.X, 0)
-         Assert.Equal(7, correction.Offset.Y, 0)
-         Assert.Equal(1, correction.DiffSizeFaktor.X, 2)
-         Assert.Equal(1, correction.DiffSizeFaktor.Y, 2)
-
-         ' A scan cut to the paper with this correction has its markers where the sheet has them.
-         Using corrected = DirectCast(Calibration.CuttedAndCorrectedScannedImage(New AutoDisposableImage(scan, False), A4, device, correction), Bitmap)
-            Assert.Equal(New Size(1240, 1754), corrected.Size)
-            Dim found = New ScannedImageMarkerFinder().FindMarkers(corrected, markers.TopLeft).BlackMarkers.Single()
-            Assert.Equal(markers.TopLeft.X, found.X, 0)
-            Assert.Equal(markers.TopLeft.Y, found.Y, 0)
-         End Using
-      End Using
-   End Sub
-
-   <Fact>
-   Public Sub ScanWithoutMarkers_ThrowsMarkerNotFound()
-      Using blank As New Bitmap(1275, 1754, Imaging.PixelFormat.Format24bppRgb)
-         blank.SetResolution(150, 150)
-         Using g = Graphics.FromImage(blank)
-            g.Clear(Color.White)
-         End Using
-         Dim calibration As New ScannerCalibration(New ScannerDevice(CalibrationDevice.ScannerLeft, ScannerType.FlatbedTopLeft), New ScannedImageMarkerFinder())
-         Assert.Throws(Of MarkerNotFoundException)(Sub() calibration.GenerateScannerCalibration(blank, A4, ExpectedMarkers()))
-      End Using
-   End Sub
-
-   ''' <summary>
    ''' The sheet is printed with the correction stored so far, so a second calibration adds to it.
    ''' </summary>
    <Fact>
    Public Sub PrinterCalibration_StoresCorrection_AddedToThePreviousOne()
       fx.Ui(Sub()
                Dim printer = "Testdrucker " & Guid.NewGuid().ToString("N")
-               Dim expected = ExpectedMarkers()
+               Dim expected = ScannerCalibrationTests.ExpectedMarkers()
                Calibration.CalibratePrinter(printer, expected, expected.Translated(New UPointF(10, 5)))
                Dim first = Context.Config.Calibration(printer, CalibrationDevice.Printer)
                Assert.False(first.IsDummy)
@@ -231,6 +173,71 @@ Public Class SetupTests
                   Context.Config.Save(SyncSaveOnly:=True)
                End Try
             End Sub)
+   End Sub
+
+End Class
+
+''' <summary>
+''' Scanner calibration from a scanned calibration sheet (pure image work, no window).
+''' </summary>
+Public Class ScannerCalibrationTests
+   Private Shared ReadOnly A4 As New USize(827, 1169)
+
+   ''' <summary>
+   ''' The calibration page as the calibration print draws it (marker renderer of CalibrationTasks),
+   ''' "scanned" at 150 dpi on a scan bed a bit wider than the paper, the sheet lying shifted by offset.
+   ''' </summary>
+   Private Shared Function ScannedCalibrationSheet(markers As MarkerGroup, offset As UPointF) As Bitmap
+      Dim page As New CalibrationPageData(A4, markers, New ScanCalibrationProperties())
+      Dim scan As New Bitmap(1275, 1754, Imaging.PixelFormat.Format24bppRgb)
+      scan.SetResolution(150, 150)
+      Using g = Graphics.FromImage(scan)
+         g.Clear(Color.White)
+         g.ScaleTransform(1.5F, 1.5F)
+         g.TranslateTransform(offset.X, offset.Y)
+         Dim renderer As New CalibrationMarkerRenderer(Of ICalibrationPageData)(New ChainTaskVoidResultTail(Of ICalibrationPageData, IRenderable))
+         renderer.Perform(page, New RenderGraphics(g))
+      End Using
+      Return scan
+   End Function
+
+   Friend Shared Function ExpectedMarkers() As MarkerGroup
+      Return MarkerGroup.FromRectangle(New URectangleF(UPointF.Empty, A4).Widen(-New ScanCalibrationProperties().MarkerMargin))
+   End Function
+
+   <Fact>
+   Public Sub ScannedCalibrationSheet_YieldsCorrectionOfKnownOffset_AndCorrectsScans()
+      Dim markers = ExpectedMarkers()
+      Dim device As New ScannerDevice(CalibrationDevice.ScannerLeft, ScannerType.FlatbedTopLeft)
+      Using scan = ScannedCalibrationSheet(markers, New UPointF(12, -7))
+         Dim correction = New ScannerCalibration(device, New ScannedImageMarkerFinder()).GenerateScannerCalibration(scan, A4, markers)
+
+         Assert.Equal("DefaultScanner", correction.Name)
+         Assert.Equal(-12, correction.Offset.X, 0)
+         Assert.Equal(7, correction.Offset.Y, 0)
+         Assert.Equal(1, correction.DiffSizeFaktor.X, 2)
+         Assert.Equal(1, correction.DiffSizeFaktor.Y, 2)
+
+         ' A scan cut to the paper with this correction has its markers where the sheet has them.
+         Using corrected = DirectCast(Calibration.CuttedAndCorrectedScannedImage(New AutoDisposableImage(scan, False), A4, device, correction), Bitmap)
+            Assert.Equal(New Size(1240, 1754), corrected.Size)
+            Dim found = New ScannedImageMarkerFinder().FindMarkers(corrected, markers.TopLeft).BlackMarkers.Single()
+            Assert.Equal(markers.TopLeft.X, found.X, 0)
+            Assert.Equal(markers.TopLeft.Y, found.Y, 0)
+         End Using
+      End Using
+   End Sub
+
+   <Fact>
+   Public Sub ScanWithoutMarkers_ThrowsMarkerNotFound()
+      Using blank As New Bitmap(1275, 1754, Imaging.PixelFormat.Format24bppRgb)
+         blank.SetResolution(150, 150)
+         Using g = Graphics.FromImage(blank)
+            g.Clear(Color.White)
+         End Using
+         Dim calibration As New ScannerCalibration(New ScannerDevice(CalibrationDevice.ScannerLeft, ScannerType.FlatbedTopLeft), New ScannedImageMarkerFinder())
+         Assert.Throws(Of MarkerNotFoundException)(Sub() calibration.GenerateScannerCalibration(blank, A4, ExpectedMarkers()))
+      End Using
    End Sub
 
 End Class

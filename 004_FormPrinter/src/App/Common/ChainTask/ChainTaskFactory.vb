@@ -143,6 +143,26 @@ Public Module ChainTaskFactory
         End Function
     End Class
 
+    ''' <summary>
+    ''' Hands the single result of the inner task on as a sequence of one element, for links that
+    ''' collect the results of several inner calls (the groupings).
+    ''' </summary>
+    Private Class EnumerableTResult(Of TData, TArg, TResult)
+        Inherits ChainTaskLink(Of TData, TArg, IEnumerable(Of TResult), TData, TArg, TResult)
+
+        Public Sub New(inner As IChainTask(Of TData, TArg, TResult))
+            MyBase.New(inner)
+        End Sub
+
+        Public Overrides Function Perform(data As TData, arg As TArg) As IEnumerable(Of TResult)
+            Return {inner.Perform(data, arg)}
+        End Function
+    End Class
+
+    Public Function AsEnumerableResultAdapter(Of TData, TArg, TResult)(instanceToChange As IChainTask(Of TData, TArg, TResult)) As IChainTask(Of TData, TArg, IEnumerable(Of TResult))
+        Return New EnumerableTResult(Of TData, TArg, TResult)(instanceToChange)
+    End Function
+
     Public Function AsVoidResultAdapter(Of TData, TArg, TResult)(instanceToChange As IChainTask(Of TData, TArg, TResult)) As IChainTask(Of TData, TArg, VoidValue)
         Return New VoidTResult(Of TData, TArg, TResult)(instanceToChange)
     End Function

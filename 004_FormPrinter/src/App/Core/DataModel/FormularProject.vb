@@ -1071,6 +1071,19 @@ Namespace App.Core.DataModel
             End If
         End Sub
 
+        ''' <summary>
+        ''' Druckeinweisung des Seriendrucks bis Skriptversion 1.0 (Wert "MergeDruckeinweisung"); seit
+        ''' 1.5 durch <see cref="PrintPagesInStageMode"/> und <see cref="PrintRecordsInStageMode"/>
+        ''' ersetzt (Umrechnung in Conversion.ConvertFormularXML_10_To_15). Die Einstellungen merken
+        ''' sich noch den zuletzt gewählten Wert.
+        ''' </summary>
+        Public Enum Druckeinweisungsmodie
+            JedeSeiteUndJedenDatensatzBestätigen = 0
+            JedenDatensatzBestätigen = 1
+            NichtBestätigen = 2
+            NichtBestätigenOhneNachfrage = 3
+        End Enum
+
 #Region "Save"
 
         Public Function SaveGeneralConfigOnly(path As String) As IEnumerable(Of Warning)

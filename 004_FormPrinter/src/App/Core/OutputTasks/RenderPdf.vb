@@ -296,7 +296,7 @@ Namespace App.Core.OutputTasks
         ''' pixels as they are.
         ''' </summary>
         Private Shared Function ToXImage(image As Image) As XImage
-            Dim stream As New IO.MemoryStream()
+            Dim stream As New System.IO.MemoryStream()
             image.Save(stream, ImageFormat.Bmp)
             stream.Position = 0
             Return XImage.FromStream(stream)

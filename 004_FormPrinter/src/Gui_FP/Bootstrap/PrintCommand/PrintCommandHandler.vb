@@ -50,7 +50,9 @@ Namespace Gui_FP.Bootstrap.PrintCommand
                 Return ReturnCodeGeneralError
             End If
 
-            Dim parserResult As ParserResult(Of PrintOptions) = CommandLine.Parser.Default.ParseArguments(Of PrintOptions)(args)
+            ' With a single verb type the parser does not take "print" as the verb (commandlineparser
+            ' #384); a second type makes it read the verb.
+            Dim parserResult As ParserResult(Of Object) = CommandLine.Parser.Default.ParseArguments(Of PrintOptions, Object)(args)
 
             'Callbacks
             Return parserResult.MapResult(
@@ -75,7 +77,7 @@ Namespace Gui_FP.Bootstrap.PrintCommand
                 If Not ValidatePrinterName(options) Then Return ReturnCodeGeneralError
 
                 'Ausgabe vorbereiten und ausführen
-                CreateAndExecutePrintTask(options, formular, records, printRange)
+                If Not CreateAndExecutePrintTask(options, formular, records, printRange) Then Return ReturnCodeGeneralError
             Catch ex As AbortException
                 Return ReturnCodeAbort
             Catch ex As Exception
@@ -121,7 +123,10 @@ Namespace Gui_FP.Bootstrap.PrintCommand
             Return False
         End Function
 
-        Private Shared Sub CreateAndExecutePrintTask(options As PrintOptions, formular As FormularProject, records As IReadOnlyCollection(Of DataConnect.IRecord), printRange As Range(Of Int32))
+        ''' <summary>
+        ''' False when printing failed (the user has been told).
+        ''' </summary>
+        Private Shared Function CreateAndExecutePrintTask(options As PrintOptions, formular As FormularProject, records As IReadOnlyCollection(Of DataConnect.IRecord), printRange As Range(Of Int32)) As Boolean
             _Logger.Info("Beginne Druckvorgang")
             Try
                 Dim printTask As PrintTask
@@ -143,11 +148,11 @@ Namespace Gui_FP.Bootstrap.PrintCommand
                 printTask.PaperSourceName = options.PaperSource
                 printTask.ShowPrintPreview = options.ShowPrintPreview
                 printTask.KeepPrintPreviewOpenAfterPrint = options.KeepPrintPreviewOpen
-                printTask.ExecutePrintTask(records)
+                Return printTask.ExecutePrintTask(records)
             Finally
                 _Logger.Info("Druckvorgang beendet")
             End Try
-        End Sub
+        End Function
 
         Private Shared Function TryGetRecords(printRecordsArgument As String,
                          formular As FormularProject, ByRef records As IEnumerable(Of DataConnect.IRecord)) As Boolean

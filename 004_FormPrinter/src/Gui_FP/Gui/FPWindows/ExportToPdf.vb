@@ -179,20 +179,20 @@ Public Class ExportToPdf
 
             Context.Interactions.InformUser(
                     $"Das Schema der Datensatzvergabe muss den Platzhalter ""{DatensatznamePlatzhalter}"" enthalten.",
-                    Interactions.NotificationLevel.Warning)
+                    App.Common.Interactions.NotificationLevel.Warning)
 
             valid = False
 
         ElseIf unknownPlaceholderMatch.Success Then
 
-            Context.Interactions.InformUser($"Unbekannter Platzhalter ""{unknownPlaceholderMatch.Value}"".", Interactions.NotificationLevel.Warning)
+            Context.Interactions.InformUser($"Unbekannter Platzhalter ""{unknownPlaceholderMatch.Value}"".", App.Common.Interactions.NotificationLevel.Warning)
             valid = False
 
         ElseIf invalidFileChars.Any() Then
 
             Context.Interactions.InformUser(
                     $"Folgende Zeichen sind im Schema ungültige: {String.Join(" ", invalidFileChars.Select(Function(x) x.ToString()))}",
-                    Interactions.NotificationLevel.Warning)
+                    App.Common.Interactions.NotificationLevel.Warning)
             valid = False
 
         End If

@@ -50,6 +50,8 @@ Public Class PrintDialogView
         ' margin.
         NUP_CopyCount.Margin = New Padding(NUP_CopyCount.Margin.Left, (FPL_PrintLine.Height - NUP_CopyCount.Height) / 2, NUP_CopyCount.Margin.Right, 0)
         Me.Size = Me.Size.Intersect(Screen.GetWorkingArea(Me).Size)
+        ' The driver's own dialog is reached through winspool, which only Windows has.
+        LL_NativePrintDialog.Visible = Environment.OSVersion.Platform = PlatformID.Win32NT
         ' Fügen Sie alle Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
     End Sub
 

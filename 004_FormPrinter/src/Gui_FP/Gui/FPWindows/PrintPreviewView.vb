@@ -125,7 +125,7 @@ Namespace Gui_FP.Gui.FPWindows
 #Region "SetupZoomControlls"
 
         Private Sub Register_ZoomControls()
-            AddHandler ZC_Zoom.ValueChange, Sub(sender As Object, e As AdditionalControls.ZoomControl.ValueEventArgs)
+            AddHandler ZC_Zoom.ValueChange, Sub(sender As Object, e As AppWorkspace.AdditionalControls.ZoomControl.ValueEventArgs)
                                                 UpdateScaleFactor(e.NewValue)
                                             End Sub
 

@@ -33,7 +33,7 @@ Namespace Gui_FP.GuiLogic.OutputTasks
         Public Overrides Sub InitializePerform(allData As IEnumerable(Of IEnumerable(Of PageWithContent)))
             ' Distinct pages across all chunks, needed by InitializeModel. InitializePerform must
             ' run before Perform, because pages is Nothing until then.
-            pages = New List(Of AppWorkspace.AppWorkspace.AppWorkspacePage)(From a In allData.Flatten() Group By a.Page Into All() Select Page)
+            pages = New List(Of AppWorkspace.AppWorkspace.AppWorkspacePage)(From a In allData.Flatten() Group By a.Page Into Group Select Page)
             MyBase.InitializePerform(allData)
         End Sub
 
@@ -69,7 +69,7 @@ Namespace Gui_FP.GuiLogic.OutputTasks
             If printInStageDataProvider.PrintRecordsInStageConfiguration = PrintRecordsInStageMode.ConfirmEveryRecord Then
                 ' In ConfirmEveryRecord mode each chunk must carry exactly one distinct Content;
                 ' otherwise this throws.
-                If (From a In currentChunk Group By a.Content Into All()).IsSingle = False Then
+                If (From a In currentChunk Group By a.Content Into Group).IsSingle = False Then
                     Throw New InvalidOperationException("Die Bestätigung des Druckvorgangs soll für jeden Datensatz angezeigt werden; es wurde aber mehr als ein Datensatz übermittelt")
                 End If
 

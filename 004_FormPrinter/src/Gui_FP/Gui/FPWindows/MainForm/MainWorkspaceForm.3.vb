@@ -298,7 +298,7 @@ Partial Public NotInheritable Class MainWorkspaceForm
             Context.Config.Save_async()
             ' Opened projects start in Control mode, new ones in Edit mode.
             Context.Modus = SelectableControlBase.Modie.Default
-            AppWorkspace.Objects.SelectableObject.NavigateToFirstObj(Context.Formular.Pages)
+            FocusFirstControl(AWS_Main)
             Return True
         Catch ex As ObjectDisposedException
             Return False

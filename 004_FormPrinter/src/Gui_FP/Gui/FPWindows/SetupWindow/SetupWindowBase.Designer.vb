@@ -126,8 +126,6 @@ Partial Class SetupWindowBase
 		'SetupWindowBase
 		'
 		Me.AcceptButton = Me.BT_Weiter
-		Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.BackColor = System.Drawing.Color.White
 		Me.CancelButton = Me.BT_Abbrechen
 		Me.ClientSize = New System.Drawing.Size(614, 489)
