@@ -164,7 +164,7 @@ Public Class LicenseTests
       Assert.Equal("Professional", manager.EditionName)
       Assert.Equal(DemoLicense.MaxLicenseDays, DirectCast(manager.License, DemoLicense).RemainingDays)
       ' The start date is written on the first load.
-      Assert.NotNull(XElement.Load(config.DemoLicensePath).Attribute("StartDate"))
+      Assert.NotNull(XElement.Parse(File.ReadAllText(config.DemoLicensePath)).Attribute("StartDate"))
    End Sub
 
    <Fact>

@@ -274,7 +274,7 @@ Public Class ErrorReport
   ''' </summary>
   Private Shared Function FilterPath(Text As String) As String
     Dim ApplicationDir = My.Application.Info.DirectoryPath
-    Dim UserProfilDir = Environ("USERPROFILE")
+    Dim UserProfilDir = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
     Dim UserName = Environment.UserName
 
     Text = Text.Replace(projectPath, "[Projektpfad]")

@@ -147,8 +147,6 @@ Partial Class SetupWindowBase
         'SetupWindowBase
         '
         Me.AcceptButton = Me.BT_Weiter
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Window
         Me.CancelButton = Me.BT_Abbrechen
         Me.ClientSize = New System.Drawing.Size(717, 564)
