@@ -186,7 +186,7 @@ Public Module Context
 			' test one flag at a time.
 			If flag Mod 2 <> 0 And flag <> Modie.Edit Then Throw New InvalidOperationException("Es darf immer nur ein Flag zur Zeit gesetzt werden")
 
-			Return (Modus And flag) <> 0
+			Return (_Modus And flag) <> 0
 		End Get
 		Set(ByVal value As Boolean)
 			If value = Modus(flag) Then Exit Property
@@ -413,7 +413,14 @@ Public Module Context
 
 	Public Function GetFormPrinterProcessCount() As Integer
 		Dim processes() As Process = Process.GetProcesses
-		Dim mainInstanceCount = processes.Where(Function(p) p.ProcessName = AppTitle).Count
+		' A process that ends while the list is read has no name any more and is not counted.
+		Dim mainInstanceCount = processes.Where(Function(p)
+													Try
+														Return p.ProcessName = AppTitle
+													Catch ex As InvalidOperationException
+														Return False
+													End Try
+												End Function).Count
 		' The result is never below 1, even when no process name matches AppTitle.
 		Return Math.Max(mainInstanceCount, 1)
 	End Function

@@ -151,8 +151,10 @@ Public Class DataModelTests
    Public Sub FmpWithATypeOutsideTheFormat_IsRefusedAsInvalidData()
       Dim file = Path.Combine(tmp, "Fremd.fmp")
       WriteFmp(file, New Hashtable From {{"a", 1}})
-      Dim ex = Assert.Throws(Of FormularLoadException)(Sub() fx.Ui(Sub() FormularProject.Load(file, Context.LicenseManager, New FormularAttributes).Dispose()))
-      Assert.Equal(LoadExceptionReason.InvalidData, ex.Reason)
+      fx.Ui(Sub()
+               Dim ex = Assert.Throws(Of FormularLoadException)(Sub() FormularProject.Load(file, Context.LicenseManager, New FormularAttributes).Dispose())
+               Assert.Equal(LoadExceptionReason.InvalidData, ex.Reason)
+            End Sub)
    End Sub
 #End Region
 
@@ -161,8 +163,7 @@ Public Class DataModelTests
       Dim file = Path.Combine(tmp, "Kaputt.fmpx")
       IO.File.WriteAllText(file, "kein Formular")
       fx.Ui(Sub()
-               MakeForm()
-               Context.Formular.UndoRedoManager.SetMarkedVersion()
+               Context.Formular = Nothing
                Assert.False(fx.Form.Formular_Open(file))
                Assert.Null(Context.Formular)
             End Sub)

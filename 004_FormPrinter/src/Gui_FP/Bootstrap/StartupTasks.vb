@@ -47,7 +47,7 @@ Namespace Gui_FP.Bootstrap
                                                                   Catch ex As Exception
                                                                   End Try
 
-                                                                  Dim repo = log4net.LogManager.GetRepository(Reflection.Assembly.GetEntryAssembly())
+                                                                  Dim repo = log4net.LogManager.GetRepository(GetType(Context).Assembly) ' the repository the loggers of the program use
                                                                   Dim logFileConfig As String = "log4net.config"
                                                                   ' The config path is relative, so it resolves
                                                                   ' against the current working directory, not the

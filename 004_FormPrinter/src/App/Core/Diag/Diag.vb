@@ -21,7 +21,7 @@ Public NotInheritable Class Diag
         AppendLine(info, "Programmpfad", Function() ErrorReport.MaskPath(AppDomain.CurrentDomain.BaseDirectory))
         AppendLine(info, "Drucker", Function() config.PreferedPrinterName)
         AppendLine(info, "Scan-Schnittstelle", Function() config.UsedScanInterface?.ToString())
-        AppendLine(info, "Tabellenkalkulation", Function() config.UsedDataConnectSpreadsheet.ToString())
+        AppendLine(info, "Tabellenkalkulation", Function() If(config.UsedDataConnectSpreadsheet?.ToString(), "automatisch"))
         AppendLine(info, "Proxy", Function() If(config.UseDefaultProxy, "Standard", config.CustomProxy?.Address?.ToString()))
         Return info.ToString().TrimEnd()
     End Function

@@ -47,22 +47,28 @@ Namespace App.Core.OutputTasks
                 ' One parameter set is reused. Its single entry is replaced before each save step.
                 Dim ep As New EncoderParameters(1)
 
-                'Save first Page and init Multipage-Output
-                ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.MultiFrame))
-                ' MultiFrame on the first Save opens a multi-frame TIFF. Later frames are added
-                ' through SaveAdd on this same first image.
-                firstPage.Save(stream, tiffCodec, ep)
+                Try
+                    'Save first Page and init Multipage-Output
+                    ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.MultiFrame))
+                    ' MultiFrame on the first Save opens a multi-frame TIFF. Later frames are added
+                    ' through SaveAdd on this same first image.
+                    firstPage.Save(stream, tiffCodec, ep)
 
-                'Add all Frames to MultiPage-Document
-                ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.FrameDimensionPage))
-                For Each p In lstPages.Skip(1)
-                    ' Each further image becomes a new page, in data order.
-                    firstPage.SaveAdd(p, ep)
-                Next
+                    'Add all Frames to MultiPage-Document
+                    ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.FrameDimensionPage))
+                    For Each p In lstPages.Skip(1)
+                        ' Each further image becomes a new page, in data order.
+                        firstPage.SaveAdd(p, ep)
+                    Next
 
-                ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.Flush))
-                ' Flush completes the multi-frame file. Without it the TIFF is left unfinished.
-                firstPage.SaveAdd(ep)
+                    ep.Param(0) = New EncoderParameter(Encoder.SaveFlag, CLng(EncoderValue.Flush))
+                    ' Flush completes the multi-frame file. Without it the TIFF is left unfinished.
+                    firstPage.SaveAdd(ep)
+                Catch ex As NotImplementedException
+                    ' GDI+ without SaveAdd (libgdiplus): the file is written anew by LibTiff.
+                    stream.SetLength(0)
+                    WriteWithLibTiff(lstPages, stream)
+                End Try
 
                 'Release memory of all references Images
                 ReleaseImages(lstPages)
@@ -71,6 +77,56 @@ Namespace App.Core.OutputTasks
 
             Return Nothing
         End Function
+
+        ''' <summary>
+        ''' One TIFF page (RGB, LZW) per image, in order, with the images' resolution.
+        ''' </summary>
+        Private Shared Sub WriteWithLibTiff(images As IEnumerable(Of Image), stream As Stream)
+            Dim pageCount = images.Count
+            Dim tif = BitMiracle.LibTiff.Classic.Tiff.ClientOpen("MultiPageTiff", "w", stream, New BitMiracle.LibTiff.Classic.TiffStream())
+            For Each img In images
+                Using bmp As New Bitmap(img.Width, img.Height, PixelFormat.Format24bppRgb)
+                    bmp.SetResolution(img.HorizontalResolution, img.VerticalResolution)
+                    Using g = Graphics.FromImage(bmp)
+                        g.DrawImage(img, 0, 0, img.Width, img.Height)
+                    End Using
+                    With tif
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.IMAGEWIDTH, bmp.Width)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.IMAGELENGTH, bmp.Height)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.SAMPLESPERPIXEL, 3)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.BITSPERSAMPLE, 8)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.ORIENTATION, BitMiracle.LibTiff.Classic.Orientation.TOPLEFT)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.PLANARCONFIG, BitMiracle.LibTiff.Classic.PlanarConfig.CONTIG)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.PHOTOMETRIC, BitMiracle.LibTiff.Classic.Photometric.RGB)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.COMPRESSION, BitMiracle.LibTiff.Classic.Compression.LZW)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.ROWSPERSTRIP, bmp.Height)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.XRESOLUTION, bmp.HorizontalResolution)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.YRESOLUTION, bmp.VerticalResolution)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.RESOLUTIONUNIT, BitMiracle.LibTiff.Classic.ResUnit.INCH)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.SUBFILETYPE, BitMiracle.LibTiff.Classic.FileType.PAGE)
+                        .SetField(BitMiracle.LibTiff.Classic.TiffTag.PAGENUMBER, .CurrentDirectory(), pageCount)
+                    End With
+                    Dim data = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb)
+                    Try
+                        Dim row(bmp.Width * 3 - 1) As Byte
+                        For y = 0 To bmp.Height - 1
+                            Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, row, 0, row.Length)
+                            ' GDI+ keeps the pixels as BGR, TIFF as RGB.
+                            For x = 0 To row.Length - 1 Step 3
+                                Dim blue = row(x)
+                                row(x) = row(x + 2)
+                                row(x + 2) = blue
+                            Next
+                            tif.WriteScanline(row, y)
+                        Next
+                    Finally
+                        bmp.UnlockBits(data)
+                    End Try
+                    tif.WriteDirectory()
+                End Using
+            Next
+            tif.Flush()
+        End Sub
 
         ''' <summary>
         ''' Convert Data to a List of Render Images

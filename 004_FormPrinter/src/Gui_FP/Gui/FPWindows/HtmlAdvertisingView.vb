@@ -38,7 +38,8 @@ Public Class HtmlAdvertisingView
         ' Ready at once only when the browser already shows this non-null Url; otherwise
         ' DocumentCompleted sets it.
         _viewModel.IsReadyToShow = WB_AdvertisingBrowser.Url = _viewModel.Url AndAlso _viewModel.Url IsNot Nothing
-        WB_AdvertisingBrowser.Navigate(_viewModel.Url)
+        ' No URL yet (before PreloadUrl): the browser stays empty (Mono's browser fails on Nothing).
+        If _viewModel.Url IsNot Nothing Then WB_AdvertisingBrowser.Navigate(_viewModel.Url)
     End Sub
 
     Private Sub UpdateAdvertisingSize()

@@ -73,7 +73,8 @@ Public Class Launcher
 		' Wakes the thread out of WaitOne or Sleep with a ThreadInterruptedException, which ends
 		' its loop and disposes its buffer.
 		_animateThumbnailChangeThread.Interrupt()
-		MyBase.Dispose()
+		' Disposed is raised by Dispose itself, so disposing again from there would recurse.
+		If Not Disposing AndAlso Not IsDisposed Then MyBase.Dispose()
 	End Sub
 
 	Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, _

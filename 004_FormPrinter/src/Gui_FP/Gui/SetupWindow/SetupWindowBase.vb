@@ -180,6 +180,8 @@ Public Class SetupWindowBase
             _lTitle.Location = New Drawing.Point(67 * scaleFactor, 15 * scaleFactor)
         End If
 
+        ' Scales the form by its font (e.g. under Mono), the back button can reach into the title.
+        _lTitle.Left = Math.Max(_lTitle.Left, PB_Zurück.Right)
         _lTitle.Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right
         Try
             _lTitle.Font = New Font("Segoe UI", 9.75!, FontStyle.Regular, GraphicsUnit.Point, 0)

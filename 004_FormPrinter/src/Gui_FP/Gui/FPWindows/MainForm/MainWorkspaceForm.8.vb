@@ -566,10 +566,12 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         Private Sub UpdateTextBoxMaxLenth()
             Dim textBoxes = SelectedFocusedControls.OfType(Of SelTextBox)().ToArray()
             If textBoxes.Length = 0 Then Return
+            Dim limited As Boolean = CB_MaxLength.Checked
+            Dim maxLength As Integer = CInt(NUP_Zeichenbegrenzung.Value)
             Context.Formular.UndoRedoManager.OpenUndoContainer("Zeichenbegrenzung")
             Try
                 For Each tb In textBoxes
-                    tb.MaxLength = If(CB_MaxLength.Checked, If(NUP_Zeichenbegrenzung.Value > 0, CInt(NUP_Zeichenbegrenzung.Value), tb.LastMaxLength), 0)
+                    tb.MaxLength = If(limited, If(maxLength > 0, maxLength, tb.LastMaxLength), 0)
                 Next
             Finally
                 Context.Formular.UndoRedoManager.CloseUndoContainer()
@@ -584,10 +586,12 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             If FlagUpdateControlDependingFunctionality OrElse Context.Formular Is Nothing Then Return
             Dim pickers = SelectedFocusedControls.OfType(Of SelDateTimePicker)().ToArray()
             If pickers.Length = 0 Then Return
+            ' Der Text wird vorher gelesen: jede Änderung aktualisiert die Leiste (UndoRedoListChanged).
+            Dim newFormat As String = TB_DTP_Format.Text
             Context.Formular.UndoRedoManager.OpenUndoContainer("Datumsformat")
             Try
                 For Each dtp In pickers
-                    dtp.Format = TB_DTP_Format.Text
+                    dtp.Format = newFormat
                 Next
             Finally
                 Context.Formular.UndoRedoManager.CloseUndoContainer()
@@ -896,6 +900,8 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         Private Sub UndoRedoListChanged()
             UpdateUndoRedoButtons()
             CheckCanSaveChanges()
+            ' Während eines offenen Undo-Containers schreibt die Leiste noch in die Elemente.
+            If Context.Formular IsNot Nothing AndAlso Context.Formular.UndoRedoManager.UndoContainerIsOpen Then Return
             UpdateControlDependingFunctionality()
             UpdateRulerInfo()
         End Sub

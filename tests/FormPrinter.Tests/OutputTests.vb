@@ -1,0 +1,308 @@
+Imports System.Drawing.Imaging
+Imports FormPrinter.App.Common.Interactions
+Imports FormPrinter.App.Common.License
+Imports FormPrinter.App.Common.Print
+Imports FormPrinter.App.Common.Utils
+Imports FormPrinter.App.Core.Configuration
+Imports FormPrinter.App.Core.License
+Imports FormPrinter.App.Core.OutputTasks
+Imports FormPrinter.Gui_FP.Bootstrap.PrintCommand
+Imports FormPrinter.Gui_FP.Gui.FPWindows
+Imports FormPrinter.Gui_FP.Gui.SelControls.Controls
+Imports FormPrinter.Gui_FP.GuiLogic
+
+''' <summary>
+''' Output: print to the CUPS PDF printer (printed pages land as PDF files in ~/PDF), the preview,
+''' PDF and image export, the print command line behind the RemoteControl licence, page and record
+''' ranges. Reading the PDFs back uses poppler's pdfinfo and pdftotext.
+''' </summary>
+Public Class OutputTests
+   Implements IClassFixture(Of MainWindowFixture), IDisposable
+
+   Private Const PdfPrinter As String = "PDF"
+   Private ReadOnly fx As MainWindowFixture
+   Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath(), "fp-output-" & Guid.NewGuid().ToString("N"))
+   Private ReadOnly cupsPdfFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+
+   Public Sub New(fixture As MainWindowFixture)
+      fx = fixture
+      Directory.CreateDirectory(tmp)
+      fx.Ui(Sub()
+               If Context.PaperSizeService Is Nothing Then
+                  Context.PaperSizeService = New PaperSizeService(New SystemPaperSizeConfigurator(New SystemPaperSizeCoreService(), Context.Config))
+               End If
+               ' The PDF printer has no paper of the form's exact size; where the form sits on the
+               ' paper is known, so no alignment question comes up.
+               Context.Config.PrinterPaperAlign(PdfPrinter) = Settings.PaperAligns.Center
+            End Sub)
+   End Sub
+
+   Public Sub Dispose() Implements IDisposable.Dispose
+      fx.Ui(Sub()
+               Context.Formular = Nothing
+               Context.LicenseManager.SetLicense(DemoLicense.CreateForEdition(Editions.ProfessionalEdition))
+            End Sub)
+      Directory.Delete(tmp, True)
+   End Sub
+
+   ''' <summary>Two pages with a template (blue box at the top left) and "Mustermann" on page 1.</summary>
+   Private Sub MakeTwoPageForm()
+      Dim page = fx.NewFormularWithPage()
+      page.BackgroundImage = Template()
+      fx.DropNewElement(Of SelTextBox)().Text = "Mustermann"
+      Dim second As New AppWorkspace.AppWorkspace.AppWorkspacePage(Context.Formular.Format, Context.CanvasMargin)
+      second.BackgroundImage = Template()
+      Context.Formular.Pages.Add(second)
+   End Sub
+
+   Private Shared Function Template() As Bitmap
+      Dim bg As New Bitmap(200, 280)
+      Using g = Graphics.FromImage(bg)
+         g.Clear(Color.White)
+         g.FillRectangle(Brushes.Blue, 0, 0, 100, 60)
+      End Using
+      Return bg
+   End Function
+
+   Private Function CupsPdfs() As HashSet(Of String)
+      Directory.CreateDirectory(cupsPdfFolder)
+      Return New HashSet(Of String)(Directory.GetFiles(cupsPdfFolder, "*.pdf"))
+   End Function
+
+   ''' <summary>The PDF that cups-pdf wrote after before was taken, once it is complete.</summary>
+   Private Function WaitForNewCupsPdf(before As HashSet(Of String)) As String
+      Dim deadline = DateTime.Now.AddSeconds(60)
+      Do
+         Dim added = CupsPdfs().Except(before).FirstOrDefault()
+         If added IsNot Nothing AndAlso PdfPageCount(added) > 0 Then Return added
+         Threading.Thread.Sleep(500)
+      Loop While DateTime.Now < deadline
+      Throw New TimeoutException("Der CUPS-PDF-Drucker hat keine PDF-Datei geschrieben")
+   End Function
+
+   Private Shared Function RunTool(tool As String, args As String) As String
+      Dim info As New ProcessStartInfo(tool, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+      Using p = Process.Start(info)
+         Dim output = p.StandardOutput.ReadToEnd()
+         p.WaitForExit()
+         Return output
+      End Using
+   End Function
+
+   Private Shared Function PdfPageCount(file As String) As Integer
+      Dim line = RunTool("pdfinfo", """" & file & """").Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith("Pages:"))
+      Return If(line Is Nothing, 0, CInt(line.Substring(6).Trim()))
+   End Function
+
+   Private Shared Function PdfText(file As String) As String
+      Return RunTool("pdftotext", """" & file & """ -")
+   End Function
+
+#Region "Print"
+   <Fact>
+   Public Sub TwoPageForm_PrintedToTheCupsPdfPrinter_ComesOutAsTwoPages()
+      Dim before = CupsPdfs()
+      fx.Ui(Sub()
+               MakeTwoPageForm()
+               Dim task = PrintTask.CreateSimplePrintTask(Context.Formular)
+               task.PrinterName = PdfPrinter
+               task.ShowPrintOptimizationAfterPrint = False
+               Assert.True(task.ExecutePrintTask(Nothing))
+            End Sub)
+      Dim printed = WaitForNewCupsPdf(before)
+      Assert.Equal(2, PdfPageCount(printed))
+      Assert.Contains("Mustermann", PdfText(printed))
+   End Sub
+
+   <Fact>
+   Public Sub PrintPreview_ShowsEachPage_AndPrintsFromIt()
+      Dim before = CupsPdfs()
+      Dim pageCount = -1
+      Dim templatePixel As Color
+      fx.Ui(Sub()
+               MakeTwoPageForm()
+               Dim task = PrintTask.CreateSimplePrintTask(Context.Formular)
+               task.PrinterName = PdfPrinter
+               task.ShowPrintOptimizationAfterPrint = False
+               task.ShowPrintPreview = True
+               ' Looks at the preview once it is shown, draws its first page, then prints from it.
+               Dim inspector As New Timer With {.Interval = 50}
+               AddHandler inspector.Tick,
+                  Sub()
+                     Dim view = Application.OpenForms.OfType(Of PrintPreviewView)().FirstOrDefault(Function(v) v.Visible)
+                     If view Is Nothing Then Return
+                     inspector.Stop()
+                     pageCount = view.PC_Preview.Pages.Count
+                     Dim firstPage = view.PC_Preview.Pages(0)
+                     Using bmp As New Bitmap(firstPage.CanvasSize.Width, firstPage.CanvasSize.Height)
+                        Using g = Graphics.FromImage(bmp)
+                           view.PC_Preview.Renderer.Invoke(g, firstPage)
+                        End Using
+                        templatePixel = bmp.GetPixel(10, 10)
+                     End Using
+                     view.B_Print.PerformClick()
+                  End Sub
+               inspector.Start()
+               Try
+                  Assert.True(task.ExecutePrintTask(Nothing))
+               Finally
+                  inspector.Dispose()
+               End Try
+            End Sub)
+      Assert.Equal(2, pageCount)
+      Assert.True(templatePixel.B > 180 AndAlso templatePixel.R < 80, "Schablone in der Vorschau: " & templatePixel.ToString())
+      Assert.Equal(2, PdfPageCount(WaitForNewCupsPdf(before)))
+   End Sub
+#End Region
+
+#Region "Export"
+   <Fact>
+   Public Sub PdfExport_HoldsEveryPage_TheFieldText_AndTheDemoNotice()
+      Dim file = Path.Combine(tmp, "Formular.pdf")
+      fx.Ui(Sub()
+               MakeTwoPageForm()
+               Dim export = PdfExportTask.CreateForExportPdfAllDataInOneFile(file)
+               Assert.True(export.ExecuteExportTask(Context.Formular.Pages, Nothing))
+            End Sub)
+      Assert.Equal(2, PdfPageCount(file))
+      Dim text = PdfText(file)
+      Assert.Contains("Mustermann", text)
+      ' The program runs the export as the demo of the needed edition: the notice is on the page.
+      Assert.Contains("FormPrinter Demo", text)
+   End Sub
+
+   <Fact>
+   Public Sub ImageExport_OnePngPerPageAt300Dpi_AndOneTiffWithAllPages()
+      Dim canvas As Size
+      fx.Ui(Sub()
+               MakeTwoPageForm()
+               canvas = Context.Formular.Pages(0).CanvasSize
+               Assert.True(ImageExportTask.CreateImageExport(Path.Combine(tmp, "Bild.png"), ImageFormat.Png).ExecuteExportTask(Context.Formular.Pages, Nothing))
+               Dim tiff = ImageExportTask.CreateImageExport(Path.Combine(tmp, "Bild.tif"), ImageFormat.Tiff)
+               tiff.Grouping = GroupingBehaviour.OneFileForAll
+               Assert.True(tiff.ExecuteExportTask(Context.Formular.Pages, Nothing))
+            End Sub)
+
+      Dim pngs = Directory.GetFiles(tmp, "*.png").OrderBy(Function(f) f).ToArray()
+      Assert.Equal({"Bild (1).png", "Bild (2).png"}, pngs.Select(Function(f) Path.GetFileName(f)))
+      Using png As New Bitmap(pngs(0))
+         Assert.Equal(300, CInt(png.HorizontalResolution))
+         ' The canvas is in hundredths of an inch.
+         Assert.Equal(canvas.Width * 3, png.Width)
+         Dim px = png.GetPixel(15, 15)
+         Assert.True(px.B > 180 AndAlso px.R < 80, "Schablone im Bild: " & px.ToString())
+      End Using
+
+      Using tif = BitMiracle.LibTiff.Classic.Tiff.Open(Path.Combine(tmp, "Bild.tif"), "r")
+         Assert.Equal(2, CInt(tif.NumberOfDirectories()))
+      End Using
+   End Sub
+#End Region
+
+#Region "Print command"
+   Private Class RecordingInteractions
+      Implements IUserInteractions
+
+      Public ReadOnly Messages As New List(Of String)
+
+      Public Sub InformUser(msg As String, level As NotificationLevel) Implements IUserInteractions.InformUser
+         Messages.Add(msg)
+      End Sub
+
+      Public Function InformUserWithAbort(msg As String, level As NotificationLevel) As Boolean Implements IUserInteractions.InformUserWithAbort
+         Messages.Add(msg)
+         Return False
+      End Function
+
+      Public Function AskUser(question As String, Optional level As NotificationLevel = NotificationLevel.Normal) As Boolean Implements IUserInteractions.AskUser
+         Messages.Add(question)
+         Return False
+      End Function
+
+      Public Function AskUserWithAbort(question As String, level As NotificationLevel) As Object Implements IUserInteractions.AskUserWithAbort
+         Messages.Add(question)
+         Return False
+      End Function
+
+      Public Sub RequestUserToRetry(msg As String, level As NotificationLevel) Implements IUserInteractions.RequestUserToRetry
+         Messages.Add(msg)
+      End Sub
+   End Class
+
+   ''' <summary>Runs "FormPrinter print …" for a saved two-page form, with the given edition.</summary>
+   Private Function RunPrintCommand(edition As Edition, interactions As RecordingInteractions, ParamArray options As String()) As Integer
+      Dim file = Path.Combine(tmp, "Druck.fmpx")
+      Dim exitCode As Integer
+      fx.Ui(Sub()
+               MakeTwoPageForm()
+               Context.Formular.Save(file)
+               Context.Formular = Nothing
+               Context.LicenseManager.SetLicense(DemoLicense.CreateForEdition(edition))
+               Dim before = Context.Interactions
+               Context.Interactions = interactions
+               Try
+                  Dim args = {"print"}.Concat(options.Select(Function(o) o.Replace("{form}", file))).ToArray()
+                  exitCode = New PrintCommandHandler(Context.LicenseManager).HandlePrintCommand(args)
+               Finally
+                  Context.Interactions = before
+               End Try
+            End Sub)
+      Return exitCode
+   End Function
+
+   <Fact>
+   Public Sub PrintCommand_PrintsTheForm_OnlyWithTheRemoteControlLicence()
+      Dim refused As New RecordingInteractions()
+      Assert.Equal(-1, RunPrintCommand(Editions.ProfessionalEdition, refused, "--path", "{form}", "--printer-name", PdfPrinter))
+      Assert.Contains(refused.Messages, Function(m) m.Contains("andere Edition"))
+
+      Dim before = CupsPdfs()
+      Dim granted As New RecordingInteractions()
+      Assert.Equal(0, RunPrintCommand(Editions.BusinessEdition, granted, "--path", "{form}", "--printer-name", PdfPrinter, "--print-range", "2"))
+      Assert.Empty(granted.Messages)
+      Assert.Equal(1, PdfPageCount(WaitForNewCupsPdf(before)))
+   End Sub
+
+   <Theory>
+   <InlineData("--printer-name", "GibtEsNicht", "nicht gefunden")>
+   <InlineData("--print-range", "2-3", "zwischen 1 und 2")>
+   <InlineData("--print-records", "1", "DataConnect")>
+   <InlineData("--paper-source", "", "Startparameter")>
+   Public Sub PrintCommand_WrongArguments_AnswerMinusOne(optionName As String, value As String, expectedMessagePart As String)
+      Dim interactions As New RecordingInteractions()
+      Dim options = If(value = "", {"--path", "{form}", optionName}, {"--path", "{form}", optionName, value})
+      Assert.Equal(-1, RunPrintCommand(Editions.BusinessEdition, interactions, options))
+      Assert.Contains(interactions.Messages, Function(m) m.Contains(expectedMessagePart))
+   End Sub
+
+   <Fact>
+   Public Sub PrintCommand_WithoutPath_IsAParseError()
+      Dim interactions As New RecordingInteractions()
+      Assert.Equal(-1, RunPrintCommand(Editions.BusinessEdition, interactions, "--printer-name", PdfPrinter))
+      Assert.Contains(interactions.Messages, Function(m) m.Contains("Startparameter") AndAlso m.Contains("path"))
+   End Sub
+#End Region
+
+#Region "Ranges"
+   <Fact>
+   Public Sub RecordList_ResolvesNumbersAndRanges_InTheirOrder()
+      Assert.Equal({1, 3, 4, 5, 3}, RangeResolver.ParseAndResolveRanges("1, 3-5,3"))
+      Assert.Empty(RangeResolver.ParseAndResolveRanges(""))
+      Assert.Throws(Of FormatException)(Function() RangeResolver.ParseAndResolveRanges("1,x"))
+   End Sub
+
+   <Fact>
+   Public Sub PageRange_IsANumberOrAForwardRange()
+      Dim range = RangeResolver.ParseRange(" 2 - 4 ")
+      Assert.Equal(2, range.LowerBound)
+      Assert.Equal(4, range.UpperBound)
+      Assert.Equal(3, RangeResolver.ParseRange("3").UpperBound)
+
+      Dim parsed As Range(Of Integer) = Nothing
+      Assert.False(RangeResolver.TryParseRange("4-2", parsed))
+      Assert.False(RangeResolver.TryParseRange("2-", parsed))
+      Assert.False(RangeResolver.TryParseRange("-1", parsed))
+   End Sub
+#End Region
+
+End Class
