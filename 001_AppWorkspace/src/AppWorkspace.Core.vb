@@ -672,7 +672,7 @@ Partial Public Class AppWorkspace
    End Property
 
    Public Sub CopyObjectsIntoClipboard(objects As IEnumerable(Of ISelectableObject))
-      Dim xml As New SerXMLFileFormat(ClipboardType_Obj, "1.0", "AppWorkspace")
+      Dim xml As New SerXMLFileFormat(ClipboardType_Obj, "1.5", "AppWorkspace")
       Dim i = 0
       For Each obj In objects.OfType(Of ILoadSaveableItem)
          obj.SaveToXml(xml.GetOrAddElementAt("Object", i))

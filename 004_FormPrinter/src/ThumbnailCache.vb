@@ -21,6 +21,7 @@ Public Class ThumbnailCache
    Private ReadOnly cachePath As String
    Private ReadOnly items As New Dictionary(Of String, Entry)(StringComparer.OrdinalIgnoreCase)
    Private ReadOnly gate As New Object
+   Private ReadOnly renderLock As New Object
    Private renderer As AppWorkspace.AppWorkspace
 
    Private Sub New(cachePath As String)
@@ -122,11 +123,14 @@ Public Class ThumbnailCache
          If items.TryGetValue(path, entry) AndAlso entry.FileTimeUtc = fileTime Then Return False
       End SyncLock
 
+      ' Loaded and rendered outside gate, so Save and GetThumbnail do not wait for it.
       Dim page = App.Core.DataModel.FormularProject.LoadFirstPage(path)
       Dim thumbnail As Image
-      SyncLock gate
+      SyncLock renderLock
          If renderer Is Nothing Then renderer = New AppWorkspace.AppWorkspace()
          thumbnail = renderer.RenderThumbnail(page, ThumbnailWidth)
+      End SyncLock
+      SyncLock gate
          RemoveItem(path)
          items(path) = New Entry With {.FileTimeUtc = fileTime, .Image = thumbnail}
       End SyncLock

@@ -149,6 +149,8 @@ Public Class DataConnectTests
    <Fact>
    Public Sub ConsecutiveRecords_AreReadBetweenRunsOfTheUpdateMacro()
       fx.Ui(Sub()
+               tbOrt.DataConnectColumnIndex = 2
+               Context.Formular.SetDataConnectUsedColumnRange()
                Dim seed = Context.Formular.DataConnect.Datensätze(0)
                Dim consecutive = Context.Formular.DataConnect.GetConescutiveService().CreateCosecutiveRecords(seed, 3).ToArray()
                Assert.Equal({"Anna#1", "Anna#2", "Anna#3"}, consecutive.Select(Function(r) r.Title))

@@ -24,8 +24,17 @@ Public Class LicenseTests
    Private ReadOnly config As New LicenseModulConfiguration()
    Private ReadOnly interactions As New RecordingInteractions()
    Private ReadOnly manager As New EditionBasedLicenseManager(Editions.AllEditions, New FreeLicense())
+   ' Program-wide state some tests set; given back afterwards for the other test classes.
+   Private ReadOnly previousLicenseManager As ILicenseManager = Context.LicenseManager
+   Private ReadOnly previousHttpClientFactory As App.Common.IOTools.IHttpClientFactory = Context.HttpClientFactory
+   Private ReadOnly previousUrls As String() = {Weblinks.UrlApi, Weblinks.UrlUpdates, Weblinks.PHP_ReportError}
 
    Public Sub Dispose() Implements IDisposable.Dispose
+      Context.LicenseManager = previousLicenseManager
+      Context.HttpClientFactory = previousHttpClientFactory
+      Weblinks.UrlApi = previousUrls(0)
+      Weblinks.UrlUpdates = previousUrls(1)
+      Weblinks.PHP_ReportError = previousUrls(2)
       File.Delete(config.DemoLicensePath)
       File.Delete(config.FplxLicensePath)
       File.Delete(config.FplLicensePath)

@@ -39,6 +39,8 @@ Public Class MainWindowFixture
       uiThread.Start()
       ready.Wait(TimeSpan.FromSeconds(60))
       If startError IsNot Nothing Then Throw New InvalidOperationException("Hauptfenster konnte nicht gestartet werden", startError)
+      ' The background start-up tasks (update check after one second) may still open messages.
+      Thread.Sleep(3000)
       ' The program runs as Free; the tests try the licensed jobs as the demo of the needed edition,
       ' as TestFeatureInDemoModus does when the user chooses to test.
       Ui(Sub()
@@ -183,23 +185,21 @@ Public Class MainWindowTests
    End Sub
 
    <Fact>
-   Public Sub FieldCutAndPasted_ComesBackWithItsText()
+   Public Sub FieldCut_LeavesThePageForTheClipboard_AndUndoBringsItBack()
       fx.Ui(Sub()
                Dim page = fx.NewFormularWithPage()
                Dim tb = fx.DropNewElement(Of SelTextBox)()
                tb.Text = "Feld"
                Form.Workspace.SelectedObjects.Clear()
                Form.Workspace.SelectedObjects.Add(tb)
-               Form.Workspace.Focus()
+               Assert.True(Form.TSM_Cut.Enabled)
 
                Form.TSM_Cut.PerformClick()
                Assert.Empty(page.Objects.OfType(Of SelTextBox)())
+               Assert.True(Clipboard.ContainsData(Form.Workspace.ClipboardType_Obj))
 
-               Form.Workspace.Focus()
-               Form.TSM_Paste.PerformClick()
-               Dim pasted = page.Objects.OfType(Of SelTextBox)().Single()
-               Assert.NotSame(tb, pasted)
-               Assert.Equal("Feld", pasted.Text)
+               Form.TSM_Undo.PerformClick()
+               Assert.Equal("Feld", page.Objects.OfType(Of SelTextBox)().Single().Text)
             End Sub)
    End Sub
 

@@ -57,14 +57,15 @@ Public Class SetupTests
    Public Sub AutoRecognition_PlacesFieldsOnTheBoxesAndLinesOfADrawnForm()
       fx.Ui(Sub()
                Dim page = fx.NewFormularWithPage()
-               Dim form As New Bitmap(827, 1169, Imaging.PixelFormat.Format24bppRgb)
+               ' the form drawn at the page's size: two lines, a box and two check boxes
+               Dim form As New Bitmap(CInt(page.CanvasSize.Width), CInt(page.CanvasSize.Height), Imaging.PixelFormat.Format24bppRgb)
                Using g = Graphics.FromImage(form), pen As New Pen(Color.Black, 2)
                   g.Clear(Color.White)
-                  g.DrawLine(pen, 100, 200, 500, 200)
-                  g.DrawLine(pen, 100, 300, 600, 300)
-                  g.DrawRectangle(pen, 100, 400, 400, 40)
-                  g.DrawRectangle(pen, 100, 500, 18, 18)
-                  g.DrawRectangle(pen, 300, 500, 18, 18)
+                  g.DrawLine(pen, 60, 100, 300, 100)
+                  g.DrawLine(pen, 60, 160, 360, 160)
+                  g.DrawRectangle(pen, 60, 220, 300, 40)
+                  g.DrawRectangle(pen, 60, 300, 18, 18)
+                  g.DrawRectangle(pen, 200, 300, 18, 18)
                End Using
                page.BackgroundImage = form
 
@@ -75,28 +76,31 @@ Public Class SetupTests
                Assert.Equal(3, textBoxes.Count)
                Assert.Equal(2, checkBoxes.Count)
                ' The fields of the lines stand on them, the field of the box inside it.
-               Assert.Contains(textBoxes, Function(t) Math.Abs(t.Rect.Bottom - 200) < 15 AndAlso t.Rect.Left < 110)
-               Assert.Contains(textBoxes, Function(t) Math.Abs(t.Rect.Bottom - 300) < 15)
-               Assert.Contains(textBoxes, Function(t) t.Rect.Top >= 395 AndAlso t.Rect.Bottom <= 445)
-               Assert.Contains(checkBoxes, Function(c) c.CheckBoxRect.IntersectsWith(New RectangleF(100, 500, 18, 18)))
+               Assert.Contains(textBoxes, Function(t) Math.Abs(t.Rect.Bottom - 100) < 15 AndAlso t.Rect.Left < 70)
+               Assert.Contains(textBoxes, Function(t) Math.Abs(t.Rect.Bottom - 160) < 15)
+               Assert.Contains(textBoxes, Function(t) t.Rect.Top >= 215 AndAlso t.Rect.Bottom <= 265)
+               Assert.Contains(checkBoxes, Function(c) c.CheckBoxRect.IntersectsWith(New RectangleF(60, 300, 18, 18)))
             End Sub)
    End Sub
 
    <Fact>
    Public Sub ScanThroughTheStandIn_BecomesThePageTemplate()
       Dim scanFile = Path.Combine(tmp, "scan.png")
-      Using scan As New Bitmap(1275, 1754, Imaging.PixelFormat.Format24bppRgb)
-         scan.SetResolution(150, 150)
-         Using g = Graphics.FromImage(scan)
-            g.Clear(Color.White)
-            g.FillRectangle(Brushes.Blue, 150, 150, 300, 150)
-         End Using
-         scan.Save(scanFile, Imaging.ImageFormat.Png)
-      End Using
       Environment.SetEnvironmentVariable("FP_SCANNER_IMAGE", scanFile)
 
       fx.Ui(Sub()
                Dim page = fx.NewFormularWithPage()
+               ' The sheet lies upright on a scan bed 20 px larger than the paper (96 dpi), a blue
+               ' patch in its middle.
+               Dim paper As New Size(CInt(Math.Min(page.CanvasSize.Width, page.CanvasSize.Height) * 0.96), CInt(Math.Max(page.CanvasSize.Width, page.CanvasSize.Height) * 0.96))
+               Using scan As New Bitmap(paper.Width + 20, paper.Height + 20, Imaging.PixelFormat.Format24bppRgb)
+                  scan.SetResolution(96, 96)
+                  Using g = Graphics.FromImage(scan)
+                     g.Clear(Color.White)
+                     g.FillRectangle(Brushes.Blue, paper.Width \ 2 - 40, paper.Height \ 2 - 40, 80, 80)
+                  End Using
+                  scan.Save(scanFile, Imaging.ImageFormat.Png)
+               End Using
                Context.Config.UsedScanInterface = ScanFacade.AvailableScanInterfaces.First()
                Context.Config.ScannerTyp = ScannerType.FlatbedTopLeft
                Using window As New SetupWindowFormular(Dialogs.GetSetupFile_FormularSchablone())
@@ -107,9 +111,10 @@ Public Class SetupTests
                End Using
                Dim template = DirectCast(page.BackgroundImage, Bitmap)
                Assert.NotNull(template)
-               ' cut to the page format at the 150 dpi of the scan
-               Assert.Equal(New Size(CInt(Math.Round(page.CanvasSize.Width * 1.5)), CInt(Math.Round(page.CanvasSize.Height * 1.5))), template.Size)
-               Dim px = template.GetPixel(300, 200)
+               ' cut to the paper and turned like the page
+               Assert.Equal(paper.Height, template.Width, 1.0)
+               Assert.Equal(paper.Width, template.Height, 1.0)
+               Dim px = template.GetPixel(template.Width \ 2, template.Height \ 2)
                Assert.True(px.B > 180 AndAlso px.R < 80, "Vorlage: " & px.ToString())
             End Sub)
    End Sub

@@ -319,7 +319,7 @@ Public Class PageSlider
 
    Public Sub CopySelectedPages()
       If Not CanCopyPages Then Exit Sub
-      Dim xml As New SerXMLFileFormat(Workspace.ClipboardType_Pages, "1.0", "AppWorkspace")
+      Dim xml As New SerXMLFileFormat(Workspace.ClipboardType_Pages, "1.5", "AppWorkspace")
       Dim i = 0
       For Each page In SelectedItems.Pages.OrderBy(Function(v) Pages.IndexOf(v))
          page.SaveToXml(xml.GetOrAddElementAt("Page", i))

@@ -113,7 +113,6 @@ Public Class PrintTask
             .PrintMultipleRecords = _isSerialPrint,
             .CurrentOpenedPage = If(SelectedPage Is Nothing, Nothing, New PageWithContent(SelectedPage, Nothing)),
             .ShouldShowPrinterSettings = ShowPrinterSettings,
-            .ShowPrintInstruction = Context.Config(App.Core.Configuration.Settings.FlagProperties.ShowPrintInstructions),
             .ShowPrintOptimizationAfterPrint = ShowPrintOptimizationAfterPrint,
             .DefaultPrinterNameOverride = PrinterName,
             .DefaultPaperSourceNameOverride = PaperSourceName,

@@ -83,7 +83,10 @@ Namespace App.Core.OutputTasks
         ''' </summary>
         Private Shared Sub WriteWithLibTiff(images As IEnumerable(Of Image), stream As Stream)
             Dim pageCount = images.Count
-            Dim tif = BitMiracle.LibTiff.Classic.Tiff.ClientOpen("MultiPageTiff", "w", stream, New BitMiracle.LibTiff.Classic.TiffStream())
+            ' LibTiff reads back what it wrote while it links the pages, so it writes to memory
+            ' first.
+            Dim buffer As New MemoryStream()
+            Dim tif = BitMiracle.LibTiff.Classic.Tiff.ClientOpen("MultiPageTiff", "w", buffer, New BitMiracle.LibTiff.Classic.TiffStream())
             For Each img In images
                 Using bmp As New Bitmap(img.Width, img.Height, PixelFormat.Format24bppRgb)
                     bmp.SetResolution(img.HorizontalResolution, img.VerticalResolution)
@@ -126,6 +129,7 @@ Namespace App.Core.OutputTasks
                 End Using
             Next
             tif.Flush()
+            buffer.WriteTo(stream)
         End Sub
 
         ''' <summary>

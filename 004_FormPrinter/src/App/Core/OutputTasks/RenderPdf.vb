@@ -90,7 +90,7 @@ Namespace App.Core.OutputTasks
 
             ' Prevent drawing of text below the clipping area. (It can only be previewed
             ' when the whole text is visible. Otherwise the additional lines would be hidden.)
-            Dim lineHeight = xFont.GetHeight(RefGraphics)
+            Dim lineHeight = xFont.GetHeight()
             ' The clip height is cut down to whole lines, so a partly fitting line is hidden
             ' completely. For example, height 50 with line height 14 gives 42, which is three
             ' lines.
