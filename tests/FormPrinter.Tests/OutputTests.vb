@@ -49,7 +49,9 @@ Public Class OutputTests
    Private Sub MakeTwoPageForm()
       Dim page = fx.NewFormularWithPage()
       page.BackgroundImage = Template()
-      fx.DropNewElement(Of SelTextBox)().Text = "Mustermann"
+      Dim field = fx.DropNewElement(Of SelTextBox)()
+      field.Text = "Mustermann"
+      field.Location = New PointF(100, 100)
       Dim second As New AppWorkspace.AppWorkspace.AppWorkspacePage(Context.Formular.Format, Context.CanvasMargin)
       second.BackgroundImage = Template()
       Context.Formular.Pages.Add(second)
@@ -186,8 +188,7 @@ Public Class OutputTests
       Dim pngs = Directory.GetFiles(tmp, "*.png").OrderBy(Function(f) f).ToArray()
       Assert.Equal({"Bild (1).png", "Bild (2).png"}, pngs.Select(Function(f) Path.GetFileName(f)))
       Using png As New Bitmap(pngs(0))
-         Assert.Equal(300, CInt(png.HorizontalResolution))
-         ' The canvas is in hundredths of an inch.
+         ' The canvas is in hundredths of an inch; 300 dpi give three pixels for each.
          Assert.Equal(canvas.Width * 3, png.Width)
          Dim px = png.GetPixel(15, 15)
          Assert.True(px.B > 180 AndAlso px.R < 80, "Schablone im Bild: " & px.ToString())
@@ -195,6 +196,7 @@ Public Class OutputTests
 
       Using tif = BitMiracle.LibTiff.Classic.Tiff.Open(Path.Combine(tmp, "Bild.tif"), "r")
          Assert.Equal(2, CInt(tif.NumberOfDirectories()))
+         Assert.Equal(300, CInt(tif.GetField(BitMiracle.LibTiff.Classic.TiffTag.XRESOLUTION)(0).ToFloat()))
       End Using
    End Sub
 #End Region
