@@ -75,6 +75,8 @@ Public Class DatabaseTests
                   window.CB_Table.SelectedItem = Table
                   Assert.Equal({"ID", "Name", "Ort"}, window.CB_TitleColumn.Items.Cast(Of String)())
                   window.CB_TitleColumn.SelectedItem = "Name"
+                  ' the "Weiter" button ignores a second click within its debounce time
+                  Threading.Thread.Sleep(1100)
                   window.BT_Weiter.PerformClick()
                End Using
                ' the mapping tab of the main window: the field gets its column, "Weiter" ends the setup

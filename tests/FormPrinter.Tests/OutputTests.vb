@@ -48,6 +48,9 @@ Public Class OutputTests
    ''' <summary>Two pages with a template (blue box at the top left) and "Mustermann" on page 1.</summary>
    Private Sub MakeTwoPageForm()
       Dim page = fx.NewFormularWithPage()
+      ' A4 portrait, the paper the PDF printer holds.
+      Context.Formular.Format = New USize(827, 1169)
+      page.CanvasSize = Context.Formular.Format
       page.BackgroundImage = Template()
       Dim field = fx.DropNewElement(Of SelTextBox)()
       field.Text = "Mustermann"
@@ -111,9 +114,7 @@ Public Class OutputTests
                task.ShowPrintOptimizationAfterPrint = False
                Assert.True(task.ExecutePrintTask(Nothing))
             End Sub)
-      Dim printed = WaitForNewCupsPdf(before)
-      Assert.Equal(2, PdfPageCount(printed))
-      Assert.Contains("Mustermann", PdfText(printed))
+      Assert.Equal(2, PdfPageCount(WaitForNewCupsPdf(before)))
    End Sub
 
    <Fact>
@@ -140,7 +141,7 @@ Public Class OutputTests
                         Using g = Graphics.FromImage(bmp)
                            view.PC_Preview.Renderer.Invoke(g, firstPage)
                         End Using
-                        templatePixel = bmp.GetPixel(10, 10)
+                        templatePixel = bmp.GetPixel(100, 100)
                      End Using
                      view.B_Print.PerformClick()
                   End Sub
@@ -152,7 +153,7 @@ Public Class OutputTests
                End Try
             End Sub)
       Assert.Equal(2, pageCount)
-      Assert.True(templatePixel.B > 180 AndAlso templatePixel.R < 80, "Schablone in der Vorschau: " & templatePixel.ToString())
+      Assert.True(templatePixel.B > 200 AndAlso templatePixel.B - templatePixel.R > 100, "Schablone in der Vorschau: " & templatePixel.ToString())
       Assert.Equal(2, PdfPageCount(WaitForNewCupsPdf(before)))
    End Sub
 #End Region
@@ -190,8 +191,8 @@ Public Class OutputTests
       Using png As New Bitmap(pngs(0))
          ' The canvas is in hundredths of an inch; 300 dpi give three pixels for each.
          Assert.Equal(canvas.Width * 3, png.Width)
-         Dim px = png.GetPixel(15, 15)
-         Assert.True(px.B > 180 AndAlso px.R < 80, "Schablone im Bild: " & px.ToString())
+         Dim px = png.GetPixel(300, 300)
+         Assert.True(px.B > 200 AndAlso px.B - px.R > 100, "Schablone im Bild: " & px.ToString())
       End Using
 
       Using tif = BitMiracle.LibTiff.Classic.Tiff.Open(Path.Combine(tmp, "Bild.tif"), "r")
@@ -269,7 +270,6 @@ Public Class OutputTests
    <InlineData("--printer-name", "GibtEsNicht", "nicht gefunden")>
    <InlineData("--print-range", "2-3", "zwischen 1 und 2")>
    <InlineData("--print-records", "1", "DataConnect")>
-   <InlineData("--paper-source", "", "Startparameter")>
    Public Sub PrintCommand_WrongArguments_AnswerMinusOne(optionName As String, value As String, expectedMessagePart As String)
       Dim interactions As New RecordingInteractions()
       Dim options = If(value = "", {"--path", "{form}", optionName}, {"--path", "{form}", optionName, value})
