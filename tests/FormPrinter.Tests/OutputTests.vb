@@ -114,7 +114,9 @@ Public Class OutputTests
                task.ShowPrintOptimizationAfterPrint = False
                Assert.True(task.ExecutePrintTask(Nothing))
             End Sub)
-      Assert.Equal(2, PdfPageCount(WaitForNewCupsPdf(before)))
+      Dim printed = WaitForNewCupsPdf(before)
+      Assert.Equal(2, PdfPageCount(printed))
+      Assert.Contains("Mustermann", PdfText(printed))
    End Sub
 
    <Fact>
@@ -122,18 +124,30 @@ Public Class OutputTests
       Dim before = CupsPdfs()
       Dim pageCount = -1
       Dim templatePixel As Color
-      fx.Ui(Sub()
+      Dim err As Exception = Nothing
+      ' Not through fx.Ui: its dialog closer would race the inspector and close the preview.
+      fx.Form.Invoke(
+         Sub()
+            Try
                MakeTwoPageForm()
                Dim task = PrintTask.CreateSimplePrintTask(Context.Formular)
                task.PrinterName = PdfPrinter
                task.ShowPrintOptimizationAfterPrint = False
                task.ShowPrintPreview = True
-               ' Looks at the preview once it is shown, draws its first page, then prints from it.
+               ' Looks at the preview once it is shown, draws its first page, then prints from it;
+               ' cancels it if it does not come up ready.
+               Dim deadline = DateTime.Now.AddSeconds(30)
                Dim inspector As New Timer With {.Interval = 50}
                AddHandler inspector.Tick,
                   Sub()
                      Dim view = Application.OpenForms.OfType(Of PrintPreviewView)().FirstOrDefault(Function(v) v.Visible)
-                     If view Is Nothing Then Return
+                     If view Is Nothing OrElse Not view.B_Print.Enabled Then
+                        If DateTime.Now > deadline Then
+                           inspector.Stop()
+                           view?.B_AbortOrClose.PerformClick()
+                        End If
+                        Return
+                     End If
                      inspector.Stop()
                      pageCount = view.PC_Preview.Pages.Count
                      Dim firstPage = view.PC_Preview.Pages(0)
@@ -151,7 +165,11 @@ Public Class OutputTests
                Finally
                   inspector.Dispose()
                End Try
-            End Sub)
+            Catch ex As Exception
+               err = ex
+            End Try
+         End Sub)
+      If err IsNot Nothing Then Throw New Exception(err.Message, err)
       Assert.Equal(2, pageCount)
       Assert.True(templatePixel.B > 200 AndAlso templatePixel.B - templatePixel.R > 100, "Schablone in der Vorschau: " & templatePixel.ToString())
       Assert.Equal(2, PdfPageCount(WaitForNewCupsPdf(before)))

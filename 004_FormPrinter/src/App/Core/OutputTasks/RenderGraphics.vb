@@ -1,4 +1,4 @@
-Imports System.Drawing
+﻿Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Imports FormPrinter.App.Common
@@ -92,7 +92,16 @@ Namespace App.Core.OutputTasks
 
             ' Unlike the PDF renderer, there is no 2-unit shift, no trimming and no zero-size
             ' fallback here. The text and rectangle are used exactly as given.
+            NoClipWithoutVisibleBounds(sFormat)
             RefGraphics.DrawString(s, font, GetBrush(foreColor), layoutRectangle, sFormat)
+        End Sub
+
+        ''' <summary>
+        ''' Mono's printer Graphics (libgdiplus) has no visible bounds, and text clipped to its
+        ''' layout rectangle there comes out empty: such a Graphics draws the text unclipped.
+        ''' </summary>
+        Private Sub NoClipWithoutVisibleBounds(sFormat As StringFormat)
+            If RefGraphics.VisibleClipBounds.IsEmpty Then sFormat.FormatFlags = sFormat.FormatFlags Or StringFormatFlags.NoClip
         End Sub
 
         ''' <summary>
@@ -127,7 +136,7 @@ Namespace App.Core.OutputTasks
             ' Each character is centred in its own cell, so narrow and wide glyphs share the same
             ' pitch.
             sFormat.Alignment = StringAlignment.Center
-
+            NoClipWithoutVisibleBounds(sFormat)
 
             Dim brush As SolidBrush = GetBrush(foreColor)
             For Each c As Char In s
