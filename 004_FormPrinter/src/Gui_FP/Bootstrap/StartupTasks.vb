@@ -251,8 +251,8 @@ Namespace Gui_FP.Bootstrap
             builder.Perform("loadConfig", loadConfigAndConfigureErrorReporting).After("deleteLocalTmpFiles").SkipOnFailure()
             builder.Perform("initializeGlobalContext", resolveGlobalContextIndependendInstances).After("registerIoC_Container", "loadConfig")
             ' License loading needs the container and the config, and it may end the process. See
-            ' initializeLicenseManager.
-            builder.Perform("initializeLicenseManager", initializeLicenseManager).After("registerIoC_Container", "loadConfig")
+            ' initializeLicenseManager. Its dialogs (demo notification, activation) await on the GUI thread.
+            builder.Perform("initializeLicenseManager", initializeLicenseManager).After("registerIoC_Container", "loadConfig").StaThreadOnly()
             builder.Perform("setMainFormAsOwnerForm", setMainFormAsOwnerForm).After("registerIoC_Container", "mainFormCreate")
             ' Up to three tasks of this group may run in parallel, so tasks that share state must
             ' be linked with After.
