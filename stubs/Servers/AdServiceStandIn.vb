@@ -15,6 +15,7 @@ Namespace Servers
       Public Function GetCampaignPage(id As String) As String
          Return "<!DOCTYPE html><html><head><meta charset=""utf-8""></head><body>" &
                 $"<h1>FormPrinter</h1><p>Kampagne {Web.HttpUtility.HtmlEncode(id)} (Platzhalter des Werbedienstes).</p>" &
+                $"<a href=""Application:command=1&closeAdvertisingWindow=1&url={baseUrl}forms/Formular.fmpx"">Formular öffnen</a> " &
                 "<a href=""Application:command=2&closeAdvertisingWindow=1&goal=gelesen"">Schließen</a></body></html>"
       End Function
    End Class

@@ -183,8 +183,11 @@ Public Class DataModelTests
       End Using
 
       Using server As New FormServerStandIn(FreePort(), served)
+         ' The link of a campaign page, as the ad window hands it on.
          Dim service As New OpenFormularServiceImpl(fx.Form, New HttpClientFactory(Context.Config))
-         service.OpenFormularFromWeb(server.FormsUrl & "Web.zip").Wait(TimeSpan.FromSeconds(30))
+         Dim link = App.Core.Advertising.ApplicationLinkClickEventArgs.Parse("command=1&closeAdvertisingWindow=1&url=" & server.FormsUrl & "Web.zip")
+         Dim viewModel As New App.Core.Advertising.HtmlAdvertisingViewModel(service, Context.Interactions)
+         viewModel.HandleApplicationEvent(link).Wait(TimeSpan.FromSeconds(30))
       End Using
 
       fx.Ui(Sub()

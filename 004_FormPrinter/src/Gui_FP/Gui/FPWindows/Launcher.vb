@@ -419,7 +419,8 @@ Public Class Launcher
 								 New Single() {0, 0, 0, alpha, 0},
 								 New Single() {0, 0, 0, 0, 1}})
 			imageAttributes.SetColorMatrix(newColorMatrix)
-			bmp.SetResolution(image.HorizontalResolution, image.VerticalResolution)
+			' libgdiplus gives new bitmaps a resolution of 0, which SetResolution refuses.
+			If image.HorizontalResolution > 0 Then bmp.SetResolution(image.HorizontalResolution, image.VerticalResolution)
 
 			Using g As Graphics = Graphics.FromImage(bmp)
 				g.DrawImage(image, New Rectangle(0, 0, bmp.Width, bmp.Height), 0, 0, image.Width, image.Height, GraphicsUnit.Pixel, imageAttributes)
