@@ -588,7 +588,10 @@ Public Class Updates
             End Try
 
             Try
-                Me.Invoke(Sub() Dispose())
+                ' Closed, not only disposed: Mono enables the main window again only when the modal
+                ' dialog closes. The version is not skipped (FormClosing disposes it).
+                _closeWithoutOk = False
+                Me.Invoke(Sub() Close())
             Catch
             End Try
         End Try
