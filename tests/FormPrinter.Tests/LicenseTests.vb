@@ -278,9 +278,11 @@ Public Class LicenseTests
       Using server = StartServer()
          Weblinks.PHP_ReportError = server.BaseUrl & "report/error"
          Context.LicenseManager = manager
-         ErrorReport.ReportTarget = New NetworkReportTarget()
+         ' The appender as log4net.config sets it up (<target value="Network"/>); the crash handler logs FATAL "AppCrash".
+         Dim appender As New ErrorReportAppender With {.Target = "Network"}
+         appender.ActivateOptions()
          Try
-            Assert.True(ErrorReport.SendCriticalError(New InvalidOperationException("Testfehler"), Environment.StackTrace))
+            appender.DoAppend(New log4net.Core.LoggingEvent(GetType(LicenseTests), Nothing, "AppCrash", log4net.Core.Level.Fatal, "AppCrash", New InvalidOperationException("Testfehler")))
          Finally
             ErrorReport.ReportTarget = New NoReportTarget()
          End Try
