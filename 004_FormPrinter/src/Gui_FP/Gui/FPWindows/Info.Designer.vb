@@ -254,7 +254,7 @@ Partial Class Info
         Me.AcceptButton = Me.B_close
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.AutoSize = True
+        Me.AutoSize = False
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.ClientSize = New System.Drawing.Size(619, 363)
         Me.Controls.Add(Me.LL_FreePik)
