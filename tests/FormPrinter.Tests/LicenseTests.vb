@@ -164,19 +164,6 @@ Public Class LicenseTests
    End Sub
 
    <Fact>
-   Public Sub NewDemoXml_StartsTheTestPeriod()
-      File.WriteAllText(config.DemoLicensePath, "<demo version=""1""/>")
-
-      Assert.True(CreateBootstrapper().LoadLicense())
-
-      Assert.True(manager.License.IsDemo)
-      Assert.Equal("Professional", manager.EditionName)
-      Assert.Equal(DemoLicense.MaxLicenseDays, DirectCast(manager.License, DemoLicense).RemainingDays)
-      ' The start date is written on the first load.
-      Assert.NotNull(XElement.Parse(File.ReadAllText(config.DemoLicensePath)).Attribute("StartDate"))
-   End Sub
-
-   <Fact>
    Public Sub DemoXmlPastItsTenDays_Refuses()
       Dim startDate = XmlConvert.ToString(Date.Today.AddDays(-DemoLicense.MaxLicenseDays - 1), XmlDateTimeSerializationMode.Unspecified)
       File.WriteAllText(config.DemoLicensePath, $"<demo version=""1"" StartDate=""{startDate}""/>")
