@@ -133,9 +133,14 @@ Public Class MainWindowTests
                Dim tb = fx.DropNewElement(Of SelTextBox)()
                Assert.Single(page.Objects.OfType(Of SelTextBox)())
 
-               ' Typing happens in the form's fill mode, in the field's own text box.
+               ' Typing happens in the form's fill mode, in the field's own text box: a click on it
+               ' focuses it (and the field keeps the focus), the keys write its text.
                Context.Modus(SelectableControlBase.Modie.Edit) = False
-               DirectCast(tb, SelectableControl).RefControl.Text = "Hallo"
+               Dim box = DirectCast(tb, SelectableControl).RefControl
+               box.Focus()
+               Assert.True(tb.Focused)
+               Assert.True(box.Focused)
+               box.Text = "Hallo"
                tb.Focused = False
                Assert.Equal("Hallo", tb.Text)
 
@@ -148,6 +153,26 @@ Public Class MainWindowTests
                Form.TSM_Undo.PerformClick()
                Form.TSM_Undo.PerformClick()
                Assert.Empty(page.Objects.OfType(Of SelTextBox)())
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub ToolboxEntry_ClickedThenPageClicked_PlacesTheField()
+      fx.Ui(Sub()
+               Dim page = fx.NewFormularWithPage()
+               Dim list = Form.LB_newElement
+               Dim entryPoint = list.GetItemRectangle(0).Location + New Size(5, 5)
+               ' Hovering selects the entry under the mouse, the click arms it, the click on the page places it.
+               MainWindowFixture.RaiseProtected(list, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, entryPoint.X, entryPoint.Y, 0))
+               MainWindowFixture.RaiseProtected(list, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, entryPoint.X, entryPoint.Y, 0))
+               MainWindowFixture.RaiseProtected(list, "OnClick", EventArgs.Empty)
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 50, 50, 0))
+               Dim placed = page.Objects.OfType(Of SelectableControlBase)().Single()
+               Assert.IsType(DirectCast(list.Items(0), MainWorkspaceForm.SelControlToolboxEntry).ElementType, placed)
+
+               ' Placing by click is one-shot: the next click on the page adds nothing.
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 80, 80, 0))
+               Assert.Single(page.Objects.OfType(Of SelectableControlBase)())
             End Sub)
    End Sub
 
@@ -181,6 +206,19 @@ Public Class MainWindowTests
 
                Form.TSM_Undo.PerformClick()
                Assert.Equal(2, Context.Formular.Pages.Count)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub PageCopiedAndPasted_InThePageSlider_CarriesItsFields()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               fx.DropNewElement(Of SelTextBox)().Text = "Seite 1"
+               Form.TSM_PS_Kopieren.PerformClick()
+               Form.TSM_PS_Einfügen.PerformClick()
+               Assert.Equal(2, Context.Formular.Pages.Count)
+               Assert.Equal("Seite 1", Context.Formular.Pages(1).Objects.OfType(Of SelTextBox)().Single().Text)
+               Assert.NotSame(Context.Formular.Pages(0).Objects(0), Context.Formular.Pages(1).Objects(0))
             End Sub)
    End Sub
 
@@ -258,6 +296,64 @@ Public Class MainWindowTests
 
                Context.ScaleFactor = 10
                Assert.Equal(Context.ZoomRange.UpperBound, Form.Workspace.LogicScaleFactor)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub ZoomDialog_AndFitToWindow_SetTheScaleFactor()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Context.ScaleFactor = 1
+               ' The user picks 50 % in the dialog and confirms.
+               Dim answer As New System.Windows.Forms.Timer With {.Interval = 50}
+               AddHandler answer.Tick,
+                  Sub()
+                     For Each dialog In Application.OpenForms.OfType(Of Gui_FP.Gui.FPWindows.Zoom)().ToArray()
+                        answer.Stop()
+                        dialog.RB_50.Checked = True
+                        dialog.DialogResult = DialogResult.OK
+                     Next
+                  End Sub
+               answer.Start()
+               Form.TSM_Zoom.PerformClick()
+               answer.Dispose()
+               Assert.Equal(0.5F, Context.ScaleFactor)
+               Assert.Equal("50 %", Form.l_Zoom.Text)
+
+               Form.B_AutoAdjustZoom.PerformClick()
+               Assert.Equal(Form.Workspace.CalculateOptimalScaleFactor(), Context.ScaleFactor)
+               Assert.NotEqual(0.5F, Context.ScaleFactor)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub ResetContent_ReturnsFieldsToTheirSavedText_InOneUndoStep()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim first = fx.DropNewElement(Of SelTextBox)()
+               Dim second = fx.DropNewElement(Of SelTextBox)()
+               first.Text = "eins"
+               second.Text = "zwei"
+               Form.TSM_ResetContent.PerformClick()
+               Assert.Equal("", first.Text)
+               Assert.Equal("", second.Text)
+               Form.TSM_Undo.PerformClick()
+               Assert.Equal("eins", first.Text)
+               Assert.Equal("zwei", second.Text)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub Exit_WithUnsavedChanges_AsksAndCancelKeepsTheWindow()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               fx.DropNewElement(Of SelCheckBox)()
+               ' The question "save the changes?" is answered with Cancel (the fixture cancels every
+               ' dialog): the window stays open with the form as it was.
+               Form.TSM_Exit.PerformClick()
+               Assert.False(Form.IsDisposed)
+               Assert.True(Form.Visible)
+               Assert.Single(Context.Formular.Pages(0).Objects)
             End Sub)
    End Sub
 

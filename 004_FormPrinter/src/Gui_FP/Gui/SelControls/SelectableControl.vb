@@ -419,12 +419,22 @@ Namespace Gui_FP.Gui.SelControls
             Return action
         End Function
 
+        Private enteringControl As Boolean
+
         Private Sub ControlEnter(sender As Object, e As System.EventArgs)
-            ' No focus is taken while FlagChangeZoomFlag is set.
-            Focused = Not FlagChangeZoomFlag
+            ' No focus is taken while FlagChangeZoomFlag is set. Setting Focused gives the
+            ' workspace the focus first (then the control again); the Leave raised on the way must
+            ' not drop the focus being set here.
+            enteringControl = True
+            Try
+                Focused = Not FlagChangeZoomFlag
+            Finally
+                enteringControl = False
+            End Try
         End Sub
 
         Private Sub ControlLeave(sender As Object, e As System.EventArgs)
+            If enteringControl Then Return
             ' After Leave the item stays focused only if it was focused and is in NotUserWriteable
             ' mode.
             Focused = Focused AndAlso Me(Modie.ConfigDataConnectRelation)

@@ -76,6 +76,8 @@ Partial Public NotInheritable Class MainWorkspaceForm
 		InitializeComponent()
 		PGH_LeftBar.DisplayPanelIndex = 0
 		PS_PageSlider = New PageSlider(AWS_Main, Max_PageSlider_Width) With {.Dock = DockStyle.Fill, .Parent = SC_Pages_Workspace.Panel1}
+		' Eine Spalte: Mono bricht das mitwachsende Panel sonst an seiner aktuellen Höhe um
+		FLP_ElementProperties.WrapContents = False
 		KeyPreview = True
 	End Sub
 

@@ -7,11 +7,17 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         ''' <summary>
         ''' Eintrag der Liste "Neue Elemente": ein SelControl-Typ mit Titel, Symbol und Beschreibung.
         ''' </summary>
-        Public Structure SelControlToolboxEntry
+        Public Class SelControlToolboxEntry
             Private ReadOnly _title As String
             Private ReadOnly _elementType As Type
             Private ReadOnly _icon As Image
             Private ReadOnly _description As String
+
+            ''' <summary>
+            ''' Leerer Eintrag (kein Element gewählt).
+            ''' </summary>
+            Public Sub New()
+            End Sub
 
             Public Sub New(title As String, elementType As Type, icon As Image, Optional description As String = "")
                 _title = title
@@ -60,10 +66,10 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             End Function
 
             ''' <summary>
-            ''' Gleich sind Einträge desselben Element-Typs.
+            ''' Gleich sind Einträge desselben Element-Typs; Nothing gleicht dem leeren Eintrag.
             ''' </summary>
             Public Shared Operator =(a As SelControlToolboxEntry, b As SelControlToolboxEntry) As Boolean
-                Return a.ElementType Is b.ElementType
+                Return If(a Is Nothing, Nothing, a.ElementType) Is If(b Is Nothing, Nothing, b.ElementType)
             End Operator
 
             Public Shared Operator <>(a As SelControlToolboxEntry, b As SelControlToolboxEntry) As Boolean
@@ -77,7 +83,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             Public Overrides Function GetHashCode() As Integer
                 Return If(_elementType Is Nothing, 0, _elementType.GetHashCode())
             End Function
-        End Structure
+        End Class
 
         Private Enum NEAT_Tab As Integer
             None = -1

@@ -300,6 +300,8 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             For Each entry In ToolboxEntries()
                 If allowed.Contains(entry.ElementType) Then LB_newElement.Items.Add(entry)
             Next
+            ' Die Liste zeigt alle Einträge ohne Bildlaufleiste
+            LB_newElement.Height = LB_newElement.ItemHeight * LB_newElement.Items.Count
         End Sub
 
         Private Shared Function ToolboxEntries() As SelControlToolboxEntry()

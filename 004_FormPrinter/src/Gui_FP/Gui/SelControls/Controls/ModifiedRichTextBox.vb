@@ -715,8 +715,9 @@ Public Class ModifiedRichTextBox
             End Select
             curRtf = curRtf.Insert(idx + 5, insert)
             ' If this assignment raises TextChanged, EnsureTextAlignIsNotBroken finds the inserted
-            ' word and does not set the alignment again.
-            Rtf = curRtf
+            ' word and does not set the alignment again. Unchanged RTF is not written back: Mono
+            ' reads the closing \par as one more (empty) line.
+            If curRtf <> Rtf Then Rtf = curRtf
         End Set
     End Property
 
