@@ -55,6 +55,7 @@ Public Class OutputTests
       Dim field = fx.DropNewElement(Of SelTextBox)()
       field.Text = "Mustermann"
       field.Location = New PointF(100, 100)
+      field.Width = 200
       Dim second As New AppWorkspace.AppWorkspace.AppWorkspacePage(Context.Formular.Format, Context.CanvasMargin)
       second.BackgroundImage = Template()
       Context.Formular.Pages.Add(second)
@@ -211,6 +212,11 @@ Public Class OutputTests
          Assert.Equal(canvas.Width * 3, png.Width)
          Dim px = png.GetPixel(300, 300)
          Assert.True(px.B > 200 AndAlso px.B - px.R > 100, "Schablone im Bild: " & px.ToString())
+         ' The template's blue box ends at 4.1 inches: beyond it the page is white.
+         Assert.Equal(Color.White.ToArgb(), png.GetPixel(1500, 300).ToArgb())
+         ' The field's text (at one inch) is dark on the blue box.
+         Dim fieldPixels = From x In Enumerable.Range(300, 240) From y In Enumerable.Range(300, 60) Select png.GetPixel(x, y)
+         Assert.Contains(fieldPixels, Function(c) c.B < 100)
       End Using
 
       Using tif = BitMiracle.LibTiff.Classic.Tiff.Open(Path.Combine(tmp, "Bild.tif"), "r")

@@ -48,8 +48,15 @@ Namespace App.Common.Utils
             Dim g As Graphics = Graphics.FromImage(img)
             ' Page unit of one hundredth of an inch: 850 means 8.5 inches. The caller owns and
             ' disposes the returned Graphics.
-            g.PageUnit = GraphicsUnit.Inch
-            g.PageScale = 0.01F
+            If Type.GetType("Mono.Runtime") Is Nothing Then
+                g.PageUnit = GraphicsUnit.Inch
+                g.PageScale = 0.01F
+            Else
+                ' libgdiplus ignores PageScale and places text in pixels whatever the page unit:
+                ' there the hundredths of an inch are a world scale on pixels.
+                g.PageUnit = GraphicsUnit.Pixel
+                g.ScaleTransform(img.HorizontalResolution / 100.0F, img.VerticalResolution / 100.0F)
+            End If
             Return g
         End Function
 

@@ -1,4 +1,4 @@
-﻿Imports System.Drawing
+Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Imports FormPrinter.App.Common
@@ -92,16 +92,31 @@ Namespace App.Core.OutputTasks
 
             ' Unlike the PDF renderer, there is no 2-unit shift, no trimming and no zero-size
             ' fallback here. The text and rectangle are used exactly as given.
-            NoClipWithoutVisibleBounds(sFormat)
-            RefGraphics.DrawString(s, font, GetBrush(foreColor), layoutRectangle, sFormat)
+            DrawStringOnPage(s, font, GetBrush(foreColor), layoutRectangle, sFormat)
         End Sub
 
         ''' <summary>
-        ''' Mono's printer Graphics (libgdiplus) has no visible bounds, and text clipped to its
-        ''' layout rectangle there comes out empty: such a Graphics draws the text unclipped.
+        ''' Mono's printer Graphics (libgdiplus, told by its empty visible bounds) places text in
+        ''' points whatever the page unit, while shapes and the clip follow the page unit: text
+        ''' lands outside its layout rectangle and is clipped away. There the text is drawn with
+        ''' the page unit Point, the transform scaled to points and the font enlarged to match.
         ''' </summary>
-        Private Sub NoClipWithoutVisibleBounds(sFormat As StringFormat)
-            If RefGraphics.VisibleClipBounds.IsEmpty Then sFormat.FormatFlags = sFormat.FormatFlags Or StringFormatFlags.NoClip
+        Private Sub DrawStringOnPage(s As String, font As Font, brush As Brush, layoutRectangle As RectangleF, sFormat As StringFormat)
+            If Not RefGraphics.VisibleClipBounds.IsEmpty OrElse RefGraphics.PageUnit <> GraphicsUnit.Display Then
+                RefGraphics.DrawString(s, font, brush, layoutRectangle, sFormat)
+                Return
+            End If
+            Const PointsPerDisplayUnit = 72.0F / 100.0F
+            Dim transform = RefGraphics.Transform
+            Dim pointTransform = transform.Clone()
+            pointTransform.Scale(PointsPerDisplayUnit, PointsPerDisplayUnit, MatrixOrder.Append)
+            RefGraphics.PageUnit = GraphicsUnit.Point
+            RefGraphics.Transform = pointTransform
+            Using pointFont As New Font(font.FontFamily, font.SizeInPoints / PointsPerDisplayUnit, font.Style, GraphicsUnit.Point)
+                RefGraphics.DrawString(s, pointFont, brush, layoutRectangle, sFormat)
+            End Using
+            RefGraphics.PageUnit = GraphicsUnit.Display
+            RefGraphics.Transform = transform
         End Sub
 
         ''' <summary>
@@ -136,12 +151,12 @@ Namespace App.Core.OutputTasks
             ' Each character is centred in its own cell, so narrow and wide glyphs share the same
             ' pitch.
             sFormat.Alignment = StringAlignment.Center
-            NoClipWithoutVisibleBounds(sFormat)
+
 
             Dim brush As SolidBrush = GetBrush(foreColor)
             For Each c As Char In s
                 Dim charRect = New RectangleF(xPos, rect.Y, charWidth, rect.Height)
-                Me._RefGraphics.DrawString(c, font, brush, charRect, sFormat)
+                DrawStringOnPage(c, font, brush, charRect, sFormat)
                 xPos += +charWidth
             Next
         End Sub

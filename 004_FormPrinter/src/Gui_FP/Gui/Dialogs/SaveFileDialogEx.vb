@@ -39,7 +39,7 @@ Namespace Gui_FP.Gui.Dialogs
             .Text = Title, .FormBorderStyle = FormBorderStyle.FixedDialog, .MaximizeBox = False, .MinimizeBox = False,
             .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterParent, .AutoSize = True,
             .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Padding = New Padding(10)}
-            Dim layout As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True, .Dock = DockStyle.Fill}
+            Dim layout As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True}
             Dim ok As New Button With {.Text = "Speichern", .DialogResult = DialogResult.OK}
             Dim cancel As New Button With {.Text = "Abbrechen", .DialogResult = DialogResult.Cancel}
             Dim buttons As New FlowLayoutPanel With {.AutoSize = True}
