@@ -7,6 +7,7 @@ Namespace App.Core.Calibration
   ''' einen Papiereinzug und eine Papiergröße. Die Matrix bezieht sich auf die Hochformat-Lage des
   ''' Papiers in 1/100 Zoll; für Querformat wird sie in die gedrehten Koordinaten umgerechnet.
   ''' </summary>
+  <Serializable>
   Public Class CalibrationMatrix
 
     Public ReadOnly Property PrinterName As String
