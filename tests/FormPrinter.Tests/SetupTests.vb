@@ -53,6 +53,22 @@ Public Class SetupTests
             End Sub)
    End Sub
 
+   ''' <summary>
+   ''' The correction of the print-result optimisation is stored in the form as one undo step.
+   ''' </summary>
+   <Fact>
+   Public Sub PrintResultOptimization_CorrectionStoredInTheForm_AndUndone()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim formular = Context.Formular
+               formular.Calibrations.SetCalibration(New CalibrationMatrix("PDF", "Tray", formular.Format, New Single() {1, 0, 0, 1, -4, 2}, False))
+               Assert.Equal(-4, formular.Calibrations.GetCalibrationForPrinter("PDF", "Tray", formular.Format).Elements(4))
+
+               formular.UndoRedoManager.Undo(1)
+               Assert.True(formular.Calibrations.GetCalibrationForPrinter("PDF", "Tray", formular.Format).IsIdentity)
+            End Sub)
+   End Sub
+
    <Fact>
    Public Sub AutoRecognition_PlacesFieldsOnTheBoxesAndLinesOfADrawnForm()
       fx.Ui(Sub()

@@ -86,8 +86,15 @@ Namespace App.Common.Filesystem
                 ' A process matches on its process name compared with the application title. The
                 ' current process counts too.
                 For Each p As Process In Process.GetProcesses
+                    ' A process that ends while the list is read has no name any more.
+                    Dim name As String
+                    Try
+                        name = p.ProcessName
+                    Catch ex As InvalidOperationException
+                        Continue For
+                    End Try
 
-                    If p.ProcessName = Global.FormPrinter.My.Application.Info.Title Then
+                    If name = Global.FormPrinter.My.Application.Info.Title Then
                         If CountOfMyAppInstance < 1 Then
                             CountOfMyAppInstance += 1
                         Else
