@@ -15,7 +15,7 @@ Public Class Bridge32Service
     ''' <summary>
     ''' Set once when the type is initialized. The helper must sit in the application directory.
     ''' </summary>
-    Private Shared ReadOnly _Bridge32Path As String = Global.FormPrinter.My.Application.Info.DirectoryPath & "\FPHelper32.exe"
+    Private Shared ReadOnly _Bridge32Path As String = Path.Combine(Global.FormPrinter.My.Application.Info.DirectoryPath, "FPHelper32.exe")
 
     Public Shared ReadOnly Property Bridge32FileName As String
         Get
