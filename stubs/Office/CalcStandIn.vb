@@ -62,7 +62,7 @@ Namespace Stubs.Office
          Dim hidden = args IsNot Nothing AndAlso args.OfType(Of CalcStruct.PropertyValue).Any(Function(p) p.Name = "Hidden" AndAlso CBool(p.Value))
          Dim book As StandInWorkbook
          If url = "private:factory/scalc" Then
-            book = New StandInWorkbook()
+            book = StandInWorkbook.CreateNew("Unbenannt")
          Else
             book = New StandInWorkbook(Uri.UnescapeDataString(url.Substring("file:///".Length)))
          End If

@@ -31,7 +31,8 @@ Namespace Stubs.Office
       Friend ReadOnly Items As New List(Of ExcelWorkbook)
 
       Public Function Add() As ExcelWorkbook
-         Dim wb = New ExcelWorkbook(New StandInWorkbook(), "Mappe" & (Items.Count + 1))
+         Dim book = StandInWorkbook.CreateNew("Mappe" & (Items.Count + 1))
+         Dim wb = New ExcelWorkbook(book, IO.Path.GetFileName(book.Path))
          Items.Add(wb)
          Return wb
       End Function

@@ -13,12 +13,24 @@ Namespace Stubs.Office
       Public Property Path As String
       Public Property Visible As Boolean = True
 
-      ''' <summary>new workbook with one sheet "Tabelle1"</summary>
-      Public Sub New()
-         Book = New XLWorkbook()
-         Book.Worksheets.Add("Tabelle1")
-         Path = ""
-      End Sub
+      ''' <summary>
+      ''' new workbook with one sheet "Tabelle1". There is no spreadsheet window where the user could save
+      ''' it, so it is stored at once as name.xlsx (name2.xlsx, ... if taken) in the user's documents folder.
+      ''' </summary>
+      Public Shared Function CreateNew(name As String) As StandInWorkbook
+         Dim folder = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+         Dim filePath = System.IO.Path.Combine(folder, name & ".xlsx")
+         Dim n = 1
+         While File.Exists(filePath)
+            n += 1
+            filePath = System.IO.Path.Combine(folder, name & n & ".xlsx")
+         End While
+         Using wb As New XLWorkbook()
+            wb.Worksheets.Add("Tabelle1")
+            wb.SaveAs(filePath)
+         End Using
+         Return New StandInWorkbook(filePath)
+      End Function
 
       Public Sub New(filePath As String)
          If Not File.Exists(filePath) Then Throw New FileNotFoundException("Datei nicht gefunden", filePath)

@@ -139,6 +139,11 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         _dataConnectSetupFileData.DatensatzTitleColumnIndex = CB_DC_TitelColumn.SelectedIndex
                     End If
                 End Sub
+            ' Die Liste ist OwnerDrawFixed: Einträge wie die Spaltenliste über den Elementen zeichnen.
+            AddHandler CB_DC_TitelColumn.DrawItem,
+                Sub(sender, e)
+                    If e.Index >= 0 Then Style.CurrentStyle.DrawStyledItem(e, CB_DC_TitelColumn.Items(e.Index).ToString(), Color.White, Color.Black)
+                End Sub
         End Sub
 
         Private Sub Register_ZoomControls()
@@ -701,6 +706,12 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             CB_DC_TitelColumn.Items.Clear()
             CB_DC_TitelColumn.Items.AddRange(data.GetAvailableColumns().Cast(Of Object)().ToArray())
             If data.DatensatzTitleColumnIndex < CB_DC_TitelColumn.Items.Count Then CB_DC_TitelColumn.SelectedIndex = data.DatensatzTitleColumnIndex
+            ' Die Spaltenliste über den Elementen: Eintrag 0 = keine Spalte, Eintrag n = Spalte n - 1.
+            With SelControls.[Global].ControlDataConnectComboBox.Items
+                .Clear()
+                .Add("(keine Spalte)")
+                .AddRange(data.GetAvailableColumns().Cast(Of Object)().ToArray())
+            End With
             Context.Modus(SelectableControlBase.Modie.Edit) = True
             Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) = True
             PGH_LeftBar.DisplayPanel = P_DataConnect
