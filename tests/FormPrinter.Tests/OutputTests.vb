@@ -104,6 +104,12 @@ Public Class OutputTests
       Return RunTool("pdftotext", """" & file & """ -")
    End Function
 
+   ''' <summary>The top left corner of the word's box on its PDF page, in points.</summary>
+   Private Shared Function PdfWordPosition(file As String, word As String) As PointF
+      Dim box = Text.RegularExpressions.Regex.Match(RunTool("pdftotext", "-bbox """ & file & """ -"), "xMin=""([\d.]+)"" yMin=""([\d.]+)""[^>]*>" & word & "<")
+      Return New PointF(Single.Parse(box.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), Single.Parse(box.Groups(2).Value, Globalization.CultureInfo.InvariantCulture))
+   End Function
+
 #Region "Print"
    <Fact>
    Public Sub TwoPageForm_PrintedToTheCupsPdfPrinter_ComesOutAsTwoPages()
@@ -118,6 +124,10 @@ Public Class OutputTests
       Dim printed = WaitForNewCupsPdf(before)
       Assert.Equal(2, PdfPageCount(printed))
       Assert.Contains("Mustermann", PdfText(printed))
+      ' The field sits one inch (72 pt) from the form's corner; the form is centred on the paper.
+      Dim fieldText = PdfWordPosition(printed, "Mustermann")
+      Assert.InRange(fieldText.X, 72, 90)
+      Assert.InRange(fieldText.Y, 72, 90)
    End Sub
 
    <Fact>
