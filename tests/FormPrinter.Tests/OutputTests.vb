@@ -241,6 +241,7 @@ Public Class OutputTests
       Implements IUserInteractions
 
       Public ReadOnly Messages As New List(Of String)
+      Public Answer As Boolean
 
       Public Sub InformUser(msg As String, level As NotificationLevel) Implements IUserInteractions.InformUser
          Messages.Add(msg)
@@ -253,7 +254,7 @@ Public Class OutputTests
 
       Public Function AskUser(question As String, Optional level As NotificationLevel = NotificationLevel.Normal) As Boolean Implements IUserInteractions.AskUser
          Messages.Add(question)
-         Return False
+         Return Answer
       End Function
 
       Public Function AskUserWithAbort(question As String, level As NotificationLevel) As Object Implements IUserInteractions.AskUserWithAbort
@@ -298,6 +299,14 @@ Public Class OutputTests
       Assert.Equal(0, RunPrintCommand(Editions.BusinessEdition, granted, "--path", "{form}", "--printer-name", PdfPrinter, "--print-range", "2"))
       Assert.Empty(granted.Messages)
       Assert.Equal(1, PdfPageCount(WaitForNewCupsPdf(before)))
+   End Sub
+
+   <Fact>
+   Public Sub PrintCommand_PreviewClosedWithoutPrinting_AnswersOne()
+      ' The preview is closed (as the fixture closes dialogs) and the user confirms the cancel.
+      Dim interactions As New RecordingInteractions With {.Answer = True}
+      Assert.Equal(1, RunPrintCommand(Editions.BusinessEdition, interactions, "--path", "{form}", "--printer-name", PdfPrinter, "--show-printpreview"))
+      Assert.Contains("Druckvorgang abbrechen?", interactions.Messages)
    End Sub
 
    <Theory>
