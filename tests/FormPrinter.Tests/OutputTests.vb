@@ -104,6 +104,12 @@ Public Class OutputTests
       Return RunTool("pdftotext", """" & file & """ -")
    End Function
 
+   ''' <summary>The top left corner of the word's box on its PDF page, in points.</summary>
+   Private Shared Function PdfWordPosition(file As String, word As String) As PointF
+      Dim box = Text.RegularExpressions.Regex.Match(RunTool("pdftotext", "-bbox """ & file & """ -"), "xMin=""([\d.]+)"" yMin=""([\d.]+)""[^>]*>" & word & "<")
+      Return New PointF(Single.Parse(box.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), Single.Parse(box.Groups(2).Value, Globalization.CultureInfo.InvariantCulture))
+   End Function
+
 #Region "Print"
    <Fact>
    Public Sub TwoPageForm_PrintedToTheCupsPdfPrinter_ComesOutAsTwoPages()
@@ -118,6 +124,10 @@ Public Class OutputTests
       Dim printed = WaitForNewCupsPdf(before)
       Assert.Equal(2, PdfPageCount(printed))
       Assert.Contains("Mustermann", PdfText(printed))
+      ' The field sits one inch (72 pt) from the form's corner; the form is centred on the paper.
+      Dim fieldText = PdfWordPosition(printed, "Mustermann")
+      Assert.InRange(fieldText.X, 72, 90)
+      Assert.InRange(fieldText.Y, 72, 90)
    End Sub
 
    <Fact>
@@ -231,6 +241,7 @@ Public Class OutputTests
       Implements IUserInteractions
 
       Public ReadOnly Messages As New List(Of String)
+      Public Answer As Boolean
 
       Public Sub InformUser(msg As String, level As NotificationLevel) Implements IUserInteractions.InformUser
          Messages.Add(msg)
@@ -243,7 +254,7 @@ Public Class OutputTests
 
       Public Function AskUser(question As String, Optional level As NotificationLevel = NotificationLevel.Normal) As Boolean Implements IUserInteractions.AskUser
          Messages.Add(question)
-         Return False
+         Return Answer
       End Function
 
       Public Function AskUserWithAbort(question As String, level As NotificationLevel) As Object Implements IUserInteractions.AskUserWithAbort
@@ -288,6 +299,14 @@ Public Class OutputTests
       Assert.Equal(0, RunPrintCommand(Editions.BusinessEdition, granted, "--path", "{form}", "--printer-name", PdfPrinter, "--print-range", "2"))
       Assert.Empty(granted.Messages)
       Assert.Equal(1, PdfPageCount(WaitForNewCupsPdf(before)))
+   End Sub
+
+   <Fact>
+   Public Sub PrintCommand_PreviewClosedWithoutPrinting_AnswersOne()
+      ' The preview is closed (as the fixture closes dialogs) and the user confirms the cancel.
+      Dim interactions As New RecordingInteractions With {.Answer = True}
+      Assert.Equal(1, RunPrintCommand(Editions.BusinessEdition, interactions, "--path", "{form}", "--printer-name", PdfPrinter, "--show-printpreview"))
+      Assert.Contains("Druckvorgang abbrechen?", interactions.Messages)
    End Sub
 
    <Theory>
