@@ -139,6 +139,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         _dataConnectSetupFileData.DatensatzTitleColumnIndex = CB_DC_TitelColumn.SelectedIndex
                     End If
                 End Sub
+            AddHandler CB_DC_TitelColumn.DrawItem, AddressOf Theme.Global.Style.CB_X_DrawItem
         End Sub
 
         Private Sub Register_ZoomControls()
@@ -701,6 +702,12 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
             CB_DC_TitelColumn.Items.Clear()
             CB_DC_TitelColumn.Items.AddRange(data.GetAvailableColumns().Cast(Of Object)().ToArray())
             If data.DatensatzTitleColumnIndex < CB_DC_TitelColumn.Items.Count Then CB_DC_TitelColumn.SelectedIndex = data.DatensatzTitleColumnIndex
+            ' Die Spaltenliste über den Elementen: Eintrag 0 = keine Spalte, Eintrag n = Spalte n - 1.
+            With SelControls.[Global].ControlDataConnectComboBox.Items
+                .Clear()
+                .Add("(keine Spalte)")
+                .AddRange(data.GetAvailableColumns().Cast(Of Object)().ToArray())
+            End With
             Context.Modus(SelectableControlBase.Modie.Edit) = True
             Context.Modus(SelectableControlBase.Modie.ConfigDataConnectRelation) = True
             PGH_LeftBar.DisplayPanel = P_DataConnect
@@ -952,7 +959,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         End Sub
 
         Private Sub ShowDatabaseSetup()
-            If Context.Formular Is Nothing OrElse Not Context.LicenseManager.HasPermissionAfterPromotion(Features.DatabaseConnection) Then Return
+            If Context.Formular Is Nothing OrElse Not Context.LicenseManager.HasPermission(Features.DatabaseConnection) Then Return
             Dialogs.Dialogs.ShowDialog_DataConnect(Of SetupWindowFile_Database)()
         End Sub
 
