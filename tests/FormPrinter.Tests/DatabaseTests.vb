@@ -140,6 +140,13 @@ Public Class DatabaseTests
                   Assert.Equal("Erika Mustermann", tbName.Text)
                   Assert.Equal("Ulm", tbOrt.Text)
                   Assert.EndsWith("Erika Mustermann", fx.Form.Text)
+                  ' undo holds the record: back to the new empty one and forward again
+                  fx.Form.TSM_Undo.PerformClick()
+                  Assert.Equal("", tbOrt.Text)
+                  Assert.EndsWith("<Neuer Datensatz>", fx.Form.Text)
+                  fx.Form.TSM_Redo.PerformClick()
+                  Assert.Equal("Ulm", tbOrt.Text)
+                  Assert.EndsWith("Erika Mustermann", fx.Form.Text)
                   tbOrt.Text = "Augsburg"
                   fx.Form.B_DatabaseSave.PerformClick()
                End Sub)
