@@ -73,6 +73,8 @@ Public Class DatabaseSearchDialog
 
             Me.Invoke(New MethodInvoker(Sub()
                                             Me.DGV_SearchResult.DataSource = searchResult
+                                            ' Mono sizes DisplayedCells columns only before the rows are bound.
+                                            Me.DGV_SearchResult.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
                                             Me.L_Loading.Visible = False
                                             ' RowLimit is also the fetch limit, so a full page
                                             ' means more rows may exist. With 50 rows returned the
