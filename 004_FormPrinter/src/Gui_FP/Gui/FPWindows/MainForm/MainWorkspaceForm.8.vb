@@ -139,11 +139,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         _dataConnectSetupFileData.DatensatzTitleColumnIndex = CB_DC_TitelColumn.SelectedIndex
                     End If
                 End Sub
-            ' Die Liste ist OwnerDrawFixed: Einträge wie die Spaltenliste über den Elementen zeichnen.
-            AddHandler CB_DC_TitelColumn.DrawItem,
-                Sub(sender, e)
-                    If e.Index >= 0 Then Style.CurrentStyle.DrawStyledItem(e, CB_DC_TitelColumn.Items(e.Index).ToString(), Color.White, Color.Black)
-                End Sub
+            AddHandler CB_DC_TitelColumn.DrawItem, AddressOf Theme.Global.Style.CB_X_DrawItem
         End Sub
 
         Private Sub Register_ZoomControls()
@@ -965,7 +961,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         End Sub
 
         Private Sub ShowDatabaseSetup()
-            If Context.Formular Is Nothing OrElse Not Context.LicenseManager.HasPermissionAfterPromotion(Features.DatabaseConnection) Then Return
+            If Context.Formular Is Nothing OrElse Not Context.LicenseManager.HasPermission(Features.DatabaseConnection) Then Return
             Dialogs.Dialogs.ShowDialog_DataConnect(Of SetupWindowFile_Database)()
         End Sub
 
