@@ -5,13 +5,14 @@ Imports FormPrinter.App.Common.License
 Imports FormPrinter.App.Core.DataConnect
 Imports FormPrinter.App.Core.License
 Imports FormPrinter.Gui_FP.Gui.FPWindows
+Imports FormPrinter.Gui_FP.GuiLogic
 Imports FormPrinter.Gui_FP.Gui.SelControls
 Imports FormPrinter.Gui_FP.Gui.SelControls.Controls
 
 ''' <summary>
 ''' DataConnect: a workbook (.xlsx, opened through the spreadsheet stand-in) linked to a form whose
 ''' two text boxes are mapped to its columns Name and Ort; records chosen in the records combo,
-''' edited, added and deleted; the consecutive records of the update macro.
+''' edited, added and deleted; the consecutive records of the update macro; serial PDF export.
 ''' </summary>
 Public Class DataConnectTests
    Implements IClassFixture(Of MainWindowFixture), IDisposable
@@ -55,6 +56,9 @@ Public Class DataConnectTests
       fx.NewFormularWithPage()
       tbName = fx.DropNewElement(Of SelTextBox)()
       tbOrt = fx.DropNewElement(Of SelTextBox)()
+      ' on the page, one under the other (the drop point lies above the page's top edge)
+      tbName.Top = 100
+      tbOrt.Top = 150
       Dim node = SerXMLFileFormat.CreateFromXElement(New XElement("DataConnect",
                                                                  New XAttribute("Path", book),
                                                                  New XAttribute("Startzelle", "Tabelle1!B11"),
@@ -145,6 +149,33 @@ Public Class DataConnectTests
       Assert.Equal("Anna", CellText("B13"))
       Assert.Equal("Bonn", CellText("C13"))
    End Sub
+
+   <Fact>
+   Public Sub SerialPdfExport_WritesOnePdfPerMarkedRecord_WithItsValues()
+      Dim folder = Path.Combine(tmp, "pdf")
+      Directory.CreateDirectory(folder)
+      fx.Ui(Sub()
+               ' What the Seriendruck window exports: the records marked for serial print, one file each,
+               ' named by the pattern with the record title for {0}.
+               Dim records = Context.Formular.DataConnect.Datensätze
+               records(2).PrintByMergePrint = False
+               PdfExportTask.CreateForExportPdfPerRecord(folder, "Brief {0}").ExecuteExportTask(Context.Formular.Pages, records.Where(Function(r) r.PrintByMergePrint).Cast(Of IRecord)().ToArray())
+            End Sub)
+      Assert.Equal({"Brief Anna.pdf", "Brief Bert.pdf"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+      Dim text = PdfText(Path.Combine(folder, "Brief Bert.pdf"))
+      Assert.Contains("Bert", text)
+      Assert.Contains("Köln", text)
+      Assert.DoesNotContain("Anna", text)
+   End Sub
+
+   Private Shared Function PdfText(file As String) As String
+      Dim info As New ProcessStartInfo("pdftotext", """" & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+      Using p = Process.Start(info)
+         Dim output = p.StandardOutput.ReadToEnd()
+         p.WaitForExit()
+         Return output
+      End Using
+   End Function
 
    <Fact>
    Public Sub ConsecutiveRecords_AreReadBetweenRunsOfTheUpdateMacro()

@@ -84,7 +84,8 @@ Public Class Seriendruck
 
     Private Sub CLB_Datensaetze_ItemCheck(sender As Object, e As ItemCheckEventArgs)
         Datensaetze(e.Index).PrintByMergePrint = (e.NewValue = CheckState.Checked)
-        BeginInvoke(New Action(AddressOf UpdateEnabledState))
+        ' Beim Füllen im Konstruktor gibt es noch kein Handle; LoadRecords aktualisiert danach selbst.
+        If IsHandleCreated Then BeginInvoke(New Action(AddressOf UpdateEnabledState))
     End Sub
 
     Private Sub SetAllChecked(value As Boolean)
