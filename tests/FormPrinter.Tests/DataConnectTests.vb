@@ -87,6 +87,24 @@ Public Class DataConnectTests
    End Sub
 
    <Fact>
+   Public Sub MappingTab_ListsTheColumnsOverTheFields_AndTheChosenColumnFillsTheField()
+      fx.Ui(Sub()
+               ' The wizard's last step: its "Weiter" on the data range page shows the mapping tab.
+               Dim setup As New SetupWindowFile_DataConnect(fx.Form)
+               setup.CompleteSetup()
+               Dim columns = [Global].ControlDataConnectComboBox
+               Assert.Equal({"(keine Spalte)", "Name", "Ort", "Nummer"}, columns.Items.Cast(Of Object).Select(Function(x) x.ToString()))
+               ' A click on the field's list button, then the column chosen from the list.
+               tbOrt.EditDataConectRelation = True
+               columns.SelectedIndex = 3
+               columns.DroppedDown = False
+               fx.Form.B_DC_FertigStellen.PerformClick()
+               Assert.Equal(2, tbOrt.DataConnectColumnIndex)
+               Assert.Equal("7", tbOrt.Text)
+            End Sub)
+   End Sub
+
+   <Fact>
    Public Sub TypedValue_IsWrittenToTheWorkbook_WhenTheFormIsSaved()
       fx.Ui(Sub()
                fx.Form.ECB_Datensatz.SelectedIndex = 1
