@@ -84,9 +84,8 @@ Namespace App.Common.Filesystem
                 Dim CountOfMyAppInstance = 0
 
                 ' A process matches on its process name compared with the application title. The
-                ' current process counts too. GetProcessesByName skips processes that end while
-                ' the list is read (reading their name would throw).
-                For Each p As Process In Process.GetProcessesByName(Global.FormPrinter.My.Application.Info.Title)
+                ' current process counts too.
+                For Each p As Process In Process.GetProcesses
 
                     If p.ProcessName = Global.FormPrinter.My.Application.Info.Title Then
                         If CountOfMyAppInstance < 1 Then
