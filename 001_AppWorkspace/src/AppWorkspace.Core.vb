@@ -22,6 +22,8 @@ Partial Public Class AppWorkspace
       _objectsCanSelect = True
       HandleVisualTasks = True
       AutoScroll = True
+      ' Ziel für Drag&Drop (neue Elemente, Dateien, Inhalte der Objekte)
+      AllowDrop = True
       _Pages = New PageCollection()
       _Pages.SetOwner(Me)
       AddHandler _Pages.ListChanged, AddressOf Pages_ListChanged

@@ -90,6 +90,8 @@ Public Class MainWindowFixture
    ''' <summary>Drags the entry of the "Neue Elemente" list onto the page, as the user does.</summary>
    Public Function DropNewElement(Of T As SelectableControlBase)() As T
       Dim entry = Form.LB_newElement.Items.Cast(Of MainWorkspaceForm.SelControlToolboxEntry)().Single(Function(e) e.ElementType Is GetType(T))
+      ' Without AllowDrop the system never raises the drop on the page.
+      Assert.True(Form.Workspace.AllowDrop)
       Dim screenPoint = Form.Workspace.PointToScreen(New Point(60, 60))
       Dim data As New DataObject(entry)
       RaiseProtected(Form.Workspace, "OnDragDrop", New DragEventArgs(data, 0, screenPoint.X, screenPoint.Y, DragDropEffects.Move, DragDropEffects.Move))
@@ -174,6 +176,34 @@ Public Class MainWindowTests
                MainWindowFixture.RaiseProtected(Form.Workspace, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 80, 80, 0))
                Assert.Single(page.Objects.OfType(Of SelectableControlBase)())
             End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub ImageFileDroppedOnPage_BecomesAPictureField()
+      Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "i6-drop-" & Guid.NewGuid().ToString("N") & ".png")
+      Using bmp As New Bitmap(40, 20)
+         bmp.Save(file, Imaging.ImageFormat.Png)
+      End Using
+      Dim page As AppWorkspace.AppWorkspace.AppWorkspacePage = Nothing
+      fx.Ui(Sub()
+               page = fx.NewFormularWithPage()
+               Dim screenPoint = Form.Workspace.PointToScreen(New Point(60, 60))
+               Dim data As New DataObject(DataFormats.FileDrop, New String() {file})
+               Dim e As New DragEventArgs(data, 0, screenPoint.X, screenPoint.Y, DragDropEffects.Move, DragDropEffects.None)
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnDragEnter", e)
+               Assert.Equal(DragDropEffects.Move, e.Effect)
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnDragDrop", e)
+            End Sub)
+      ' The file is read on a worker thread, the field is added on the window's thread.
+      Dim picture As SelPictureBox = Nothing
+      For i = 1 To 50
+         Thread.Sleep(100)
+         fx.Ui(Sub() picture = page.Objects.OfType(Of SelPictureBox)().SingleOrDefault())
+         If picture IsNot Nothing Then Exit For
+      Next
+      IO.File.Delete(file)
+      Assert.NotNull(picture)
+      fx.Ui(Sub() Assert.Equal(New Size(40, 20), picture.Image.Size))
    End Sub
 
    <Fact>
