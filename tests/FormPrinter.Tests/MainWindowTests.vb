@@ -98,6 +98,14 @@ Public Class MainWindowFixture
       Return Form.Workspace.SelectedPage.Objects.OfType(Of T)().Last()
    End Function
 
+   ''' <summary>A left click as the system delivers it (button down and up messages).</summary>
+   Public Shared Sub Click(target As Control, x As Integer, y As Integer)
+      Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+      For Each msg In {&H201, &H202}
+         wndProc.Invoke(target, {Message.Create(target.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr((y << 16) Or x))})
+      Next
+   End Sub
+
    Public Shared Sub RaiseProtected(target As Control, method As String, e As EventArgs)
       GetType(Control).GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
    End Sub
@@ -139,7 +147,7 @@ Public Class MainWindowTests
                ' focuses it (and the field keeps the focus), the keys write its text.
                Context.Modus(SelectableControlBase.Modie.Edit) = False
                Dim box = DirectCast(tb, SelectableControl).RefControl
-               box.Focus()
+               MainWindowFixture.Click(box, 5, 5)
                Assert.True(tb.Focused)
                Assert.True(box.Focused)
                box.Text = "Hallo"
