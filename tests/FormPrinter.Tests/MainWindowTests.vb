@@ -90,11 +90,21 @@ Public Class MainWindowFixture
    ''' <summary>Drags the entry of the "Neue Elemente" list onto the page, as the user does.</summary>
    Public Function DropNewElement(Of T As SelectableControlBase)() As T
       Dim entry = Form.LB_newElement.Items.Cast(Of MainWorkspaceForm.SelControlToolboxEntry)().Single(Function(e) e.ElementType Is GetType(T))
+      ' Without AllowDrop the system never raises the drop on the page.
+      Assert.True(Form.Workspace.AllowDrop)
       Dim screenPoint = Form.Workspace.PointToScreen(New Point(60, 60))
       Dim data As New DataObject(entry)
       RaiseProtected(Form.Workspace, "OnDragDrop", New DragEventArgs(data, 0, screenPoint.X, screenPoint.Y, DragDropEffects.Move, DragDropEffects.Move))
       Return Form.Workspace.SelectedPage.Objects.OfType(Of T)().Last()
    End Function
+
+   ''' <summary>A left click as the system delivers it (button down and up messages).</summary>
+   Public Shared Sub Click(target As Control, x As Integer, y As Integer)
+      Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+      For Each msg In {&H201, &H202}
+         wndProc.Invoke(target, {Message.Create(target.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr((y << 16) Or x))})
+      Next
+   End Sub
 
    Public Shared Sub RaiseProtected(target As Control, method As String, e As EventArgs)
       GetType(Control).GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
@@ -137,7 +147,7 @@ Public Class MainWindowTests
                ' focuses it (and the field keeps the focus), the keys write its text.
                Context.Modus(SelectableControlBase.Modie.Edit) = False
                Dim box = DirectCast(tb, SelectableControl).RefControl
-               box.Focus()
+               MainWindowFixture.Click(box, 5, 5)
                Assert.True(tb.Focused)
                Assert.True(box.Focused)
                box.Text = "Hallo"
@@ -174,6 +184,34 @@ Public Class MainWindowTests
                MainWindowFixture.RaiseProtected(Form.Workspace, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 80, 80, 0))
                Assert.Single(page.Objects.OfType(Of SelectableControlBase)())
             End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub ImageFileDroppedOnPage_BecomesAPictureField()
+      Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "i6-drop-" & Guid.NewGuid().ToString("N") & ".png")
+      Using bmp As New Bitmap(40, 20)
+         bmp.Save(file, Imaging.ImageFormat.Png)
+      End Using
+      Dim page As AppWorkspace.AppWorkspace.AppWorkspacePage = Nothing
+      fx.Ui(Sub()
+               page = fx.NewFormularWithPage()
+               Dim screenPoint = Form.Workspace.PointToScreen(New Point(60, 60))
+               Dim data As New DataObject(DataFormats.FileDrop, New String() {file})
+               Dim e As New DragEventArgs(data, 0, screenPoint.X, screenPoint.Y, DragDropEffects.Move, DragDropEffects.None)
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnDragEnter", e)
+               Assert.Equal(DragDropEffects.Move, e.Effect)
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnDragDrop", e)
+            End Sub)
+      ' The file is read on a worker thread, the field is added on the window's thread.
+      Dim picture As SelPictureBox = Nothing
+      For i = 1 To 50
+         Thread.Sleep(100)
+         fx.Ui(Sub() picture = page.Objects.OfType(Of SelPictureBox)().SingleOrDefault())
+         If picture IsNot Nothing Then Exit For
+      Next
+      IO.File.Delete(file)
+      Assert.NotNull(picture)
+      fx.Ui(Sub() Assert.Equal(New Size(40, 20), picture.Image.Size))
    End Sub
 
    <Fact>
