@@ -325,7 +325,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                 If value = _newElementSelItem Then Return
                 Dim lastValue = NewElementSelItem
                 _newElementSelItem = value
-                If CType(LB_newElement.SelectedItem, SelControlToolboxEntry) = value Then
+                If DirectCast(LB_newElement.SelectedItem, SelControlToolboxEntry) = value Then
                     'Der eben noch hier ausgewählte wird nun  unter nem Cursor weggerissen 
                     ' => ListBox bleibt im gehightlightetem zustand
                     'Also: Wenn das gewünschte Item selected ist, das HighlightNeuzeichnen anstossen
