@@ -167,6 +167,27 @@ Public Class MainWindowTests
    End Sub
 
    <Fact>
+   Public Sub StoredTexts_TypedFirstLetter_CompletesToTheMatchingText()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim tb = fx.DropNewElement(Of SelTextBox)()
+               tb.SuggestedValues = {("Berlin", "Berlin"), ("Hamburg", "Hamburg")}
+               Context.Modus(SelectableControlBase.Modie.Edit) = False
+               Dim box = DirectCast(DirectCast(tb, SelectableControl).RefControl, ModifiedRichTextBox)
+               MainWindowFixture.Click(box, 5, 5)
+               ' "H" as the system delivers a key (down, char, up): the completion keeps the typed
+               ' letter and selects the completed rest.
+               Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+               For Each msg In {&H100, &H102, &H101}
+                  wndProc.Invoke(box, {Message.Create(box.Handle, msg, New IntPtr(If(msg = &H102, AscW("H"c), CInt(Keys.H))), IntPtr.Zero)})
+               Next
+               Assert.Equal("Hamburg", tb.Text)
+               Assert.Equal(1, box.SelectionStart)
+               Assert.Equal(6, box.SelectionLength)
+            End Sub)
+   End Sub
+
+   <Fact>
    Public Sub ToolboxEntry_ClickedThenPageClicked_PlacesTheField()
       fx.Ui(Sub()
                Dim page = fx.NewFormularWithPage()

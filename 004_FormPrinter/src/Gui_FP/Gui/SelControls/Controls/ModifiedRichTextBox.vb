@@ -308,9 +308,10 @@ Public Class ModifiedRichTextBox
                                          AndAlso textBeforeLastSuggestion <> Text _
                                          AndAlso Text.Length > 0
         ' keyPressed is true only between KeyDown and KeyUp, so programmatic Text assignments do
-        ' not trigger completion.
+        ' not trigger completion. The completion's own Text assignment raises TextChanged with the
+        ' caret at 0 under Mono; the flag keeps that nested call from completing again from "".
         If SelectionLength = 0 And Focused And keyPressed And textChangedLeft And
-           Not DroppedDown And Not Multiline Then
+           Not DroppedDown And Not Multiline And Not _flagInCopyPasteAction Then
             ' The prefix is the text left of the caret. Typing "Ber" with the caret at 3 and a
             ' suggestion "Berlin" gives the text "Berlin" with characters 3..5 selected, so
             ' further typing overwrites the completed tail. Because the match ignores case, the
