@@ -2,8 +2,10 @@ Imports System.Xml.Linq
 Imports AppWorkspace
 Imports ClosedXML.Excel
 Imports FormPrinter.App.Common.License
+Imports FormPrinter.App.Common.Print
 Imports FormPrinter.App.Core.DataConnect
 Imports FormPrinter.App.Core.License
+Imports FormPrinter.App.Core.OutputTasks
 Imports FormPrinter.Gui_FP.Gui.FPWindows
 Imports FormPrinter.Gui_FP.GuiLogic
 Imports FormPrinter.Gui_FP.Gui.SelControls
@@ -184,6 +186,35 @@ Public Class DataConnectTests
       Assert.Contains("Bert", text)
       Assert.Contains("Köln", text)
       Assert.DoesNotContain("Anna", text)
+   End Sub
+
+   <Fact>
+   Public Sub SerialPrint_ToTheCupsPdfPrinter_GivesEachRecordItsPage_WithItsValues()
+      Dim cupsPdfFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+      Directory.CreateDirectory(cupsPdfFolder)
+      Dim before = Directory.GetFiles(cupsPdfFolder, "*.pdf")
+      fx.Ui(Sub()
+               If Context.PaperSizeService Is Nothing Then
+                  Context.PaperSizeService = New PaperSizeService(New SystemPaperSizeConfigurator(New SystemPaperSizeCoreService(), Context.Config))
+               End If
+               Context.Config.PrinterPaperAlign("PDF") = FormPrinter.App.Core.Configuration.Settings.PaperAligns.Center
+               Dim task = PrintTask.CreatePrintTaskForSerialPrint(Context.Formular)
+               task.PrinterName = "PDF"
+               task.ShowPrintOptimizationAfterPrint = False
+               Assert.True(task.ExecutePrintTask(Context.Formular.DataConnect.Datensätze.Cast(Of IRecord)()))
+            End Sub)
+      ' pdftotext ends each page with a form feed: three pages give four parts once cups-pdf is done.
+      Dim pages As String() = {}
+      Dim deadline = DateTime.Now.AddSeconds(60)
+      Do Until pages.Length = 4 OrElse DateTime.Now > deadline
+         Threading.Thread.Sleep(500)
+         Dim printed = Directory.GetFiles(cupsPdfFolder, "*.pdf").Except(before).FirstOrDefault()
+         If printed IsNot Nothing Then pages = PdfText(printed).Split(ChrW(12))
+      Loop
+      Assert.Equal(4, pages.Length)
+      For Each page In pages.Zip({"Anna Bonn", "Bert Köln", "Carla Ulm"}, Function(text, values) New With {text, values})
+         Assert.Equal(page.values.Split(" "c), page.text.Split({" "c, ChrW(10)}, StringSplitOptions.RemoveEmptyEntries).Take(2))
+      Next
    End Sub
 
    Private Shared Function PdfText(file As String) As String
