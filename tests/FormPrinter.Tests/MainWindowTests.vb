@@ -114,6 +114,8 @@ Public Class MainWindowFixture
       Try
          Ui(Sub()
                Context.Formular = Nothing
+               ' The fields' shared column list outlives this window: the next fixture's window takes it.
+               [Global].ControlDataConnectComboBox.Parent = Nothing
                Form.Close()
             End Sub)
       Catch
