@@ -99,7 +99,9 @@ Namespace App.Core.OutputTasks
         ''' Mono's printer Graphics (libgdiplus, told by its empty visible bounds) places text in
         ''' points whatever the page unit, while shapes and the clip follow the page unit: text
         ''' lands outside its layout rectangle and is clipped away. There the text is drawn with
-        ''' the page unit Point, the transform scaled to points and the font enlarged to match.
+        ''' the page unit Point and the transform scaled to points. The font stays as it is: it is
+        ''' sized as on the screen and scaled by that transform, so the text has the size that
+        ''' MeasureString gives and that the PDF export draws.
         ''' </summary>
         Private Sub DrawStringOnPage(s As String, font As Font, brush As Brush, layoutRectangle As RectangleF, sFormat As StringFormat)
             If Not RefGraphics.VisibleClipBounds.IsEmpty OrElse RefGraphics.PageUnit <> GraphicsUnit.Display Then
@@ -112,9 +114,7 @@ Namespace App.Core.OutputTasks
             pointTransform.Scale(PointsPerDisplayUnit, PointsPerDisplayUnit, MatrixOrder.Append)
             RefGraphics.PageUnit = GraphicsUnit.Point
             RefGraphics.Transform = pointTransform
-            Using pointFont As New Font(font.FontFamily, font.SizeInPoints / PointsPerDisplayUnit, font.Style, GraphicsUnit.Point)
-                RefGraphics.DrawString(s, pointFont, brush, layoutRectangle, sFormat)
-            End Using
+            RefGraphics.DrawString(s, font, brush, layoutRectangle, sFormat)
             RefGraphics.PageUnit = GraphicsUnit.Display
             RefGraphics.Transform = transform
         End Sub
