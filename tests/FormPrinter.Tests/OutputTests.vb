@@ -104,10 +104,11 @@ Public Class OutputTests
       Return RunTool("pdftotext", """" & file & """ -")
    End Function
 
-   ''' <summary>The top left corner of the word's box on its PDF page, in points.</summary>
-   Private Shared Function PdfWordPosition(file As String, word As String) As PointF
-      Dim box = Text.RegularExpressions.Regex.Match(RunTool("pdftotext", "-bbox """ & file & """ -"), "xMin=""([\d.]+)"" yMin=""([\d.]+)""[^>]*>" & word & "<")
-      Return New PointF(Single.Parse(box.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), Single.Parse(box.Groups(2).Value, Globalization.CultureInfo.InvariantCulture))
+   ''' <summary>The word's box on its PDF page (top left corner and width), in points.</summary>
+   Private Shared Function PdfWordBox(file As String, word As String) As RectangleF
+      Dim box = Text.RegularExpressions.Regex.Match(RunTool("pdftotext", "-bbox """ & file & """ -"), "xMin=""([\d.]+)"" yMin=""([\d.]+)"" xMax=""([\d.]+)""[^>]*>" & word & "<")
+      Dim n = Function(i As Integer) Single.Parse(box.Groups(i).Value, Globalization.CultureInfo.InvariantCulture)
+      Return New RectangleF(n(1), n(2), n(3) - n(1), 0)
    End Function
 
 #Region "Print"
@@ -125,9 +126,17 @@ Public Class OutputTests
       Assert.Equal(2, PdfPageCount(printed))
       Assert.Contains("Mustermann", PdfText(printed))
       ' The field sits one inch (72 pt) from the form's corner; the form is centred on the paper.
-      Dim fieldText = PdfWordPosition(printed, "Mustermann")
+      Dim fieldText = PdfWordBox(printed, "Mustermann")
       Assert.InRange(fieldText.X, 72, 90)
       Assert.InRange(fieldText.Y, 72, 90)
+      ' The text is as wide on paper as the program measures it (a unit is 1/100 inch, 0.72 pt).
+      Dim measured As Single
+      fx.Ui(Sub()
+               Using bmp As New Bitmap(2, 2), g = Graphics.FromImage(bmp)
+                  measured = g.MeasureString("Mustermann", Context.Formular.SelControls.OfType(Of SelTextBox).First().Font).Width * 0.72F
+               End Using
+            End Sub)
+      Assert.InRange(fieldText.Width, measured * 0.9F, measured * 1.1F)
    End Sub
 
    <Fact>
