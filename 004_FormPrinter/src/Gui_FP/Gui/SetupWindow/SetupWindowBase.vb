@@ -75,6 +75,9 @@ Public Class SetupWindowBase
         ' first page be shown.
         InitializeGlasWindowAndTitleLabel(SystemUtils.WindowsScaleFactor.Y)
 
+        ' Mono lays the scaled window out only after Load and moves no hidden control by its anchors, so a
+        ' "Weiter" hidden by the first page would stay under "Abbrechen": the footer is laid out before.
+        PerformLayout()
         DisplayCurrentSetupFilePage()
     End Sub
 
