@@ -187,11 +187,14 @@ Public Class DatabaseTests
    ''' </summary>
    Private Sub Modal(Of T As Form)(open As Action, drive As Action(Of T))
       Dim openError As Exception = Nothing
+      Dim opened As New Threading.ManualResetEventSlim(False)
       fx.Form.BeginInvoke(New MethodInvoker(Sub()
                                                Try
                                                   open()
                                                Catch ex As Exception
                                                   openError = ex
+                                               Finally
+                                                  opened.Set()
                                                End Try
                                             End Sub))
       Dim window As T = Nothing
@@ -214,6 +217,8 @@ Public Class DatabaseTests
          If driveError IsNot Nothing Then Throw New Exception(driveError.Message, driveError)
       Finally
          If window IsNot Nothing Then fx.Form.Invoke(New MethodInvoker(Sub() If Not window.IsDisposed Then window.Close()))
+         ' What open does after the window closes (e.g. loading the chosen record) is done before the test goes on.
+         opened.Wait(TimeSpan.FromSeconds(20))
       End Try
    End Sub
 

@@ -49,13 +49,16 @@ Public Class MainWindowFixture
          End Sub)
    End Sub
 
-   ''' <summary>Runs the action on the window's thread; modal dialogs it opens are cancelled.</summary>
-   Public Sub Ui(action As Action)
+   ''' <summary>
+   ''' Runs the action on the window's thread; modal dialogs it opens are cancelled, except those
+   ''' that answer (if given) answers as the user does (it returns True for them).
+   ''' </summary>
+   Public Sub Ui(action As Action, Optional answer As Func(Of Form, Boolean) = Nothing)
       Dim err As Exception = Nothing
       Form.Invoke(
          Sub()
             Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
-            AddHandler closer.Tick, Sub() CloseOtherForms()
+            AddHandler closer.Tick, Sub() CloseOtherForms(answer)
             closer.Start()
             Try
                action()
@@ -68,8 +71,9 @@ Public Class MainWindowFixture
       If err IsNot Nothing Then Throw New Exception(err.Message, err)
    End Sub
 
-   Private Sub CloseOtherForms()
+   Private Sub CloseOtherForms(Optional answer As Func(Of Form, Boolean) = Nothing)
       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot Form).ToArray()
+         If answer IsNot Nothing AndAlso answer(f) Then Continue For
          f.DialogResult = DialogResult.Cancel
          f.Close()
       Next
@@ -365,26 +369,22 @@ Public Class MainWindowTests
       fx.Ui(Sub()
                fx.NewFormularWithPage()
                Context.ScaleFactor = 1
-               ' The user picks 50 % in the dialog and confirms.
-               Dim answer As New System.Windows.Forms.Timer With {.Interval = 50}
-               AddHandler answer.Tick,
-                  Sub()
-                     For Each dialog In Application.OpenForms.OfType(Of Gui_FP.Gui.FPWindows.Zoom)().ToArray()
-                        answer.Stop()
-                        dialog.RB_50.Checked = True
-                        dialog.DialogResult = DialogResult.OK
-                     Next
-                  End Sub
-               answer.Start()
                Form.TSM_Zoom.PerformClick()
-               answer.Dispose()
                Assert.Equal(0.5F, Context.ScaleFactor)
                Assert.Equal("50 %", Form.l_Zoom.Text)
 
                Form.B_AutoAdjustZoom.PerformClick()
                Assert.Equal(Form.Workspace.CalculateOptimalScaleFactor(), Context.ScaleFactor)
                Assert.NotEqual(0.5F, Context.ScaleFactor)
-            End Sub)
+            End Sub,
+            Function(dialog)
+               ' The user picks 50 % in the dialog and confirms.
+               Dim zoom = TryCast(dialog, Gui_FP.Gui.FPWindows.Zoom)
+               If zoom Is Nothing Then Return False
+               zoom.RB_50.Checked = True
+               zoom.DialogResult = DialogResult.OK
+               Return True
+            End Function)
    End Sub
 
    <Fact>
