@@ -41,6 +41,17 @@ Public Class MainWindowFixture
       If startError IsNot Nothing Then Throw New InvalidOperationException("Hauptfenster konnte nicht gestartet werden", startError)
       ' The background start-up tasks (update check after one second) may still open messages.
       Thread.Sleep(3000)
+      ' Load ends with opening the file named first on the command line (here an argument of the
+      ' test host): its message is closed, and the tests begin once Load has finished.
+      Dim loaded = False
+      For i = 1 To 600
+         Ui(Sub()
+               CloseOtherForms()
+               loaded = CBool(GetType(MainWorkspaceForm).GetProperty("CanCloseMainForm", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Form))
+            End Sub)
+         If loaded Then Exit For
+         Thread.Sleep(100)
+      Next
       ' The program runs as Free; the tests try the licensed jobs as the demo of the needed edition,
       ' as TestFeatureInDemoModus does when the user chooses to test.
       Ui(Sub()
