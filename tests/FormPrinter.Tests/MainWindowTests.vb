@@ -41,6 +41,17 @@ Public Class MainWindowFixture
       If startError IsNot Nothing Then Throw New InvalidOperationException("Hauptfenster konnte nicht gestartet werden", startError)
       ' The background start-up tasks (update check after one second) may still open messages.
       Thread.Sleep(3000)
+      ' Load ends with opening the file named first on the command line (here an argument of the
+      ' test host): its message is closed, and the tests begin once Load has finished.
+      Dim loaded = False
+      For i = 1 To 600
+         Ui(Sub()
+               CloseOtherForms()
+               loaded = CBool(GetType(MainWorkspaceForm).GetProperty("CanCloseMainForm", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Form))
+            End Sub)
+         If loaded Then Exit For
+         Thread.Sleep(100)
+      Next
       ' The program runs as Free; the tests try the licensed jobs as the demo of the needed edition,
       ' as TestFeatureInDemoModus does when the user chooses to test.
       Ui(Sub()
@@ -49,13 +60,16 @@ Public Class MainWindowFixture
          End Sub)
    End Sub
 
-   ''' <summary>Runs the action on the window's thread; modal dialogs it opens are cancelled.</summary>
-   Public Sub Ui(action As Action)
+   ''' <summary>
+   ''' Runs the action on the window's thread; modal dialogs it opens are cancelled, except those
+   ''' that answer (if given) answers as the user does (it returns True for them).
+   ''' </summary>
+   Public Sub Ui(action As Action, Optional answer As Func(Of Form, Boolean) = Nothing)
       Dim err As Exception = Nothing
       Form.Invoke(
          Sub()
             Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
-            AddHandler closer.Tick, Sub() CloseOtherForms()
+            AddHandler closer.Tick, Sub() CloseOtherForms(answer)
             closer.Start()
             Try
                action()
@@ -68,8 +82,9 @@ Public Class MainWindowFixture
       If err IsNot Nothing Then Throw New Exception(err.Message, err)
    End Sub
 
-   Private Sub CloseOtherForms()
+   Private Sub CloseOtherForms(Optional answer As Func(Of Form, Boolean) = Nothing)
       For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot Form).ToArray()
+         If answer IsNot Nothing AndAlso answer(f) Then Continue For
          f.DialogResult = DialogResult.Cancel
          f.Close()
       Next
@@ -365,26 +380,22 @@ Public Class MainWindowTests
       fx.Ui(Sub()
                fx.NewFormularWithPage()
                Context.ScaleFactor = 1
-               ' The user picks 50 % in the dialog and confirms.
-               Dim answer As New System.Windows.Forms.Timer With {.Interval = 50}
-               AddHandler answer.Tick,
-                  Sub()
-                     For Each dialog In Application.OpenForms.OfType(Of Gui_FP.Gui.FPWindows.Zoom)().ToArray()
-                        answer.Stop()
-                        dialog.RB_50.Checked = True
-                        dialog.DialogResult = DialogResult.OK
-                     Next
-                  End Sub
-               answer.Start()
                Form.TSM_Zoom.PerformClick()
-               answer.Dispose()
                Assert.Equal(0.5F, Context.ScaleFactor)
                Assert.Equal("50 %", Form.l_Zoom.Text)
 
                Form.B_AutoAdjustZoom.PerformClick()
                Assert.Equal(Form.Workspace.CalculateOptimalScaleFactor(), Context.ScaleFactor)
                Assert.NotEqual(0.5F, Context.ScaleFactor)
-            End Sub)
+            End Sub,
+            Function(dialog)
+               ' The user picks 50 % in the dialog and confirms.
+               Dim zoom = TryCast(dialog, Gui_FP.Gui.FPWindows.Zoom)
+               If zoom Is Nothing Then Return False
+               zoom.RB_50.Checked = True
+               zoom.DialogResult = DialogResult.OK
+               Return True
+            End Function)
    End Sub
 
    <Fact>
