@@ -45,6 +45,8 @@ Public Class Launcher
 
 	Private Sub Startbildschirm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 		_animateThumbnailChangeThread.Name = "Launcher_AnimationBlendingThread"
+		' Mono closes no owned window when its owner closes, so the thread must not keep the program alive.
+		_animateThumbnailChangeThread.IsBackground = True
 		' Started here rather than in the constructor, because the thread calls Invoke, which
 		' needs the window handle. If the start fails, the list still works but the preview never
 		' changes.
