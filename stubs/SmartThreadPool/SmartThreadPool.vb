@@ -1,6 +1,6 @@
 ' Stand-in for the SmartThreadPool library (namespace Amib.Threading), which NuGet does not serve here.
 ' Only what FilePreview calls: a pool whose worker threads run in a chosen apartment (STPStartInfo)
-' and QueueWorkItem(Action). Work items run in queue order on up to MaxWorkerThreads background threads.
+' and QueueWorkItem(Action). Work items run in queue order on up to four background threads.
 Imports System.Collections.Generic
 Imports System.Threading
 
@@ -8,22 +8,16 @@ Namespace Global.Amib.Threading
 
    Public Class STPStartInfo
       Public Property ApartmentState As ApartmentState = ApartmentState.Unknown
-      Public Property MaxWorkerThreads As Integer = 4
-      Public Property IdleTimeout As Integer = 60000
    End Class
 
    Public Class SmartThreadPool
-      Implements IDisposable
+      Private Const MaxWorkerThreads As Integer = 4
+      Private Const IdleTimeout As Integer = 60000
 
       Private ReadOnly startInfo As STPStartInfo
       Private ReadOnly queue As New Queue(Of Action)
       Private ReadOnly workers As New List(Of Thread)
       Private idleWorkers As Integer
-      Private disposed As Boolean
-
-      Public Sub New()
-         Me.New(New STPStartInfo())
-      End Sub
 
       Public Sub New(startInfo As STPStartInfo)
          Me.startInfo = startInfo
@@ -31,9 +25,8 @@ Namespace Global.Amib.Threading
 
       Public Sub QueueWorkItem(action As Action)
          SyncLock queue
-            If disposed Then Throw New ObjectDisposedException(NameOf(SmartThreadPool))
             queue.Enqueue(action)
-            If idleWorkers = 0 AndAlso workers.Count < Math.Max(1, startInfo.MaxWorkerThreads) Then
+            If idleWorkers = 0 AndAlso workers.Count < MaxWorkerThreads Then
                Dim t As New Thread(AddressOf WorkerLoop) With {.IsBackground = True, .Name = "SmartThreadPool"}
                If startInfo.ApartmentState <> ApartmentState.Unknown Then t.SetApartmentState(startInfo.ApartmentState)
                workers.Add(t)
@@ -49,12 +42,8 @@ Namespace Global.Amib.Threading
             Dim item As Action
             SyncLock queue
                While queue.Count = 0
-                  If disposed Then
-                     workers.Remove(Thread.CurrentThread)
-                     Return
-                  End If
                   idleWorkers += 1
-                  Dim signalled = Monitor.Wait(queue, startInfo.IdleTimeout)
+                  Dim signalled = Monitor.Wait(queue, IdleTimeout)
                   idleWorkers -= 1
                   If Not signalled AndAlso queue.Count = 0 Then
                      workers.Remove(Thread.CurrentThread)
@@ -70,14 +59,6 @@ Namespace Global.Amib.Threading
                Diagnostics.Trace.WriteLine(ex)
             End Try
          Loop
-      End Sub
-
-      Public Sub Dispose() Implements IDisposable.Dispose
-         SyncLock queue
-            disposed = True
-            queue.Clear()
-            Monitor.PulseAll(queue)
-         End SyncLock
       End Sub
    End Class
 End Namespace

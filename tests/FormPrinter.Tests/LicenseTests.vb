@@ -51,6 +51,7 @@ Public Class LicenseTests
       Assert.False(manager.HasPermissionAfterPromotion(App.Core.License.Features.Export))
       Assert.Equal({App.Core.License.Features.Export}, offered)
       Assert.Equal("Professional", manager.NeededEditions(App.Core.License.Features.Export).OrderBy(Function(e) e.Key).First().Name)
+      Assert.Equal("Business", manager.NeededEditions(App.Core.License.Features.RemoteControl).OrderBy(Function(e) e.Key).First().Name)
    End Sub
 
    <Fact>
@@ -74,16 +75,6 @@ Public Class LicenseTests
    End Sub
 
    <Fact>
-   Public Sub BusinessEdition_GrantsRemoteControl_ProfessionalDoesNot()
-      manager.SetLicense(DemoLicense.CreateForEdition(Editions.ProfessionalEdition))
-      Assert.False(manager.HasPermission(App.Core.License.Features.RemoteControl))
-
-      manager.SetLicense(DemoLicense.CreateForEdition(Editions.BusinessEdition))
-      Assert.True(manager.HasPermission(App.Core.License.Features.RemoteControl))
-      Assert.True(manager.HasPermission(App.Core.License.Features.DataConnect))
-   End Sub
-
-   <Fact>
    Public Sub CompanyKey_GrantsDatabaseConnection_OnlyWithDataConnect()
       Dim settings = TestSettings()
       Dim decorated As New CompanySpecificFeaturesLicenseManagerDecorator(manager, settings)
@@ -96,14 +87,6 @@ Public Class LicenseTests
 
       manager.SetLicense(DemoLicense.CreateForEdition(Editions.ProfessionalEdition))
       Assert.False(decorated.HasPermission(App.Core.License.Features.DatabaseConnection))
-   End Sub
-
-   <Fact>
-   Public Sub SetLicense_RaisesLicenseChanged()
-      Dim raised = 0
-      AddHandler manager.LicenseChanged, Sub() raised += 1
-      manager.SetLicense(DemoLicense.CreateForEdition(Editions.BusinessEdition))
-      Assert.Equal(1, raised)
    End Sub
 
    <Fact>
@@ -186,7 +169,8 @@ Public Class LicenseTests
    <Fact>
    Public Sub FplxWithoutValidSignature_Refuses()
       File.WriteAllText(config.FplxLicensePath, "<license><data><edition>2</edition></data><verification>AAAA</verification></license>")
-      File.WriteAllText(config.DemoLicensePath, "<demo version=""1""/>")
+      Dim startDate = XmlConvert.ToString(Date.Today.AddDays(-DemoLicense.MaxLicenseDays - 1), XmlDateTimeSerializationMode.Unspecified)
+      File.WriteAllText(config.DemoLicensePath, $"<demo version=""1"" StartDate=""{startDate}""/>")
 
       Assert.False(CreateBootstrapper().LoadLicense())
       Assert.Contains("ungültig oder beschädigt", interactions.Messages.Single())

@@ -324,8 +324,7 @@ Public Class OutputTests
    <InlineData("--print-records", "1", "DataConnect")>
    Public Sub PrintCommand_WrongArguments_AnswerMinusOne(optionName As String, value As String, expectedMessagePart As String)
       Dim interactions As New RecordingInteractions()
-      Dim options = If(value = "", {"--path", "{form}", optionName}, {"--path", "{form}", optionName, value})
-      Assert.Equal(-1, RunPrintCommand(Editions.BusinessEdition, interactions, options))
+      Assert.Equal(-1, RunPrintCommand(Editions.BusinessEdition, interactions, "--path", "{form}", optionName, value))
       Assert.Contains(interactions.Messages, Function(m) m.Contains(expectedMessagePart))
    End Sub
 

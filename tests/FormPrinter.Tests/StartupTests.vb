@@ -43,7 +43,8 @@ Public Class StartupTests
       Assert.NotNull(Context.LicenseManager)
       Assert.NotNull(Context.SelControlTypeMapping)
       ' No licence file: the free edition
-      Assert.False(String.IsNullOrEmpty(Context.LicenseManager.EditionName))
+      Assert.Equal("Free", Context.LicenseManager.EditionName)
+      Assert.False(Context.LicenseManager.License.IsDemo)
    End Sub
 
    <Fact>
