@@ -452,4 +452,21 @@ Public Class MainWindowTests
                Assert.Equal(Context.ProgrammName, Form.Text)
             End Sub)
    End Sub
+
+   <Fact>
+   Public Sub Editing_CutThenPaste_RightAlignedTyping_SelectedDateField()
+      ' A cut then a paste are two undo steps.
+      fx.Ui(Sub()
+               Dim page = fx.NewFormularWithPage()
+               Dim tb = fx.DropNewElement(Of SelTextBox)()
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(tb)
+               ' Ctrl+X as typed: Ctrl goes down on the page, X fires the menu's shortcut.
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnKeyDown", New KeyEventArgs(Keys.ControlKey Or Keys.Control))
+               Form.TSM_Cut.PerformClick()
+               Form.TSM_Paste.PerformClick()
+               Form.TSM_Undo.PerformClick()
+               Assert.Empty(page.Objects.OfType(Of SelTextBox)())
+            End Sub)
+   End Sub
 End Class

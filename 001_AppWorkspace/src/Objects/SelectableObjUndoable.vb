@@ -41,11 +41,12 @@ Namespace Objects
                 Return MyBase.Owner
             End Get
             Set(Page As AppWorkspacePage)
-                ' Moving to another page while a mouse-opened container is open closes that
-                ' container before the new owner is set.
-                If ((Page IsNot Owner) AndAlso UndoContainerIsOpen) And openedUndoContainerByMouseEvent Then
+                ' Moving to another page (or off the page, as a cut does) while a mouse- or
+                ' key-opened container is open closes that container before the new owner is set.
+                If ((Page IsNot Owner) AndAlso UndoContainerIsOpen) And (openedUndoContainerByMouseEvent Or openedUndoContainerByKeyEvent) Then
                     CloseUndoContainer()
                     openedUndoContainerByMouseEvent = False
+                    openedUndoContainerByKeyEvent = False
                 End If
                 MyBase.Owner = Page
             End Set
