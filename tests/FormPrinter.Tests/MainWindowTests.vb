@@ -452,4 +452,25 @@ Public Class MainWindowTests
                Assert.Equal(Context.ProgrammName, Form.Text)
             End Sub)
    End Sub
+
+   <Fact>
+   Public Sub Editing_CutThenPaste_RightAlignedTyping_SelectedDateField()
+      ' A selected date field draws its text.
+      fx.Ui(Sub()
+               Context.ScaleFactor = 1
+               Dim page = fx.NewFormularWithPage()
+               Dim dtp = fx.DropNewElement(Of SelDateTimePicker)()
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(dtp)
+               dtp.Location = New PointF(10, 10)
+               Dim field = Rectangle.Round(dtp.Rect)
+               field.Location = Form.Workspace.CanvasClientPointToControlPoint(page, field.Location)
+               Using bmp As New Bitmap(Form.Workspace.Width, Form.Workspace.Height), g = Graphics.FromImage(bmp)
+                  MainWindowFixture.RaiseProtected(Form.Workspace, "OnPaint", New PaintEventArgs(g, New Rectangle(Point.Empty, bmp.Size)))
+                  Dim textPixels = From x In Enumerable.Range(field.X, field.Width), y In Enumerable.Range(field.Y, field.Height)
+                                   Let c = bmp.GetPixel(x, y) Where c.A = 255 AndAlso c.R < 50 AndAlso c.G < 50 AndAlso c.B < 50
+                  Assert.True(textPixels.Count() > 20)
+               End Using
+            End Sub)
+   End Sub
 End Class

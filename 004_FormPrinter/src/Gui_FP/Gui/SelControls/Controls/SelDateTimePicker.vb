@@ -654,7 +654,8 @@ ReturnValueHasntSetWarning:
                                                            New Single() {0, 0, 0, 0, 1}})
             imageAttributes.SetColorMatrix(colorMatrix)
             Dim ret As New Bitmap(image.Width, image.Height, PixelFormat.Format32bppArgb)
-            ret.SetResolution(image.HorizontalResolution, image.VerticalResolution)
+            ' libgdiplus gives new bitmaps a resolution of 0, which SetResolution refuses.
+            If image.HorizontalResolution > 0 Then ret.SetResolution(image.HorizontalResolution, image.VerticalResolution)
             Dim g As Graphics = Graphics.FromImage(ret)
             g.DrawImage(image, New Rectangle(0, 0, ret.Width, ret.Height), 0, 0, image.Width, image.Height, GraphicsUnit.Pixel, imageAttributes)
             g.Dispose()
