@@ -15,6 +15,13 @@ Namespace App.Core.OutputTasks
     Public Class RenderPdf
         Implements IRenderable
 
+        ''' <summary>
+        ''' Caches the solid brushes for each color. 
+        ''' This is essential, because creating a brush each time is very memory intense.
+        ''' </summary>
+        ''' <remarks></remarks>
+        Shared ReadOnly brushCache As New AutoDisposeCache(Of Color, SolidBrush)(300)
+
         Private ReadOnly Property RefGraphics As XGraphics
 
         Public ReadOnly Property DpiX As Single Implements IRenderable.DpiX
@@ -30,7 +37,9 @@ Namespace App.Core.OutputTasks
         End Property
 
         Private Shared Function GetBrush(foreColor As Color) As SolidBrush
-            Return New SolidBrush(foreColor)
+            Return brushCache.GetOrAdd(foreColor, Function(key)
+                                                      Return New SolidBrush(foreColor)
+                                                  End Function)
         End Function
 
         Public Sub New(refPage As PdfPage)
