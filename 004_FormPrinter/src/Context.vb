@@ -64,6 +64,8 @@ Public Module Context
 
 	Public ReadOnly LogConfigurator As New LogConfigurationService
 
+	Public ReadOnly Log As New Diag.Logging
+
 	Public HttpClientFactory As IHttpClientFactory
 
 #Region "Formular"
@@ -404,12 +406,42 @@ Public Module Context
 
 	Public Sub SetForegroundWindowEx(ByVal window As Form)
 		Try
-			' The user32 calls (AttachThreadInput/SetForegroundWindow) are not available here;
-			' Activate brings the window to the front the managed way.
-			window.Activate()
+			Dim CurrentThreadID As IntPtr, TargetThreadID As IntPtr
+			Dim hWnd As IntPtr = window.Handle
+
+			CurrentThreadID = SafeNativeMethods.GetWindowThreadProcessId(UnsafeNativeMethods.GetForegroundWindow(), IntPtr.Zero)
+			TargetThreadID = SafeNativeMethods.GetWindowThreadProcessId(hWnd, IntPtr.Zero)
+
+			If CurrentThreadID = TargetThreadID Then
+				UnsafeNativeMethods.SetForegroundWindow(hWnd)
+			Else
+				' Attaching the input of both threads lets SetForegroundWindow take effect while
+				' another thread owns the foreground window. The threads are detached again
+				' afterwards.
+				NativeMethods.AttachThreadInput(TargetThreadID, CurrentThreadID, True)
+
+				UnsafeNativeMethods.SetForegroundWindow(hWnd)
+
+				NativeMethods.AttachThreadInput(TargetThreadID, CurrentThreadID, False)
+			End If
 		Catch ex As Exception
 		End Try
 	End Sub
+
+	' user32 calls of SetForegroundWindowEx. Where user32 is missing (Mono on Linux) they throw,
+	' and its Try/Catch leaves the window as it is.
+	Private NotInheritable Class SafeNativeMethods
+		Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hWnd As IntPtr, ByVal lpdwProcessId As IntPtr) As Integer
+	End Class
+
+	Private NotInheritable Class UnsafeNativeMethods
+		Declare Function GetForegroundWindow Lib "user32" () As IntPtr
+		Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As IntPtr) As Boolean
+	End Class
+
+	Private NotInheritable Class NativeMethods
+		Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Integer, ByVal idAttachTo As Integer, ByVal fAttach As Boolean) As Boolean
+	End Class
 
 	Public Function GetFormPrinterProcessCount() As Integer
 		Dim processes() As Process = Process.GetProcesses
