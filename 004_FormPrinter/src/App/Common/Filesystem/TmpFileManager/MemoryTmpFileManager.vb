@@ -1,6 +1,5 @@
 Namespace App.Common.Filesystem.TmpFileManager
     Public Class MemoryTmpFileManager : Implements TmpFileManager
-        Private Shared ReadOnly logger As log4net.ILog = log4net.LogManager.GetLogger(GetType(MemoryTmpFileManager))
         Private ReadOnly Property Journal As XElement
 
         Public Sub New()
@@ -11,7 +10,7 @@ Namespace App.Common.Filesystem.TmpFileManager
             If path Is Nothing Then
                 Throw New ArgumentNullException("path")
             End If
-            logger.Debug(String.Format("MemoryTmpFIleManager: TmpFile registered: {0}", path))
+            Context.Log.IO.TraceEvent(TraceEventType.Verbose, 2, String.Format("MemoryTmpFIleManager: TmpFile registered: {0}", path))
             ' The path is the element text. Registering the same path twice adds two entries.
             Me.Journal.Add(New XElement("TmpFile", New XAttribute("createdByProcess", -1), path))
         End Sub
@@ -32,10 +31,10 @@ Namespace App.Common.Filesystem.TmpFileManager
                 ' This removes every entry with this path, including duplicates. If Delete threw,
                 ' the entry stays for a later retry.
                 Journal.Elements(tmpFileXName).Where(Function(elem) elem.Value = path).Remove()
-                logger.Debug(String.Format("MemoryTmpFileManager: TmpFile deleted: {0}", path))
+                Context.Log.IO.TraceEvent(TraceEventType.Verbose, 3, String.Format("MemoryTmpFileManager: TmpFile deleted: {0}", path))
                 Return True
             Catch ex As Exception
-                logger.Error(ex.Message, ex)
+                Context.Log.IO.TraceEvent(TraceEventType.Error, 1, ex.Message)
                 Return False
             End Try
         End Function
@@ -57,7 +56,7 @@ Namespace App.Common.Filesystem.TmpFileManager
             Next
             ' Any failure raises the level to Warning. For example, 3 deleted and 1 failed logs a
             ' warning.
-            If failure = 0 Then logger.Info(String.Format("MemoryTmpFileManager: {0} TmpFiles deleted, {1} TmpFiles failed to delete", success, failure)) Else logger.Warn(String.Format("MemoryTmpFileManager: {0} TmpFiles deleted, {1} TmpFiles failed to delete", success, failure))
+            Context.Log.IO.TraceEvent(If(failure = 0, TraceEventType.Information, TraceEventType.Warning), 4, String.Format("MemoryTmpFileManager: {0} TmpFiles deleted, {1} TmpFiles failed to delete", success, failure))
         End Sub
     End Class
 End Namespace
