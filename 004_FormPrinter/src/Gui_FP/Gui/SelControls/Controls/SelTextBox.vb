@@ -1230,7 +1230,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
         Public Overrides Function GetAction(e As AppWorkspace.AppWorkspace.ObjMouseEventArgs) As AppWorkspace.AppWorkspace.SelObjAction
             Dim minSplit As Integer = MinSplitWidth + 5
             ' The middle band, at least one minimum split width plus 5 away from both edges, is
-            ' the split area for a selectable box.
+            ' the split area while the split tool is on.
             If Me(Modie.SplitTb) AndAlso
                e.Location(Me).X > Me.Left + minSplit AndAlso
                e.Location(Me).X < Rect.Right - minSplit AndAlso
