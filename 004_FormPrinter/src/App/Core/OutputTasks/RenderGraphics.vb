@@ -11,8 +11,16 @@ Namespace App.Core.OutputTasks
     Public Class RenderGraphics
         Implements IRenderable
 
+        ''' <summary>
+        ''' Caches the solid brushes for each color. 
+        ''' This is essential, because creating a brush each time is very memory intense.
+        ''' </summary>
+        Shared ReadOnly brushCache As New AutoDisposeCache(Of Color, SolidBrush)(300)
+
         Private Shared Function GetBrush(foreColor As Color) As SolidBrush
-            Return New SolidBrush(foreColor)
+            Return brushCache.GetOrAdd(foreColor, Function(key)
+                                                      Return New SolidBrush(foreColor)
+                                                  End Function)
         End Function
 
 
