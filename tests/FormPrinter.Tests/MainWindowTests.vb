@@ -452,4 +452,27 @@ Public Class MainWindowTests
                Assert.Equal(Context.ProgrammName, Form.Text)
             End Sub)
    End Sub
+
+   <Fact>
+   Public Sub Editing_CutThenPaste_RightAlignedTyping_SelectedDateField()
+      ' A typed text in a right-aligned field is stored as typed.
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim tb = fx.DropNewElement(Of SelTextBox)()
+               tb.Text = "Hallo 42"
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(tb)
+               Form.RMB_AlignRight.PerformClick()
+               Context.Modus(SelectableControlBase.Modie.Edit) = False
+               Dim box = DirectCast(tb, SelectableControl).RefControl
+               MainWindowFixture.Click(box, 5, 5)
+               tb.SelectionStart = 5
+               Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+               For Each c In "XYZ"
+                  wndProc.Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+               Next
+               Assert.Equal(HorizontalAlignment.Right, tb.TextAlign)
+               Assert.Equal("HalloXYZ 42", tb.Text)
+            End Sub)
+   End Sub
 End Class

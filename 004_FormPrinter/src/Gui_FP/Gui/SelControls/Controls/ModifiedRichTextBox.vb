@@ -716,9 +716,14 @@ Public Class ModifiedRichTextBox
             End Select
             curRtf = curRtf.Insert(idx + 5, insert)
             ' If this assignment raises TextChanged, EnsureTextAlignIsNotBroken finds the inserted
-            ' word and does not set the alignment again. Unchanged RTF is not written back: Mono
-            ' reads the closing \par as one more (empty) line.
-            If curRtf <> Rtf Then Rtf = curRtf
+            ' word and does not set the alignment again (Mono's RTF carries none, so there this runs
+            ' on each typed key and keeps the caret). Unchanged RTF is not written back, changed RTF
+            ' without its closing \par: Mono reads that as one more (empty) line.
+            If curRtf <> Rtf Then
+                Dim caret = SelectionStart
+                Rtf = curRtf.Remove(curRtf.LastIndexOf("\par", StringComparison.Ordinal), 4)
+                SelectionStart = caret
+            End If
         End Set
     End Property
 
