@@ -62,8 +62,9 @@ Public Class WIA_XP
                Throw New OperationException(Program.ErrorId.Scan_ExternalFixableError, "Beim Scannen ist der folgende Fehler aufgetreten: " & ex.Message)
            Finally
                ' This runs on every exit path, including the early Return Nothing, so a running
-               ' wait dialog is aborted.
-               If t.IsAlive Then t.Abort()
+               ' wait dialog is aborted; Join lets it end (and Mono print the abort) before the
+               ' status line is written.
+               If t.IsAlive Then t.Abort() : t.Join()
            End Try
            Return tmpFile
        End Function
