@@ -8,6 +8,7 @@ Imports FormPrinter.App.Core.License
 Imports FormPrinter.App.Core.OutputTasks
 Imports FormPrinter.Gui_FP.Bootstrap.PrintCommand
 Imports FormPrinter.Gui_FP.Gui.FPWindows
+Imports FormPrinter.Gui_FP.Gui.FPWindows.MainForm
 Imports FormPrinter.Gui_FP.Gui.SelControls.Controls
 Imports FormPrinter.Gui_FP.GuiLogic
 
@@ -202,6 +203,9 @@ Public Class OutputTests
       Dim file = Path.Combine(tmp, "Formular.pdf")
       fx.Ui(Sub()
                MakeTwoPageForm()
+               Dim label = fx.DropNewElement(Of SelLabel)()
+               label.Text = "Beschriftung"
+               label.Location = New PointF(100, 600)
                Dim export = PdfExportTask.CreateForExportPdfAllDataInOneFile(file)
                Assert.True(export.ExecuteExportTask(Context.Formular.Pages, Nothing))
             End Sub)
@@ -210,6 +214,15 @@ Public Class OutputTests
       Assert.Contains("Mustermann", text)
       ' The program runs the export as the demo of the needed edition: the notice is on the page.
       Assert.Contains("FormPrinter Demo", text)
+      ' Drawn, not only in the text layer: the label (page 1 at 50 dpi, half a pixel a unit) and
+      ' the notice's orange title.
+      RunTool("pdftoppm", "-r 50 -f 1 -l 1 -png """ & file & """ """ & Path.Combine(tmp, "Seite") & """")
+      Using png As New Bitmap(Directory.GetFiles(tmp, "Seite*.png").Single())
+         Dim labelPixels = From x In Enumerable.Range(50, 60) From y In Enumerable.Range(300, 15) Select png.GetPixel(x, y)
+         Assert.Contains(labelPixels, Function(c) c.R < 100)
+         Dim titlePixels = From x In Enumerable.Range(0, png.Width) From y In Enumerable.Range(250, 50) Select png.GetPixel(x, y)
+         Assert.Contains(titlePixels, Function(c) c.R > 200 AndAlso c.G < 150 AndAlso c.B < 80)
+      End Using
    End Sub
 
    <Fact>
@@ -242,6 +255,31 @@ Public Class OutputTests
          Assert.Equal(2, CInt(tif.NumberOfDirectories()))
          Assert.Equal(300, CInt(tif.GetField(BitMiracle.LibTiff.Classic.TiffTag.XRESOLUTION)(0).ToFloat()))
       End Using
+   End Sub
+
+   <Fact>
+   Public Sub ImageExportDialog_PngWithAllPagesInOneFile_WritesOnePngPerPage()
+      Dim field = Function(owner As Object, name As String) owner.GetType().BaseType.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(owner)
+      ' Mono's save dialog: PNG and the file name chosen; then the tick "Alle Seiten in eine Datei".
+      Dim answer = Function(f As Form) As Boolean
+                      Dim dialog = f.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(f)
+                      If TypeOf dialog Is SaveFileDialog Then
+                         DirectCast(field(dialog, "fileTypeComboBox"), ComboBox).SelectedIndex = 0
+                         DirectCast(field(dialog, "fileNameComboBox"), ComboBox).Text = Path.Combine(tmp, "Bild.png")
+                         DirectCast(field(dialog, "openSaveButton"), Button).PerformClick()
+                         Return True
+                      End If
+                      Dim tick = f.Controls.OfType(Of FlowLayoutPanel).SelectMany(Function(p) p.Controls.OfType(Of CheckBox)).FirstOrDefault()
+                      If tick Is Nothing Then Return False
+                      tick.Checked = True
+                      DirectCast(f.AcceptButton, Button).PerformClick()
+                      Return True
+                   End Function
+      fx.Ui(Sub()
+               MakeTwoPageForm()
+               GetType(MainWorkspaceForm).GetMethod("Formular_Export_Bild", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(fx.Form, Nothing)
+            End Sub, answer)
+      Assert.Equal(2, Directory.GetFiles(tmp, "*.png").Length)
    End Sub
 #End Region
 

@@ -165,8 +165,10 @@ Namespace App.Core.OutputTasks
 
         Public Function MeasureString(text As String, font As Font) As SizeF Implements IRenderable.MeasureString
             'Original function needs way too long
-            Dim xSize As XSize = RefGraphics.MeasureString(text, ConvertFontToXFont(font))
-            Return New SizeF(xSize.Width + 0.00001, xSize.Height + 0.00001)
+            Dim xFont As XFont = ConvertFontToXFont(font)
+            Dim xSize As XSize = RefGraphics.MeasureString(text, xFont)
+            ' A line is as high as DrawString's line height, so a measured text fits its whole-line clip.
+            Return New SizeF(xSize.Width + 0.00001, xFont.GetHeight() + 0.00001)
         End Function
 
         Public Sub DrawImage(image As Image, rect As RectangleF) Implements IRenderable.DrawImage
@@ -210,7 +212,8 @@ Namespace App.Core.OutputTasks
 
         Private originalTransformState As XGraphicsState
         Private currentTransform As XMatrix = XMatrix.Identity
-        Private currentClipBounds As RectangleF = New RectangleF(Single.MinValue, Single.MinValue, Single.MaxValue, Single.MaxValue)
+        ' Half the extremes: MinValue + MaxValue would put the right and bottom edges at 0.
+        Private currentClipBounds As RectangleF = New RectangleF(Single.MinValue / 2, Single.MinValue / 2, Single.MaxValue, Single.MaxValue)
 
         ''' <summary>
         ''' Tracks if the last update of either transform of clip information was

@@ -206,15 +206,15 @@ Namespace Gui_FP.Gui.Dialogs
             .Title = title,
             .Filter = "PNG (*.png)|*.png|JPEG (*.jpg)|*.jpg|Bitmap (*.bmp)|*.bmp|TIFF (*.tif)|*.tif|GIF (*.gif)|*.gif",
             .FileName = If(Context.Formular Is Nothing, "", Context.Formular.FormularName(False))}
-         Dim lastEncoder = encoder
-         Dim lastType = Array.FindIndex(formats, Function(f) f.Equals(lastEncoder))
+         Dim lastType = Array.IndexOf({".png", ".jpg", ".bmp", ".tif", ".gif"}, Context.Config.LastExportImageFileType)
          dialog.FilterIndex = If(lastType < 0, 1, lastType + 1)
 
          Dim result = ShowDialog_SaveDialogEx(dialog, ownerWindow)
          If result Is Nothing Then Return
          filepath = result
          encoder = formats(dialog.FilterIndex - 1)
-         groupPages = group
+         ' Only TIFF holds several pages in one file.
+         groupPages = group AndAlso encoder Is ImageFormat.Tiff
          Context.Config.LastExportImageFileType = IO.Path.GetExtension(result)
       End Sub
 
