@@ -106,8 +106,8 @@ Public Class OutputTests
    End Function
 
    ''' <summary>The word's box on its PDF page (top left corner and width), in points.</summary>
-   Private Shared Function PdfWordBox(file As String, word As String) As RectangleF
-      Dim box = Text.RegularExpressions.Regex.Match(RunTool("pdftotext", "-bbox """ & file & """ -"), "xMin=""([\d.]+)"" yMin=""([\d.]+)"" xMax=""([\d.]+)""[^>]*>" & word & "<")
+   Private Shared Function PdfWordBox(file As String, word As String, Optional page As Integer = 1) As RectangleF
+      Dim box = Text.RegularExpressions.Regex.Match(RunTool("pdftotext", $"-f {page} -l {page} -bbox """ & file & """ -"), "xMin=""([\d.]+)"" yMin=""([\d.]+)"" xMax=""([\d.]+)""[^>]*>" & word & "<")
       Dim n = Function(i As Integer) Single.Parse(box.Groups(i).Value, Globalization.CultureInfo.InvariantCulture)
       Return New RectangleF(n(1), n(2), n(3) - n(1), 0)
    End Function
@@ -118,6 +118,9 @@ Public Class OutputTests
       Dim before = CupsPdfs()
       fx.Ui(Sub()
                MakeTwoPageForm()
+               fx.Form.Workspace.SelectedPage = Context.Formular.Pages(1)
+               fx.DropNewElement(Of SelTextBox)().Text = "Mustermann"
+               Context.Formular.Pages(1).Objects.OfType(Of SelTextBox).Single().Location = New PointF(100, 100)
                Dim task = PrintTask.CreateSimplePrintTask(Context.Formular)
                task.PrinterName = PdfPrinter
                task.ShowPrintOptimizationAfterPrint = False
@@ -130,6 +133,8 @@ Public Class OutputTests
       Dim fieldText = PdfWordBox(printed, "Mustermann")
       Assert.InRange(fieldText.X, 72, 90)
       Assert.InRange(fieldText.Y, 72, 90)
+      ' Page 2's field, at the same place, lands where page 1's does.
+      Assert.Equal(fieldText.Location, PdfWordBox(printed, "Mustermann", 2).Location)
       ' The text is as wide on paper as the program measures it (a unit is 1/100 inch, 0.72 pt).
       Dim measured As Single
       fx.Ui(Sub()
@@ -138,6 +143,31 @@ Public Class OutputTests
                End Using
             End Sub)
       Assert.InRange(fieldText.Width, measured * 0.9F, measured * 1.1F)
+   End Sub
+
+   <Fact>
+   Public Sub PrintDialog_CurrentPage_PrintsOnlyThePageShown()
+      Dim before = CupsPdfs()
+      ' In the print dialog "Aktuelle Seite drucken" is chosen, then Drucken.
+      Dim answer = Function(f As Form) As Boolean
+                      Dim dialog = TryCast(f, PrintDialogView)
+                      If dialog Is Nothing OrElse Not dialog.Visible Then Return False
+                      dialog.RC_SelectedPages.SelectedItem = dialog.PrintRangeItemCurrentPage
+                      dialog.B_Print.PerformClick()
+                      Return True
+                   End Function
+      fx.Ui(Sub()
+               MakeTwoPageForm()
+               Dim task = PrintTask.CreateSimplePrintTask(Context.Formular)
+               task.PrinterName = PdfPrinter
+               task.ShowPrintOptimizationAfterPrint = False
+               task.ShowPrinterSettings = True
+               task.SelectedPage = Context.Formular.Pages(1)
+               Assert.True(task.ExecutePrintTask(Nothing))
+            End Sub, answer)
+      Dim printed = WaitForNewCupsPdf(before)
+      Assert.Equal(1, PdfPageCount(printed))
+      Assert.DoesNotContain("Mustermann", PdfText(printed))
    End Sub
 
    <Fact>

@@ -108,7 +108,8 @@ Namespace App.Core.OutputTasks
         Private Sub PrintDokument_Print(sender As Object, e As PrintPageEventArgs)
             Try
                 ' A new renderable is made per page, because each PrintPage event supplies its own
-                ' Graphics.
+                ' Graphics. Mono's is the previous page's, still transformed: it starts untransformed.
+                e.Graphics.ResetTransform()
                 printContext.RenderTarget = renderableProvider.Invoke(e.Graphics)
                 printContext.Landscape = e.PageSettings.Landscape
                 printContext.PrinterPaperSize = New USize(e.PageBounds.Size)

@@ -465,7 +465,12 @@ Public Class PrintDialogView
             model.PrintDocument.PrinterSettings.PrintRange = PrintRange.AllPages
             TB_PageArea.Text = ""
         ElseIf RC_SelectedPages.SelectedItem Is PrintRangeItemCurrentPage Then
-            model.PrintDocument.PrinterSettings.PrintRange = PrintRange.CurrentPage
+            Try
+                model.PrintDocument.PrinterSettings.PrintRange = PrintRange.CurrentPage
+            Catch ex As InvalidEnumArgumentException
+                ' Mono's setter refuses CurrentPage; its field takes it, as .NET's setter does.
+                GetType(PrinterSettings).GetField("print_range", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(model.PrintDocument.PrinterSettings, PrintRange.CurrentPage)
+            End Try
             TB_PageArea.Text = ""
         ElseIf RC_SelectedPages.SelectedItem Is PrintRangeItemCustom Then
             model.PrintDocument.PrinterSettings.PrintRange = PrintRange.SomePages
