@@ -277,7 +277,9 @@ Public Class ZoomControl
                     BorderBrush = New SolidBrush(Color.FromArgb(115, 131, 153))
             End Select
             e.Graphics.FillEllipse(Backbrush, BorderRect)
-            e.Graphics.DrawEllipse(New Pen(BorderBrush), BorderRect)
+            Using BorderPen As New Pen(BorderBrush)
+                e.Graphics.DrawEllipse(BorderPen, BorderRect)
+            End Using
             Dim RectLine As New Rectangle(4, (ClientRectangle.Width - 2) / 2, ClientRectangle.Height - 8, 2)
             Dim LineBrush As New LinearGradientBrush(RectLine.Location, New Point(RectLine.Right, RectLine.Bottom), Color.FromArgb(129, 126, 110), Color.FromArgb(101, 98, 83))
             e.Graphics.SmoothingMode = SmoothingMode.None
@@ -289,7 +291,11 @@ Public Class ZoomControl
                 Dim LineBrush1 As New LinearGradientBrush(RectLine1.Location, New Point(RectLine1.Right, RectLine1.Bottom), Color.FromArgb(129, 126, 110), Color.FromArgb(101, 98, 83))
 
                 e.Graphics.FillRectangle(LineBrush1, RectLine1)
+                LineBrush1.Dispose()
             End If
+            LineBrush.Dispose()
+            BorderBrush.Dispose()
+            Backbrush.Dispose()
         End Sub
 
     End Class
@@ -320,7 +326,7 @@ Public Class ZoomControl
             OldVal = Value
             SetValueInternal(GetValue(e.X))
             RaiseValueChanged(OldVal)
-            ' Old now equals new, so the ValueChanged raised on release reports no further change.
+            ' Old now equals new, so release reports no further change.
             OldVal = Value
         End If
         MyBase.OnMouseDown(e)
@@ -357,11 +363,12 @@ Public Class ZoomControl
     End Sub
 
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+        Dim WasDragging As Boolean = TrackerState = TrackerStates.Pressed
         TrackerState = TrackerStates.Normal
         Invalidate(GetInvalidationTrackRect(Value))
-        ' ValueChanged marks the end of a gesture, reported against the value from mouse down;
+        ' ValueChanged marks the end of a drag, reported against the value from mouse down;
         ' ValueChange already fired for each step before it.
-        RaiseValueChanged(OldVal)
+        If WasDragging AndAlso Value <> OldVal Then RaiseValueChanged(OldVal)
         MyBase.OnMouseUp(e)
     End Sub
 
@@ -373,10 +380,13 @@ Public Class ZoomControl
 
         ' A dark line with a light line one pixel below it, and the same for the tick, gives an
         ' engraved look.
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(138, 156, 184)), SliderRectangle.Left, SliderRectangle.Top, SliderRectangle.Right - 1, SliderRectangle.Top)
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(138, 156, 184)), TickRect.Left, TickRect.Top, TickRect.Left, TickRect.Bottom - 1)
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(222, 234, 247)), SliderRectangle.Left, SliderRectangle.Bottom, SliderRectangle.Right - 1, SliderRectangle.Bottom)
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(222, 234, 247)), TickRect.Right, TickRect.Top + 1, TickRect.Right, TickRect.Bottom)
+        Dim DarkPen As New Pen(Color.FromArgb(138, 156, 184)), LightPen As New Pen(Color.FromArgb(222, 234, 247))
+        e.Graphics.DrawLine(DarkPen, SliderRectangle.Left, SliderRectangle.Top, SliderRectangle.Right - 1, SliderRectangle.Top)
+        e.Graphics.DrawLine(DarkPen, TickRect.Left, TickRect.Top, TickRect.Left, TickRect.Bottom - 1)
+        e.Graphics.DrawLine(LightPen, SliderRectangle.Left, SliderRectangle.Bottom, SliderRectangle.Right - 1, SliderRectangle.Bottom)
+        e.Graphics.DrawLine(LightPen, TickRect.Right, TickRect.Top + 1, TickRect.Right, TickRect.Bottom)
+        DarkPen.Dispose()
+        LightPen.Dispose()
 
         ' Six points: a flat top, sides down to the track and a point at the bottom centre. The
         ' index edits below depend on this order.
@@ -405,13 +415,15 @@ Public Class ZoomControl
 
         ' The highlight layer is the border shape inset by one pixel.
         Dim TrackerPoints As PointF() = TrackerPath.PathPoints
+        Dim TrackerTypes As Byte() = TrackerPath.PathTypes
         TrackerPoints(0) = New PointF(TrackerPoints(0).X + 1, TrackerPoints(0).Y + 1)
         TrackerPoints(1) = New PointF(TrackerPoints(1).X - 1, TrackerPoints(1).Y + 1)
         TrackerPoints(2) = New PointF(TrackerPoints(2).X - 1, TrackerPoints(2).Y)
         TrackerPoints(3) = New PointF(TrackerPoints(3).X, TrackerPoints(3).Y - 1)
         TrackerPoints(4) = New PointF(TrackerPoints(4).X, TrackerPoints(4).Y - 1)
         TrackerPoints(5) = New PointF(TrackerPoints(5).X + 1, TrackerPoints(5).Y)
-        TrackerPath = New GraphicsPath(TrackerPoints, TrackerPath.PathTypes)
+        TrackerPath.Dispose()
+        TrackerPath = New GraphicsPath(TrackerPoints, TrackerTypes)
         e.Graphics.FillPath(HighLightBrush, TrackerPath)
 
         ' The body is the highlight shape with its lower four points raised one pixel, which
@@ -420,8 +432,13 @@ Public Class ZoomControl
         For n As Integer = 2 To 5
             TrackerPoints(n) = New PointF(TrackerPoints(n).X, TrackerPoints(n).Y - 1)
         Next
-        TrackerPath = New GraphicsPath(TrackerPoints, TrackerPath.PathTypes)
+        TrackerPath.Dispose()
+        TrackerPath = New GraphicsPath(TrackerPoints, TrackerTypes)
         e.Graphics.FillPath(TrackerBackBrush, TrackerPath)
+        TrackerPath.Dispose()
+        BorderBrush.Dispose()
+        HighLightBrush.Dispose()
+        TrackerBackBrush.Dispose()
         MyBase.OnPaint(e)
     End Sub
 
@@ -493,9 +510,9 @@ Public Class ZoomControl
     End Sub
 
     Protected Overridable Sub SetValueInternal(NewValue As Single)
-        If NewValue = _Value Then Exit Sub
         If NewValue < MinValue Then NewValue = MinValue
         If NewValue > MaxValue Then NewValue = MaxValue
+        If NewValue = _Value Then Exit Sub
         Dim NewOldValue As Single = Value
         ' Both rectangles are computed before _Value changes. The old one erases the previous
         ' tracker and the new one repaints it at its target.
@@ -530,7 +547,7 @@ Public Class ZoomControl
         ' moves a value that already sits on a tenth. So 1.0 gives 1.1, 1.04 gives 1.1 and 1.1
         ' gives 1.2. Results above MaxValue are clamped by SetValueInternal.
         Dim NewVal As Single = Math.Ceiling(CSng((OldVal + 0.01) * 10)) / 10
-        If NewVal = OldVal Then Exit Sub
+        If NewVal = OldVal OrElse Value >= MaxValue Then Exit Sub
 
         RaiseBeginZoom()
         SetValueInternal(NewVal)
