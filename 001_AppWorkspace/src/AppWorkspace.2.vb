@@ -249,10 +249,10 @@ Partial Public Class AppWorkspace
 
             Public ReadOnly Property Datas As String()
                 Get
-                    Dim tmpArray As New Queue(Of Object)
+                    Dim tmpArray As New Queue(Of String)
 
                     For Each DataObj As T In Me
-                        tmpArray.Enqueue(DataObj.Data)
+                        tmpArray.Enqueue(Convert.ToString(DataObj.Data))
                     Next
 
                     Return tmpArray.ToArray
