@@ -787,9 +787,10 @@ Partial Public Class AppWorkspace
             ' Intersect counts any overlap between band and path. The other mode requires the
             ' path's whole bounding box to lie inside the band.
             If Modus = RubberBandModie.Intersect Then
-                Dim bandRegion As New Region(RotatedRubberBand)
-                bandRegion.Intersect(RotatedobjPath)
-                Return Not bandRegion.IsEmpty(g)
+                Using bandRegion As New Region(RotatedRubberBand)
+                    bandRegion.Intersect(RotatedobjPath)
+                    Return Not bandRegion.IsEmpty(g)
+                End Using
             Else
                 Return RotatedRubberBand.Contains(RotatedobjPath.GetBounds())
             End If
@@ -831,7 +832,11 @@ Partial Public Class AppWorkspace
 
         Public Property ClipCanvas As Boolean
             Get
-                Return Graphics.Clip.GetBounds(Graphics).Equals(CanvasClip)
+                Dim currentTransform As Matrix = Graphics.Transform
+                Graphics.ResetTransform()
+                Dim result As Boolean = Graphics.Clip.GetBounds(Graphics).Equals(CanvasClip)
+                Graphics.Transform = currentTransform
+                Return result
             End Get
             Set(value As Boolean)
                 If value Then
