@@ -497,7 +497,7 @@ Partial Public Class AppWorkspace
             ' With a Nothing renderer, the image also becomes Nothing. This method records the
             ' undo change and redraws, including the thumbnail.
             _BackgroundImage = If(ImageRenderer Is Nothing, Nothing, ImageRenderer.Image)
-            _TurboImageRenderer = ImageRenderer
+            If ImageRenderer IsNot _TurboImageRenderer Then TurboImageRenderer = ImageRenderer
             URHelper.CheckForChanges(URItemImage, BackgroundImage)
             RedrawCanvas(True)
         End Sub
@@ -547,6 +547,7 @@ Partial Public Class AppWorkspace
                 ' Loading must not create undo entries. Normal mode is restored only at the end of
                 ' this method.
                 URHelper.Mode = UndoRedo.URHelperMode.DisableChanges
+                Try
                 ' Zuerst einmal die nackte Seite laden
                 CanvasSize = .GetSize("CanvasSize")
                 CanvasMargin = .GetPadding("CanvasMargin")
@@ -568,7 +569,9 @@ Partial Public Class AppWorkspace
                     Objects.Add(Obj)
                 Next
 
-                URHelper.Mode = UndoRedo.URHelperMode.Normal
+                Finally
+                    URHelper.Mode = UndoRedo.URHelperMode.Normal
+                End Try
             End With
         End Sub
 
@@ -585,7 +588,9 @@ Partial Public Class AppWorkspace
                 Dim Quality = If(SaveBGCompressed, System.Drawing.Imaging.ImageFormat.Jpeg, System.Drawing.Imaging.ImageFormat.Png)
                 Dim Extension = If(SaveBGCompressed, "jpg", "png")
 
-                .SetImage("BackgroundImage", GetCompressedImage(), Quality, Extension)
+                Dim CompressedImage = GetCompressedImage()
+                .SetImage("BackgroundImage", CompressedImage, Quality, Extension)
+                If CompressedImage IsNot Nothing AndAlso CompressedImage IsNot BackgroundImage Then CompressedImage.Dispose()
 
                 Dim ObjectsNode = pageNode.GetOrAddSingleElement("Objects")
 
@@ -771,12 +776,12 @@ Partial Public Class AppWorkspace
 
         ''' <summary>wird aufgerufen um alle Cursorevents eines Objektes zu starten.</summary>
         Private Sub RaiseObjectEvent(ByVal ObjEvent As ObjRaiseMethod)
-            ' The count is read once, and objects are visited from the highest index down, so the
+            ' The objects are copied once, and visited from the highest index down, so the
             ' last-added object is always notified first.
-            Dim LastIndex = Objects.Count - 1
-            For i = 0 To LastIndex
-                ObjEvent.Invoke(Objects(LastIndex - i))
-            Next
+            Dim PendingObjects As New Stack(Objects)
+            While PendingObjects.Count > 0
+                ObjEvent.Invoke(PendingObjects.Pop())
+            End While
         End Sub
 #End Region
 
