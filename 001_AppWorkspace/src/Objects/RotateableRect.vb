@@ -53,9 +53,12 @@ Namespace Objects
             Next
             ' The box is read while the corners are turned by the requested angle.
             Dim result = WrappedRotatedRect
+            Dim oldAngle As Single = _angle
+            _angle = Angle
             For Each Eckpunkt As Eckpunkt In Me.Eckpunkte
-                Eckpunkt.UpdateWinkel(Me.Angle, RotatePoint)
+                Eckpunkt.UpdateWinkel(oldAngle, RotatePoint)
             Next
+            _angle = oldAngle
             Return result
         End Function
 
@@ -91,8 +94,8 @@ Namespace Objects
                     Dim np As PointF = NextPoint.RotatedPoint
                     'Die distanz zwischen rp und this
                     Dim r As Double = Math.Sqrt(Math.Pow(Me.RotatedX - rp.X, 2) + Math.Pow(Me.RotatedY - rp.Y, 2))
-                    'Der Winkel zwischen np und rp
-                    Dim t As Double = Math.Atan2(rp.Y - np.Y, rp.X - np.X)
+                    'Der Winkel zwischen der Kante zu np und rp
+                    Dim t As Double = Math.Atan2(rp.Y - Me.RotatedY, rp.X - Me.RotatedX) - Math.Atan2(np.Y - Me.RotatedY, np.X - Me.RotatedX)
                     Return Math.Abs(Math.Sin(t) * r)
                 End Get
                 'Passt die Breite des Rechtecks an, damit der gewünschte Abstand herrscht
