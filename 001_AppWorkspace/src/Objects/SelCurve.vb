@@ -59,7 +59,7 @@ Namespace Objects
         Protected Overrides Sub InitializeComponents(Owner As AppWorkspacePage, CoreData As SelectableObject.CoreBase, DrawLevel As DrawPriority)
             ' Snapingangles init
             Me.SnapingAngles.AddRange({0, 45, 90, 135, 180, 225, 270, 315})
-            Me.SnapingStartEndPointAngles.AddRange({0, 45, 90, 135, 180, 225, 270})
+            Me.SnapingStartEndPointAngles.AddRange({0, 45, 90, 135, 180, 225, 270, 315})
             MyBase.InitializeComponents(Owner, CoreData, DrawLevel)
         End Sub
 
