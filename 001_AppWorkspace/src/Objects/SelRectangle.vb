@@ -27,7 +27,7 @@ Namespace Objects
         End Sub
         Private Sub New(Owner As AppWorkspacePage, rect As RectangleF, DrawLevel As DrawPriority)
             MyBase.New()
-            InitializeComponents(Owner, New CoreRectangle(rect), DrawPriority.Level2)
+            InitializeComponents(Owner, New CoreRectangle(rect), DrawLevel)
         End Sub
         ''' <summary>
         ''' Passing False skips InitializeComponents, so the subclass has to call it itself. True
