@@ -24,7 +24,7 @@ Namespace Objects
         End Sub
         Private Sub New(Owner As AppWorkspacePage, rect As RectangleF, DrawLevel As DrawPriority)
             MyBase.New()
-            Me.InitializeComponents(Owner, New CoreRectangle(rect), DrawPriority.Level2)
+            Me.InitializeComponents(Owner, New CoreRectangle(rect), DrawLevel)
         End Sub
         Protected Sub New(InitializeCompoents As Boolean)
             If InitializeCompoents Then InitializeComponents(Nothing, New CoreRectangle(Nothing), Me.DrawLevel)
