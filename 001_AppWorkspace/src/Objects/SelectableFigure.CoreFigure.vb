@@ -116,6 +116,8 @@ Namespace Objects
                         ' the pen when there is one. An unrotated (0,0,100,50) with a pen of width
                         ' 10 gives roughly (-5,-5,110,60).
                         Me(CachedItemRotatedOutlineObjRectBounds) = OutlinePath.GetBounds
+                        OutlinePath.Dispose()
+                        RotateMatrix.Dispose()
                     End If
                     Return DirectCast(Me(CachedItemRotatedOutlineObjRectBounds), RectangleF)
                 End Get
@@ -162,7 +164,7 @@ Namespace Objects
                         _BorderPen = Nothing
                     Else
                         'Prüfen, ob die Farbe des SourceObjekts gleich der Farbe des Clones ist
-                        Dim ColorChangedInBorderPen As Boolean = Not (Me.BorderPen.Color.ToArgb = .BorderPen.Color.ToArgb AndAlso
+                        Dim ColorChangedInBorderPen As Boolean = Me.BorderPen Is Nothing OrElse Not (Me.BorderPen.Color.ToArgb = .BorderPen.Color.ToArgb AndAlso
                                 Me.BorderPen.Width = .BorderPen.Width) OrElse Not (Me.BorderPen.DashStyle = .BorderPen.DashStyle)
                         ' The source pen is cloned, so later changes to one core's pen do not
                         ' reach the other core.
