@@ -455,7 +455,9 @@ Namespace Objects
                 e.AutoScale = True
                 e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 ' A pen width of 0 draws one device pixel regardless of scaling.
-                e.Graphics.DrawRectangle(New Pen(Color.FromArgb(77, 115, 153), 0.0F), Me.Rect.Left, Me.Rect.Top, Me.Rect.Width, Me.Rect.Height)
+                Using GrabStripPen As New Pen(Color.FromArgb(77, 115, 153), 0.0F)
+                    e.Graphics.DrawRectangle(GrabStripPen, Me.Rect.Left, Me.Rect.Top, Me.Rect.Width, Me.Rect.Height)
+                End Using
             End If
         End Sub
 
@@ -472,16 +474,20 @@ Namespace Objects
                 e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 ' The stem runs from the handle centre down to RotateGrabPaddingTop + 1 below the
                 ' handle.
-                e.Graphics.DrawLine(
-                    New Pen(Color.FromArgb(70, 70, 70)),
-                    GrabBox.Left + GrabBox.Width / 2,
-                    GrabBox.Top + GrabBox.Height / 2, _
-                    GrabBox.Left + GrabBox.Width / 2,
-                    GrabBox.Bottom + Me.RotateGrabPaddingTop + 1)
+                Using StemPen As New Pen(Color.FromArgb(70, 70, 70))
+                    e.Graphics.DrawLine(
+                        StemPen,
+                        GrabBox.Left + GrabBox.Width / 2,
+                        GrabBox.Top + GrabBox.Height / 2, _
+                        GrabBox.Left + GrabBox.Width / 2,
+                        GrabBox.Bottom + Me.RotateGrabPaddingTop + 1)
+                End Using
                 With e.Graphics
                     .FillEllipse(Brushes.LightGreen, GrabBox)
                     e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-                    .DrawEllipse(New Pen(Color.FromArgb(20, 20, 20), 1), GrabBox)
+                    Using OutlinePen As New Pen(Color.FromArgb(20, 20, 20), 1)
+                        .DrawEllipse(OutlinePen, GrabBox)
+                    End Using
                 End With
             End If
             ' Positions 1 to 8 are the resize handles. The rotate handle is drawn above, and only
