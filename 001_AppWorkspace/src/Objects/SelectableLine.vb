@@ -387,11 +387,15 @@ Namespace Objects
                     ObjPath = CoreData.RotatedOutlineObjPath
                 Else
                     ObjPath = RotatedObjPath.Clone
-                    ObjPath.Widen(New Pen(Brushes.Black, 6 / ScaleFactor))
+                    Using WidenPen As New Pen(Brushes.Black, 6 / ScaleFactor)
+                        ObjPath.Widen(WidenPen)
+                    End Using
                 End If
                 ' The path is tested with the rotated location and the grab boxes with the scaled
                 ' one, because the boxes are built from unrotated, scaled coordinates.
-                Return ObjPath.IsVisible(e.RotatedLocation) OrElse StartPointGrabBoxRect.Contains(ScaledPos) OrElse EndPointGrabBoxRect.Contains(ScaledPos)
+                Dim Hit As Boolean = ObjPath.IsVisible(e.RotatedLocation) OrElse StartPointGrabBoxRect.Contains(ScaledPos) OrElse EndPointGrabBoxRect.Contains(ScaledPos)
+                If LinePen.Width < 6 / ScaleFactor Then ObjPath.Dispose()
+                Return Hit
             End If
         End Function
 
@@ -514,7 +518,7 @@ Namespace Objects
                     End If
                 End Get
                 Set(value As PointF)
-                    If value <> Endpoint(Side) Then
+                    If value <> UnrotatedEndpoint(Side) Then
                         RaiseStartPropertyChanged()
                         If Side = IEndContainer.Side.Startside Then
                             _UnrotatedStartsidePoint = value
