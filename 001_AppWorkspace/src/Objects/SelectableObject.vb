@@ -45,17 +45,21 @@ Public MustInherit Class SelectableObject
                 Dim OrigOwner As AppWorkspacePage = Owner
                 Dim OrigAppWorkspace As AppWorkspace = Nothing
                 Dim NewAppWorkspace As AppWorkspace = Nothing
+                Dim RemovedFromOrig As Boolean = False
+                Dim AddedToNew As Boolean = False
 
                 'Lock auf das Owner Objekt, um Redraw zu verhindern
                 SyncLock AppWorkspaceChangeLock
                     Try
                         If OrigOwner IsNot Nothing Then
                             OrigOwner.Objects.Remove(Me)
+                            RemovedFromOrig = True
                             OrigAppWorkspace = OrigOwner.AppWorkspace
                         End If
                         _Owner = value
                         If value IsNot Nothing Then
                             value.Objects.Add(Me)
+                            AddedToNew = True
                             NewAppWorkspace = value.AppWorkspace
                         End If
                         If OrigAppWorkspace IsNot NewAppWorkspace Then
@@ -63,9 +67,12 @@ Public MustInherit Class SelectableObject
                         End If
                     Catch ex As Exception
                         ' On any failure, including one inside the workspace-change handling,
-                        ' _Owner reverts to the previous page and an ArgumentException is thrown.
+                        ' _Owner and the page lists revert to the previous page and an
+                        ' ArgumentException is thrown.
                         _Owner = OrigOwner
-                        Throw New ArgumentException("Registrierung beim neuen Owner fehlgeschlagen")
+                        If AddedToNew Then value.Objects.Remove(Me)
+                        If RemovedFromOrig Then OrigOwner.Objects.Add(Me)
+                        Throw New ArgumentException("Registrierung beim neuen Owner fehlgeschlagen", ex)
                     End Try
                 End SyncLock
             End If
