@@ -335,9 +335,9 @@ Imports System.Runtime.CompilerServices
     End Function
 
     Public Function GetSingle(elementName As String) As Single
-        ' Dots become commas to match the de-DE decimal separator. Parsing then falls back to
+        ' Dots become the decimal separator of the parse culture. Parsing then falls back to
         ' Convert.ToSingle and finally to ParseSingleManual; only the last failure is reported.
-        Dim strActValue = GetString(elementName).Replace(".", ",")
+        Dim strActValue = GetString(elementName).Replace(".", parseCulture.NumberFormat.NumberDecimalSeparator)
         Try
             Return Single.Parse(strActValue, parseCulture)
         Catch ex As Exception
@@ -770,6 +770,7 @@ Imports System.Runtime.CompilerServices
             Me.New(other.Data)
             Me.ScriptVersion = other.ScriptVersion
             Me.GeneratedBy = other.GeneratedBy
+            Me.FontLoader = other.FontLoader
 
             For Each item As DictionaryEntry In other.FixedElements
                 FixedElements.Add(item.Key, item.Value)
@@ -818,8 +819,8 @@ Imports System.Runtime.CompilerServices
             If str.Length >= 3 AndAlso str.First() = "{" AndAlso str.Last() = "}" Then
                 Dim intSub = str.Substring(1, str.Length - 2)
                 If (IsNumeric(intSub)) Then
-                    Dim result As Integer = Integer.Parse(intSub)
-                    If result >= 0 Then Return result
+                    Dim result As Integer
+                    If Integer.TryParse(intSub, result) AndAlso result >= 0 Then Return result
                 End If
             End If
             Return -1
