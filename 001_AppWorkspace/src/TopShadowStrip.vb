@@ -82,12 +82,21 @@ Public Class TopShadowStrip
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         If ClientRectangle.Width = 0 OrElse ClientRectangle.Height = 0 Then Exit Sub
-        e.Graphics.FillRectangle(BackBrush, ClientRectangle)
+        Dim d As Brush = If(BackRenderBrush Is Nothing, Nothing, BackRenderBrush.Invoke(ClientRectangle))
+        If d IsNot Nothing Then
+            e.Graphics.FillRectangle(d, ClientRectangle)
+        Else
+            Using fallback As New SolidBrush(BackColor)
+                e.Graphics.FillRectangle(fallback, ClientRectangle)
+            End Using
+        End If
 
         ' Four one-pixel rows fade downward, with alpha 63.75 * (4 - n) rounding to 255, 191, 128
         ' and 64.
         For n As Integer = 0 To 3
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(63.75 * (4 - n), TopShadowColor)), 0, n, Width, 1)
+            Using shadow As New SolidBrush(Color.FromArgb(63.75 * (4 - n), TopShadowColor))
+                e.Graphics.FillRectangle(shadow, 0, n, Width, 1)
+            End Using
         Next
     End Sub
 
