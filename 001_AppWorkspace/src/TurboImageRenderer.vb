@@ -46,6 +46,8 @@ Partial Public Class AppWorkspace
                                     If SupportAlphaImage = False Then g.Clear(Color.White)
                                     g.DrawImage(Value, 0, 0, Value.Width, Value.Height)
                                 End Using
+                                If _OriginalImgPair IsNot Nothing AndAlso _OriginalImgPair.CopyCount = 1 AndAlso
+                                        _OriginalImgPair.Image IsNot Value Then _OriginalImgPair.Image.Dispose()
                                 ' CopyCount 1 marks the converted bitmap as one drawing step from
                                 ' the caller's image. An image used unchanged gets 0.
                                 _OriginalImgPair = New ImgPair(img, 1)
@@ -121,8 +123,8 @@ Partial Public Class AppWorkspace
         ''' </summary>
         Public Sub RenderImage(g As Graphics, destRect As RectangleF)
             If Image IsNot Nothing Then
+                Dim imgInterpolationMode = g.InterpolationMode
                 Try
-                    Dim imgInterpolationMode = g.InterpolationMode
                     g.InterpolationMode = InterpolationMode.Low
 
                     Dim g_VisibleClipBounds = g.VisibleClipBounds
@@ -142,9 +144,10 @@ Partial Public Class AppWorkspace
                                 img.Height / destRect.Height * mydestRect.Height)
                         g.DrawImage(img, mydestRect, sourceRect, GraphicsUnit.Pixel)
                     End If
-                    g.InterpolationMode = imgInterpolationMode
                 Catch ex As Exception
 
+                Finally
+                    g.InterpolationMode = imgInterpolationMode
                 End Try
             End If
         End Sub
@@ -280,9 +283,10 @@ Partial Public Class AppWorkspace
         Protected Overridable Sub Dispose(disposing As Boolean)
             If Not Me.disposedValue Then
                 If disposing Then
-                    ' Only cached copies are disposed here. Image and the original pair are left
-                    ' alone.
+                    ' Cached copies are disposed here, and the original pair too when it is a
+                    ' converted bitmap owned by this renderer. A caller's image is left alone.
                     ClearCache()
+                    If _OriginalImgPair IsNot Nothing AndAlso _OriginalImgPair.CopyCount = 1 Then _OriginalImgPair.Image.Dispose()
                 End If
 
             End If
