@@ -67,6 +67,6 @@ Public Class XmlMaskDumpGenerator
 
     Private Function MaskedValue(ByVal val As String) As String
         ' Each ASCII letter becomes X and the length is kept, e.g. "Ab-12" gives "XX-12".
-        Return Regex.Replace(val, "[A-Z|a-z]", "X")
+        Return Regex.Replace(val, "[A-Za-z]", "X")
     End Function
 End Class
