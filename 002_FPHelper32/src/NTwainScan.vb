@@ -19,6 +19,7 @@ Public Class NTwainScan
     Private scannedImagePathColl As New List(Of String)
     Private transferError As OperationException = Nothing
     Private scannedImagesValid As Boolean = False
+    Private setupTmpFileColl As New List(Of String)
 
     Public Sub New(ByVal useDms As Boolean)
         twain = New TwainSession(appId)
@@ -153,9 +154,11 @@ Public Class NTwainScan
                 settingFileFormatSuccessful = False
             End If
             If settingFileFormatSuccessful = True Then
+                Dim setupTmpFile As String = System.IO.Path.GetTempFileName()
+                setupTmpFileColl.Add(setupTmpFile)
                 Dim setupXfer As New TWSetupFileXfer() With {
                     .Format = bestFormat,
-                    .FileName = System.IO.Path.GetTempFileName()
+                    .FileName = setupTmpFile
                 }
                 Dim setFileError As ReturnCode = src.DGControl.SetupFileXfer.Set(setupXfer)
                 ' Only logged. The transfer continues with the source's own file settings.
@@ -177,18 +180,20 @@ Public Class NTwainScan
             Case XferMech.Native
                 LogAction("Fetch Image Native")
                 Try
-                    Dim imageStr As System.IO.Stream = e.GetNativeImageStream()
-                    If imageStr IsNot Nothing Then
-                        Dim nativeImage As Image = Image.FromStream(imageStr)
-                        LogAction("Image loaded")
-                        Dim savePath As String = System.IO.Path.GetTempFileName()
-                        ' Saved as PNG even though the temp name ends in .tmp.
-                        nativeImage.Save(savePath, System.Drawing.Imaging.ImageFormat.Png)
-                        LogAction("Image saved")
-                        scannedImagePathColl.Add(savePath)
-                    Else
-                        LogAction($"Error: GetNativeImageStream returns Empty Stream")
-                    End If
+                    Using imageStr As System.IO.Stream = e.GetNativeImageStream()
+                        If imageStr IsNot Nothing Then
+                            Using nativeImage As Image = Image.FromStream(imageStr)
+                                LogAction("Image loaded")
+                                Dim savePath As String = System.IO.Path.GetTempFileName()
+                                ' Saved as PNG even though the temp name ends in .tmp.
+                                nativeImage.Save(savePath, System.Drawing.Imaging.ImageFormat.Png)
+                                LogAction("Image saved")
+                                scannedImagePathColl.Add(savePath)
+                            End Using
+                        Else
+                            LogAction($"Error: GetNativeImageStream returns Empty Stream")
+                        End If
+                    End Using
                 Catch ex As Exception
                     ' Stored rather than thrown, since this may run off the UI thread. The wait
                     ' loop stops on it and GetImagePaths rethrows it.
@@ -269,6 +274,11 @@ Public Class NTwainScan
                 ' deleted.
                 If tmpFile IsNot Nothing AndAlso Not scannedImagesValid Then
                     System.IO.File.Delete(tmpFile)
+                End If
+            Next
+            For Each setupFile As String In setupTmpFileColl
+                If Not scannedImagesValid OrElse Not scannedImagePathColl.Contains(setupFile, StringComparer.OrdinalIgnoreCase) Then
+                    System.IO.File.Delete(setupFile)
                 End If
             Next
         Catch ex As Exception
