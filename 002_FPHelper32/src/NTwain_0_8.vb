@@ -111,7 +111,7 @@ Public Class NTwain_0_8
         ' the source's dialog.
         msgLoopForm.TopMost = True
         msgLoopForm.TopMost = False
-        Dim hwnd As New System.Runtime.InteropServices.HandleRef()
+        Dim hwnd As System.Runtime.InteropServices.HandleRef = Me.hwnd
         Dim result As ReturnCode = twain.EnableSource(SourceEnableMode.ShowUI, False, hwnd)
         ' Cancel from EnableSource means the user declined, so it is reported as an abort rather
         ' than an error.
@@ -150,12 +150,13 @@ Public Class NTwain_0_8
             ' We got back an in-memory transfer
             Try
                 Program.LogAction("Fetch Image from Memory")
-                Dim img As System.Drawing.Image = e.Data.GetDrawingBitmap
-                If Not IO.File.Exists(scannedImagePath) Then
-                    transferError = New OperationException(Program.ErrorId.Scan_ImageSaveError, "Der erstellte temporäre Pfad existierte nicht.")
-                Else
-                    img.Save(scannedImagePath, System.Drawing.Imaging.ImageFormat.Png)
-                End If
+                Using img As System.Drawing.Image = e.Data.GetDrawingBitmap
+                    If Not IO.File.Exists(scannedImagePath) Then
+                        transferError = New OperationException(Program.ErrorId.Scan_ImageSaveError, "Der erstellte temporäre Pfad existierte nicht.")
+                    Else
+                        img.Save(scannedImagePath, System.Drawing.Imaging.ImageFormat.Png)
+                    End If
+                End Using
 
             Catch ex As Exception
                 Try
