@@ -19,13 +19,14 @@ Public Class WIA_XP
            Dim wiaImage As WIALib.ItemClass = Nothing
            Dim singleWiaImage As WIALib.ItemClass = Nothing
            Dim tmpFile As String = Nothing
+           Dim ff As FocusForm = Nothing
            Try
                wiaManager = New WiaClass
                wiaDevs = wiaManager.Devices
-               If Not HasScanners(wiaManager.Devices) Then
+               If Not HasScanners(wiaDevs) Then
                    Throw New OperationException(Program.ErrorId.Scan_NoScannerFound)
                End If
-               Dim ff = New FocusForm()
+               ff = New FocusForm()
                ff.Show()
                wiaImage = wiaManager.Create(Reflection.Missing.Value)
                ' Nothing here means no device was chosen, so the method returns Nothing instead
@@ -65,6 +66,7 @@ Public Class WIA_XP
                ' wait dialog is aborted; Join lets it end (and Mono print the abort) before the
                ' status line is written.
                If t.IsAlive Then t.Abort() : t.Join()
+               If ff IsNot Nothing Then ff.Dispose()
            End Try
            Return tmpFile
        End Function
