@@ -49,7 +49,7 @@ Public Class Bridge32Service
             Dim executorThread = New Threading.Thread(
                      Sub()
                          Try
-                             Dim helperProcess = New Process()
+                             Using helperProcess = New Process()
                              helperProcess.StartInfo.FileName = Bridge32Path
                              helperProcess.StartInfo.RedirectStandardOutput = True
                              helperProcess.StartInfo.RedirectStandardError = True
@@ -64,6 +64,7 @@ Public Class Bridge32Service
                              ' stream.
                              consoleOutput = helperProcess.StandardOutput.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).LastOrDefault()
                              errorStream = helperProcess.StandardError.ReadToEnd()
+                             End Using
                          Catch ex As Exception
                              execException = ex
                          End Try
@@ -88,7 +89,7 @@ Public Class Bridge32Service
             End If
 
             If consoleOutput Is Nothing Then
-                If errorStream Is Nothing Then
+                If String.IsNullOrEmpty(errorStream) Then
                     Throw New Bridge32Exception("Das Hilfsprogramm zum FormPrinter hat keinerlei Antwort zurückgegeben. FehlerStream ist auch leer.", Bridge32ExceptionType.NoResponse, execException)
                 Else
                     Throw New Bridge32Exception("Das Hilfsprogramm zum FormPrinter hat keine Antwort zurückgegeben. FehlerStream: " & If(errorStream Is Nothing, "(leer)", errorStream), Bridge32ExceptionType.Crashed, execException)
