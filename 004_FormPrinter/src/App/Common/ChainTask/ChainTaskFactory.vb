@@ -18,9 +18,8 @@ Public Module ChainTaskFactory
         End Sub
 
         Public Overrides Sub InitializePerform(allData As IEnumerable(Of TData))
-            ' The whole data set becomes one sequence element, so the inner task is initialized
-            ' with exactly one group.
-            inner.InitializePerform({allData})
+            ' Each record becomes its own one-element group, matching the groups passed to Perform.
+            inner.InitializePerform(allData.Select(Function(d) DirectCast(New TData() {d}, IEnumerable(Of TData))))
         End Sub
 
         Public Overrides Function Perform(data As TData, arg As TArg) As TResult
