@@ -19,7 +19,7 @@ Public Class SmoothFilter
 
             Dim SourceMem As Byte() = SourceData.CopyToArray
 
-            Dim ResultMem As Byte() = ApplyFilterToRgb24Bytes(SourceMem, SourceData.Stride, SourceData.Height)
+            Dim ResultMem As Byte() = ApplyFilterToRgb24Bytes(SourceMem, SourceData.Stride, SourceData.Height, SourceData.Width * 3)
             Runtime.InteropServices.Marshal.Copy(ResultMem, 0, ResultData.Scan0, ResultMem.Length)
         Finally
             source.UnlockBits(SourceData)
@@ -33,6 +33,10 @@ Public Class SmoothFilter
     ''' apart and vertical neighbours one stride apart.
     ''' </summary>
     Public Shared Function ApplyFilterToRgb24Bytes(bmpPSource As Byte(), stride As Integer, height As Integer) As Byte()
+        Return ApplyFilterToRgb24Bytes(bmpPSource, stride, height, stride)
+    End Function
+
+    Private Shared Function ApplyFilterToRgb24Bytes(bmpPSource As Byte(), stride As Integer, height As Integer, rowBytes As Integer) As Byte()
         Dim bmpPResult(bmpPSource.Length - 1) As Byte
         Dim SumValue As Integer
         Dim ResVal As Integer
@@ -40,11 +44,11 @@ Public Class SmoothFilter
             Dim upper As Integer = (i - 1) * stride
             Dim middle As Integer = i * stride
             Dim lower As Integer = (i + 1) * stride
-            For j As Integer = 0 To stride - 1
+            For j As Integer = 0 To rowBytes - 1
                 Try
                     ' The first and last rows and the outer three bytes of each row are set to
                     ' 255.
-                    If i = 0 Or i = height - 1 Or j < 3 Or j > stride - 4 Then
+                    If i = 0 Or i = height - 1 Or j < 3 Or j > rowBytes - 4 Then
                         'Kanten auslassen
                         ResVal = 255
                     Else
