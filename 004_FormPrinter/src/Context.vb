@@ -453,6 +453,9 @@ Public Module Context
 														Return False
 													End Try
 												End Function).Count
+		For Each p In processes
+			p.Dispose()
+		Next
 		' The result is never below 1, even when no process name matches AppTitle.
 		Return Math.Max(mainInstanceCount, 1)
 	End Function

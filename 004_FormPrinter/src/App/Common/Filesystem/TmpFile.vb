@@ -33,6 +33,7 @@ Namespace App.Common.Filesystem
             If HasInstanced Then Throw New Exception("Die TmpFile-Klasse darf nur einmal instanziert werden")
 
             DeleteFileIfSingleInstance()
+            HasInstanced = True
         End Sub
 
 #End Region
@@ -85,7 +86,9 @@ Namespace App.Common.Filesystem
 
                 ' A process matches on its process name compared with the application title. The
                 ' current process counts too.
-                For Each p As Process In Process.GetProcesses
+                Dim allProcesses = Process.GetProcesses
+                Try
+                For Each p As Process In allProcesses
                     ' A process that ends while the list is read has no name any more and is not counted (as in Context).
                     Dim name As String
                     Try
@@ -105,6 +108,11 @@ Namespace App.Common.Filesystem
                     End If
 
                 Next
+                Finally
+                    For Each p As Process In allProcesses
+                        p.Dispose()
+                    Next
+                End Try
 
                 Return True
             End Get
