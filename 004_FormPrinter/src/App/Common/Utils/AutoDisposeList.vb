@@ -53,7 +53,7 @@ Public Class AutoDisposeList(Of T As IDisposable)
     Protected Overrides Sub SetItem(index As Integer, item As T)
         Dim itemToDispose = Me(index)
         MyBase.SetItem(index, item)
-        itemToDispose.Dispose()
+        DisposeItem(itemToDispose)
     End Sub
 
     Private Sub DisposeItem(ByVal item As T)
