@@ -23,6 +23,7 @@ Namespace App.Common.Utils
                 If img.Width < 1 OrElse img.Height < 1 Then
                     'Laden abbrechen und Ausnahme auslösen
                     img.Dispose()
+                    img = Nothing
                     ' The image is released before throwing so that the file lock is dropped.
                     Throw New InvalidOperationException("Das Bild hat keine gültigen Abmessungen (mindestens eine Abmessung ist 0)")
                 Else
