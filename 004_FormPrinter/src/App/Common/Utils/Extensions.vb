@@ -384,9 +384,9 @@ Namespace App.Common.Utils
         Function CorrectIfNotBetween(Of T As IComparable)(ByVal valueToCheck As T, ByVal lowerBound As T, ByVal upperBound As T) As T
             ' Unlike Range, the bounds are not checked for order and the lower bound is tested
             ' first: with bounds 5 and 1, the value 3 returns 5.
-            If valueToCheck.CompareTo(lowerBound) = -1 Then
+            If valueToCheck.CompareTo(lowerBound) < 0 Then
                 Return lowerBound
-            ElseIf valueToCheck.CompareTo(upperBound) = 1 Then
+            ElseIf valueToCheck.CompareTo(upperBound) > 0 Then
                 Return upperBound
             Else
                 Return valueToCheck

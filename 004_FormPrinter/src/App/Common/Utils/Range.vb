@@ -112,9 +112,9 @@ Namespace App.Common.Utils
             If range Is Nothing Then Throw New ArgumentNullException("range")
 
             'Prüfen, ob ein korrigieren nötig ist
-            If value.CompareTo(range.LowerBound) = -1 Then Return range.LowerBound
+            If value.CompareTo(range.LowerBound) < 0 Then Return range.LowerBound
             ' Clamps to the nearer bound: in 1..5, -3 gives 1, 7 gives 5 and 3 stays 3.
-            If value.CompareTo(range.UpperBound) = 1 Then Return range.UpperBound
+            If value.CompareTo(range.UpperBound) > 0 Then Return range.UpperBound
 
             Return value
         End Function
