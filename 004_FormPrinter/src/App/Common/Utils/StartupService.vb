@@ -19,6 +19,7 @@ Public Class StartupService
 			task.Invoke()
 			Return True
 		Catch ex As Exception
+			Context.Log.StartupService.TraceEvent(TraceEventType.Error, 0, "StartupTask failed: " & ex.ToString())
 			Return False
 		End Try
 	End Function
@@ -39,7 +40,9 @@ Public Class StartupService
 					mre.Set()
 				End Try
 			End Sub)
-		ThreadLauncher.StartThread(thread)
+		If Not ThreadLauncher.StartThread(thread) Then
+			mre.Set()
+		End If
 		Return mre
 	End Function
 #End Region
