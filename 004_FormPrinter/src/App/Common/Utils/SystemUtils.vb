@@ -81,7 +81,7 @@ Public Class SystemUtils
 	''' </summary>
 	Public Shared Function GetInstalledDotNetCoreVersions() As IEnumerable(Of Version)
 		Dim arch = If(Environment.Is64BitOperatingSystem, "x64", "x86")
-		Using key = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry32).OpenSubKey($"SOFTWARE\dotnet\Setup\InstalledVersions\{arch}\sharedfx\Microsoft.NETCore.App")
+		Using baseKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry32), key = baseKey.OpenSubKey($"SOFTWARE\dotnet\Setup\InstalledVersions\{arch}\sharedfx\Microsoft.NETCore.App")
 			If key Is Nothing Then Return New Version() {}
 			Dim versions As New List(Of Version)
 			For Each name In key.GetValueNames()
@@ -97,51 +97,58 @@ Public Class SystemUtils
 
 	Private Shared ReadOnly Property NetFrameworkBaseKey As RegistryKey
 		Get
-			Return RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, "").OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\")
+			Using baseKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, "")
+				Return baseKey.OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\")
+			End Using
 		End Get
 	End Property
 
 	Private Shared Function DotNet35Installed() As Boolean
 		' https://support.microsoft.com/en-us/kb/318785
-		Dim key = NetFrameworkBaseKey.OpenSubKey("v3.5")
+		Using ndpKey = NetFrameworkBaseKey, key = ndpKey.OpenSubKey("v3.5")
 
-		' if the registry key exists, .NET 3.5 is installed
-		Return (key IsNot Nothing)
+			' if the registry key exists, .NET 3.5 is installed
+			Return (key IsNot Nothing)
+		End Using
 	End Function
 
 	Private Shared Function DotNet40Installed() As Boolean
-		Dim key = NetFrameworkBaseKey.OpenSubKey("v4")
+		Using ndpKey = NetFrameworkBaseKey, key = ndpKey.OpenSubKey("v4")
 
-		Return (key IsNot Nothing)
+			Return (key IsNot Nothing)
+		End Using
 	End Function
 
 	Private Shared Function DotNet45Installed() As Boolean
-		Dim key = NetFrameworkBaseKey.OpenSubKey("v4\Full")
-		' A missing Release value converts to 0 and fails the check. The thresholds rise from 4.5
-		' to 4.5.2, so a machine that passes 4.5.2 also reports 4.5 and 4.5.1.
-		If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 378389 Then
-			Return True
-		End If
+		Using ndpKey = NetFrameworkBaseKey, key = ndpKey.OpenSubKey("v4\Full")
+			' A missing Release value converts to 0 and fails the check. The thresholds rise from 4.5
+			' to 4.5.2, so a machine that passes 4.5.2 also reports 4.5 and 4.5.1.
+			If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 378389 Then
+				Return True
+			End If
 
-		Return 0
+			Return 0
+		End Using
 	End Function
 
 	Private Shared Function DotNet451Installed() As Boolean
-		Dim key = NetFrameworkBaseKey.OpenSubKey("v4\Full")
-		If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 378675 Then
-			Return True
-		End If
+		Using ndpKey = NetFrameworkBaseKey, key = ndpKey.OpenSubKey("v4\Full")
+			If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 378675 Then
+				Return True
+			End If
 
-		Return 0
+			Return 0
+		End Using
 	End Function
 
 	Private Shared Function DotNet452Installed() As Boolean
-		Dim key = NetFrameworkBaseKey.OpenSubKey("v4\Full")
-		If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 379893 Then
-			Return True
-		End If
+		Using ndpKey = NetFrameworkBaseKey, key = ndpKey.OpenSubKey("v4\Full")
+			If key IsNot Nothing AndAlso CInt(key.GetValue("Release")) >= 379893 Then
+				Return True
+			End If
 
-		Return 0
+			Return 0
+		End Using
 	End Function
 
 #End Region
