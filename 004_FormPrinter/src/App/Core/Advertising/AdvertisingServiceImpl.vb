@@ -38,9 +38,9 @@ Public Class AdvertisingServiceImpl
         ' Hinweis: Der ContinueWith kann u.U. überflüssig sein. Fehler, die im Task auftreten, sind immer noch mit verfügbar 
         _campaignLoadTask = _htmlAdvertisingProvider.GetCampaignAsync(_config)
         ' A faulted load skips the preload and leaves the previously preloaded URL in place.
-        _campaignLoadTask.ContinueWith(Sub()
-                                           If _campaignLoadTask.IsFaulted Then Return
-                                           _htmlAdvertisingDisplayService.PreloadUrl(_campaignLoadTask.Result.CampaignUrl)
+        _campaignLoadTask.ContinueWith(Sub(t)
+                                           If t.IsFaulted Then Return
+                                           _htmlAdvertisingDisplayService.PreloadUrl(t.Result.CampaignUrl)
                                        End Sub)
     End Sub
 
