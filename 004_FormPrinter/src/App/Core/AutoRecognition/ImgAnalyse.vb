@@ -33,24 +33,37 @@ Namespace App.Core.AutoRecognition
             Dim scaled As Bitmap
             If bmp.Size <> targetSize Then
                 scaled = New Bitmap(targetSize.Width, targetSize.Height, PixelFormat.Format24bppRgb)
-                Using g = Graphics.FromImage(scaled)
-                    g.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
-                    g.DrawImage(bmp, New Rectangle(0, 0, scaled.Width, scaled.Height), New Rectangle(0, 0, bmp.Width, bmp.Height), GraphicsUnit.Pixel)
-                End Using
-                Return TransformToSwData(scaled)
+                Try
+                    Using g = Graphics.FromImage(scaled)
+                        g.InterpolationMode = Drawing2D.InterpolationMode.Bilinear
+                        g.DrawImage(bmp, New Rectangle(0, 0, scaled.Width, scaled.Height), New Rectangle(0, 0, bmp.Width, bmp.Height), GraphicsUnit.Pixel)
+                    End Using
+                    Return TransformToSwData(scaled)
+                Finally
+                    scaled.Dispose()
+                End Try
             End If
 
             If bmp.PixelFormat = PixelFormat.Format24bppRgb Then
                 scaled = bmp
             Else
                 scaled = New Bitmap(targetSize.Width, targetSize.Height, PixelFormat.Format24bppRgb)
-                Using g = Graphics.FromImage(scaled)
-                    g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
-                    g.DrawImage(bmp, Point.Empty)
-                End Using
+                Try
+                    Using g = Graphics.FromImage(scaled)
+                        g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
+                        g.DrawImage(bmp, New Rectangle(0, 0, scaled.Width, scaled.Height), New Rectangle(0, 0, bmp.Width, bmp.Height), GraphicsUnit.Pixel)
+                    End Using
+                Catch
+                    scaled.Dispose()
+                    Throw
+                End Try
             End If
 
-            Return TransformToSwData(scaled)
+            Try
+                Return TransformToSwData(scaled)
+            Finally
+                If scaled IsNot bmp Then scaled.Dispose()
+            End Try
         End Function
 
         ''' <summary>
@@ -276,7 +289,7 @@ Namespace App.Core.AutoRecognition
                     End If
                     prevVal = curVal
                 Next
-                If bestOtherMinVal < -1 Then
+                If bestOtherMinVal > -1 Then
                     optimalVal = CByte(bestOtherMinVal)
                 Else
                     optimalVal = 230
@@ -957,7 +970,7 @@ Namespace App.Core.AutoRecognition
                         End If
                     Next
                     Dim leftTop = findTop(leftTopHisto, Math.Min(rect.Width, 25))
-                    If leftTop > newTop AndAlso newTop - leftTop <= rect.Height * 0.3 Then newTop = leftTop
+                    If leftTop > newTop AndAlso leftTop - newTop <= rect.Height * 0.3 Then newTop = leftTop
                 End If
 
                 Dim bottomHisto(rect.Height + 1) As Int32
@@ -1172,7 +1185,7 @@ Namespace App.Core.AutoRecognition
                 ' A side with a dark column outside is widened by 2, otherwise narrowed by 2.
                 ' Cells split from a row always widen.
                 Dim filledLeft As Boolean = rect._isSplittedForTextPos OrElse GetFilledPixel(binData, New Rectangle(rect._left - 1, rect._top, 1, rect.Height), True) / rect.Height >= 0.6F
-                Dim filledRight As Boolean = rect._isSplittedForTextPos OrElse GetFilledPixel(binData, New Rectangle(rect._right + 1, rect._top, 1, rect.Height), True) / rect.Height >= 0.6F
+                Dim filledRight As Boolean = rect._isSplittedForTextPos OrElse GetFilledPixel(binData, New Rectangle(rect._right, rect._top, 1, rect.Height), True) / rect.Height >= 0.6F
                 Dim newLeft = rect._left + If(filledLeft, -2, 2)
                 Dim newRight = rect._right + If(filledRight, 2, -2)
 
@@ -1208,6 +1221,7 @@ Namespace App.Core.AutoRecognition
                         GetFilledPixel(originalBinData, New Rectangle(rect.Left, rect.Bottom + 1, rect.Width, 1), False) = 0 Then
                         rect.Height += 1
                     End If
+                    result(index) = rect
 
 
                     ' Small boxes with a large rounded corner are dropped.
@@ -1220,6 +1234,10 @@ Namespace App.Core.AutoRecognition
                     index += 1
                 End If
             End While
+
+            For Each resRect In result
+                If resRect.Height <= maxEnem Then objForHeightCount(resRect.Height) += 1
+            Next
 
             Dim countSum = 0
             Dim maxH As Int32 = result.Count * 0.08 + 1
