@@ -15,10 +15,10 @@ Namespace App.Core.Configuration
 
         Public Function CreateHttpClient() As HttpClient Implements IHttpClientFactory.CreateHttpClient
             Dim clientHandler As HttpClientHandler = New HttpClientHandler()
-            ' When UseDefaultProxy is set, UseProxy becomes False and requests go out with no
-            ' proxy at all. Otherwise CustomProxy is applied.
-            clientHandler.UseProxy = Not config.UseDefaultProxy
-            If clientHandler.UseProxy Then clientHandler.Proxy = config.CustomProxy
+            ' When UseDefaultProxy is set, requests go through the system default
+            ' proxy. Otherwise CustomProxy is applied.
+            clientHandler.UseProxy = True
+            If Not config.UseDefaultProxy Then clientHandler.Proxy = config.CustomProxy
 
             Dim client As HttpClient = New HttpClient(clientHandler)
             ' Requests that run longer than 12 seconds are cancelled, and HttpClient reports this
