@@ -30,6 +30,14 @@ Namespace App.Core.DataConnect
 
         Protected Sub New(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext)
             MyBase.New(info, context)
+
+            _errorCode = CType(info.GetValue("ErrorCode", GetType(DataConnectErrorCode)), DataConnectErrorCode)
+        End Sub
+
+        Public Overrides Sub GetObjectData(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext)
+            MyBase.GetObjectData(info, context)
+
+            info.AddValue("ErrorCode", _errorCode, GetType(DataConnectErrorCode))
         End Sub
     End Class
 End Namespace

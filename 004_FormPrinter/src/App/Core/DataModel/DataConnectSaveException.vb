@@ -27,6 +27,12 @@ Namespace App.Core.DataModel
 		''' </summary>
 		Protected Sub New(info As SerializationInfo, context As StreamingContext)
 			MyBase.New(info, context)
+			_KnownError = info.GetBoolean("KnownError")
+		End Sub
+
+		Public Overrides Sub GetObjectData(info As SerializationInfo, context As StreamingContext)
+			MyBase.GetObjectData(info, context)
+			info.AddValue("KnownError", _KnownError)
 		End Sub
 
 		Private ReadOnly _KnownError As Boolean = False
