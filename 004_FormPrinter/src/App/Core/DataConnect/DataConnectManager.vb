@@ -326,7 +326,7 @@ Namespace App.Core.DataConnect
                 Dim neueColumnIndex = Array.IndexOf(ColumnCache, _savedColumnCacheForCompare(abweichung))
                 ' -1 means the name is gone, and controls linked to that position keep their
                 ' index.
-                If neueColumnIndex > 0 Then
+                If neueColumnIndex >= 0 Then
                     For Each selControl In neuZuzuordnendeControls.Where(Function(x) x.DataConnectColumnIndex = abweichung).ToArray()
                         selControl.DataConnectColumnIndex = neueColumnIndex
                         neuZuzuordnendeControls.Remove(selControl)
@@ -684,7 +684,7 @@ Namespace App.Core.DataConnect
 #Region "Datenfelder aller Datensätze (Zeile)"
             Public Property RecordItems() As IEnumerable(Of String)
                 Get
-                    Return DataSource.GetText(New TableCellRange(GetCell(0), GetCell(ColumnCount)), False)
+                    Return DataSource.GetText(New TableCellRange(GetCell(0), GetCell(ColumnCount - 1)), False)
                 End Get
                 Set
                     ' The position in the sequence is the column index, starting at 0.
