@@ -1,3 +1,5 @@
+Imports System.Runtime.Serialization
+
 Namespace App.Core.DataConnect.Exceptions
 ''' <summary>
 ''' Serializable so the exception can cross serialization boundaries.
@@ -23,6 +25,16 @@ Public Class DataConnectException : Inherits Exception
     Sub New(ByVal message As String, ByVal errorCode As DataConnectErrorCode, ByVal innerException As Exception)
         MyBase.New(message, innerException)
         _errorCode = errorCode
+    End Sub
+
+    Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+        MyBase.New(info, context)
+        _errorCode = DirectCast(info.GetValue("ErrorCode", GetType(DataConnectErrorCode)), DataConnectErrorCode)
+    End Sub
+
+    Public Overrides Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+        MyBase.GetObjectData(info, context)
+        info.AddValue("ErrorCode", _errorCode, GetType(DataConnectErrorCode))
     End Sub
 End Class
 End namespace
