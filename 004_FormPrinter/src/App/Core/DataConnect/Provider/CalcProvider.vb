@@ -94,11 +94,16 @@ Namespace App.Core.DataConnect.Provider
             ' one.
             LastKnownPath = filePath
 
-            If filePath Is Nothing Then
-                Call CreateEmptyWorksheet()
-            Else
-                Call OpenWorkbook(filePath)
-            End If
+            Try
+                If filePath Is Nothing Then
+                    Call CreateEmptyWorksheet()
+                Else
+                    Call OpenWorkbook(filePath)
+                End If
+            Catch
+                Call CloseConnection()
+                Throw
+            End Try
 
             ' A missing Workbook_Open macro is not an error; TryExecuteMacro returns False and
             ' loading continues.
@@ -410,7 +415,7 @@ Namespace App.Core.DataConnect.Provider
                 For Each cell As Object In row
                     ' Stops at the first empty cell in row-major order and returns only the values
                     ' before it.
-                    If (abortByEmty AndAlso cell = "") Then
+                    If (abortByEmty AndAlso Convert.ToString(cell) = "") Then
                         Return result
                     End If
 
@@ -525,7 +530,7 @@ Namespace App.Core.DataConnect.Provider
             If DateTime.TryParse(value, dateValue) Then
 
                 'to further calculate, the docx expects a day value where 1 is equal to 1 day
-                Dim days As Integer = CInt((dateValue.Date - New DateTime(1899, 12, 31)).TotalDays)
+                Dim days As Integer = CInt((dateValue.Date - New DateTime(1899, 12, 30)).TotalDays)
 
                 'additionally a day fraction is 1 of 86400*1000 ms (24*60*60*1000)
                 Dim millidays As Double = (CDbl(dateValue.TimeOfDay.TotalMilliseconds) / CDbl(86400 * 1000))

@@ -98,6 +98,7 @@ Namespace App.Core.DataConnect.Provider
                     _Workbook = oExcel.Workbooks.Open(filePath)
                 End If
             Catch ex As Exception
+                Call CloseConnection()
                 Throw New DataConnectException("Die Arbeitsmappe konnte nicht geöffnet werden", DataConnectErrorCode.DataSourceOpenException)
             End Try
 
