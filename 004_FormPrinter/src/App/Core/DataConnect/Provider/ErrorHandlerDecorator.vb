@@ -231,6 +231,7 @@ Namespace App.Core.DataConnect.Provider
             ' Set before replaying so that the replayed SetValue, InsertRow and DeleteRow calls do
             ' not enqueue themselves a second time. Enqueuing while the For Each walks the queue
             ' would also make the enumerator throw.
+            Dim wasLocked As Boolean = journalWriteLock
             journalWriteLock = True
             Try
                 ' Replays in queue order because inserts and deletes shift the row indices that
@@ -249,9 +250,9 @@ Namespace App.Core.DataConnect.Provider
                     End Select
                 Next
             Finally
-                ' Reset in Finally so a failed replay does not leave recording switched off for
-                ' good.
-                journalWriteLock = False
+                ' Restored in Finally so a failed replay does not leave recording switched off for
+                ' good, and a nested replay keeps the lock of the outer one.
+                journalWriteLock = wasLocked
             End Try
         End Sub
 
