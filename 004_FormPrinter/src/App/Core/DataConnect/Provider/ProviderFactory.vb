@@ -388,7 +388,7 @@ Namespace App.Core.DataConnect.Provider
                     connection.SetTextAlign(tableStart.WithSmallValue("D", 13), HorizontalAlignment.Center)
                     tableStart = Nothing
                 Catch e As Exception
-                    Dispose()
+                    logger.Error("Fehler beim Schreiben der Mustertabelle", e)
                     Throw
                 End Try
             End Using
