@@ -439,7 +439,7 @@ Public Class Conversion
                 'Einen Pixel nach rechts wegen rechtem randes bzw. zusätzlichen Flächen im unsichtbaren Randbereich
                 .SetInteger("Left", .GetInteger("Left") + 1)
                 'Text aus Wert lesen
-                .SetString("Text", .GetDate("Value").ToString("d.M.yyyy hh:mm"))
+                .SetString("Text", .GetDate("Value").ToString("d.M.yyyy HH:mm"))
 
                 .SetInteger("MaximumSizeWidth", 0)
                 .SetInteger("MaximumSizeHeight", 0)
