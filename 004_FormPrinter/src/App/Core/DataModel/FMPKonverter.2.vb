@@ -168,7 +168,7 @@ Namespace App.Core.DataModel
                             Dim LetzterPropertyCount As Integer = 0
                             Dim DummyC As Page.DummyControl = cList(c)
 
-                            If DummyC.Type Is DirectCast(Names.TextBox, ValueType).ToString Then
+                            If DummyC.Type = DirectCast(Names.TextBox, ValueType).ToString Then
                                 'Spezielle Eigenschaften der TextBox
                                 DummyC.TextBox_TextAlign = f.Deserialize(SerializationStream)
                                 LetzterPropertyCount += 1
@@ -188,6 +188,8 @@ Namespace App.Core.DataModel
 
                 End If
 
+            Catch ex As LoadFMPException
+                Throw
             Catch ex As Exception
                 Throw New LoadFMPException(5, "Der übergebene Stream ist keine gültige FormPrinter FMP-Dateistream.", ex)
             Finally
@@ -266,14 +268,20 @@ Namespace App.Core.DataModel
                 'Da beides als unterschiedliche zeichen eingebunden werden, muss durch den manuellen Vergleich
                 'ein Faktor ermittelt werden um sie darzustellen.
 
+                Dim Result As Point
                 With g.MeasureString("X", tF)
                     'Unterschied bestimmen (Aus Konstanten Überprüfung (8.25! / 22) - Checkbox hat die logische Formatierung 0)
                     Dim tmpLeftOffset As Integer = CInt(6 + .Width / 2 - (CB_Padding.Left + PrefferedCheckBoxSize.Width / 2))
                     Dim tmpTopOffset As Integer = CInt(4 + .Height / 2 - (CB_Padding.Top + PrefferedCheckBoxSize.Height / 2))
                     'Verwende den bekannten Faktor
-                    Return New Point(tmpLeftOffset, tmpTopOffset)
+                    Result = New Point(tmpLeftOffset, tmpTopOffset)
 
                 End With
+
+                g.Dispose()
+                b.Dispose()
+                tF.Dispose()
+                Return Result
 
             End Get
         End Property

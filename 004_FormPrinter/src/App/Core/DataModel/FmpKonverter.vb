@@ -131,7 +131,7 @@ Namespace App.Core.DataModel
                             Dim anzahlFaktoren = CType(binÄrFormatter.Deserialize(serializationStream), Integer)
                             Dim anzahlGelesen = 0
                             Dim spasibo = collector(j)
-                            If spasibo.Type Is Names.TextBox.ToString Then
+                            If spasibo.Type = Names.TextBox.ToString Then
                                 spasibo.TextBoxTextAlign = CType(binÄrFormatter.Deserialize(serializationStream), HorizontalAlignment)
                                 anzahlGelesen += 1
                             End If
