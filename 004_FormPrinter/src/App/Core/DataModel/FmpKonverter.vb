@@ -143,6 +143,8 @@ Namespace App.Core.DataModel
                     End Try
                 Else
                 End If
+            Catch ex As LoadFmpException
+                Throw
             Catch ex As Exception
                 Throw New LoadFmpException(5, "Der übergebene Stream ist keine gültige FormPrinter FMP-Dateistream.", ex, Nothing)
             Finally
@@ -393,11 +395,13 @@ Namespace App.Core.DataModel
 
         Private Shared ReadOnly Property CbKonvertierungsfaktor(cbPadding As Padding) As Point
             Get
-                Dim ft As New Drawing.Font("Arial", 8.25)
-                Dim bmp As New Bitmap(3, 3)
-                bmp.SetResolution(96, 96)
-                Dim actGraph As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
-                Dim SStringSize As SizeF = actGraph.MeasureString("X", ft)
+                Dim SStringSize As SizeF
+                Using ft As New Drawing.Font("Arial", 8.25), bmp As New Bitmap(3, 3)
+                    bmp.SetResolution(96, 96)
+                    Using actGraph As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+                        SStringSize = actGraph.MeasureString("X", ft)
+                    End Using
+                End Using
                 Return New Point(
                     CInt(6 + (SStringSize.Width / 2) _
                          - (cbPadding.Left + PrefferedCheckBoxSize.Width / 2)),
