@@ -406,7 +406,7 @@ Namespace App.Core.DataModel
 
         Private Sub SetCalibrationInternal(value As CalibrationMatrix)
             'if exists - remove
-            Dim removeTarget = calibrationSet.FirstOrDefault(Function(v) v.PrinterName = value.PrinterName And v.PrinterPaperSize = value.PrinterPaperSize)
+            Dim removeTarget = calibrationSet.FirstOrDefault(Function(v) v.PrinterName = value.PrinterName And v.PaperSourceName = value.PaperSourceName And v.PrinterPaperSize = value.PrinterPaperSize)
             calibrationSet.Remove(removeTarget)
 
             'add to list
@@ -1280,7 +1280,7 @@ Namespace App.Core.DataModel
             Dim attributeNode As AppWorkspace.SerXMLFileFormat = generalInformationsNode.GetOrAddSingleElement("Attribute")
             ' The low byte of the flags. With Flags = 88, Flags1 is written as 88.
             attributeNode.SetByte("Flags1", CByte(Me.Flags And 255L))
-            attributeNode.SetByte("Flags2", CByte(Me.Flags And &H7FFFFFFFFFFFFF00L))
+            attributeNode.SetLong("Flags2", Me.Flags And &H7FFFFFFFFFFFFF00L)
             Me.Attributes.SaveToXml(attributeNode)
 
             undoItemFlags.SetMarkedVersion()
