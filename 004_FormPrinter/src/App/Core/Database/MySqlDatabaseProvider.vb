@@ -130,7 +130,7 @@ Namespace App.Core.Database
 
             For Each keyword As String In keywords
                 Dim cur_keyword = keyword 'Closure beachten
-                where.Add("(" & String.Join(" OR ", stringColumns.Select(Function(x) String.Format("{0} LIKE ?", x.ColumnName))) & ")")
+                where.Add(If(stringColumns.Any(), "(" & String.Join(" OR ", stringColumns.Select(Function(x) String.Format("{0} LIKE ?", x.ColumnName))) & ")", "1=0"))
                 parameterValues.AddRange(stringColumns.Select(Function(x) "%" & cur_keyword & "%"))
             Next
             ' With no keywords the query returns the first rowLimit rows unfiltered.
