@@ -18,8 +18,9 @@ Namespace App.Core.OutputTasks
 
         Protected Overrides Sub PerformSave(stream As Stream, data As Image)
             Dim ici As ImageCodecInfo = _format.GetImageDecoder
-            Dim ep As EncoderParameters = GetEncoderParams()
-            data.Save(stream, ici, ep)
+            Using ep As EncoderParameters = GetEncoderParams()
+                data.Save(stream, ici, ep)
+            End Using
         End Sub
 
         Private Function GetEncoderParams() As EncoderParameters
