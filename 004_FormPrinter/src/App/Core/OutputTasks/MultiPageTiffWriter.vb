@@ -17,7 +17,7 @@ Namespace App.Core.OutputTasks
         End Sub
 
         ''' <summary>
-        ''' Disposes every page, including the first, so this runs only after Flush.
+        ''' Disposes every page, including the first, so this runs only after Flush or after a failure.
         ''' </summary>
         Private Shared Sub ReleaseImages(images As IEnumerable(Of Image))
             For Each img In images
@@ -41,6 +41,7 @@ Namespace App.Core.OutputTasks
                 ' All pages are rendered into memory first, because the first image must start the
                 ' file before the others are appended.
                 Dim lstPages = GetImages(data)
+                Try
                 Dim firstPage = lstPages.First
 
                 Dim tiffCodec = ImageFormat.Tiff.GetImageDecoder
@@ -70,8 +71,10 @@ Namespace App.Core.OutputTasks
                     WriteWithLibTiff(lstPages, stream)
                 End Try
 
-                'Release memory of all references Images
-                ReleaseImages(lstPages)
+                Finally
+                    'Release memory of all references Images
+                    ReleaseImages(lstPages)
+                End Try
 
             End If
 
@@ -139,8 +142,16 @@ Namespace App.Core.OutputTasks
         ''' <returns>List of Convertedd Images</returns>
         ''' <remarks>All Tiff Pages are in memory until the complete Data is initialized</remarks>
         Private Function GetImages(data As IEnumerable(Of TOutputData)) As IEnumerable(Of Image)
-            Return (From d As TOutputData In data
-                    Select inner.Perform(d, Nothing)).ToArray()
+            Dim images As New List(Of Image)
+            Try
+                For Each d As TOutputData In data
+                    images.Add(inner.Perform(d, Nothing))
+                Next
+            Catch
+                ReleaseImages(images)
+                Throw
+            End Try
+            Return images.ToArray()
         End Function
     End Class
 End Namespace
