@@ -101,11 +101,13 @@ Namespace App.Core.OutputTasks
 
                 ' Unique titles are paired with groups by position, so GetUniqueValidIndexes must
                 ' return one entry per group in the same order.
-                Dim grouping = contentTitles.Zip(validPathParts).ToDictionary(Function(t) t.Item1.Key, Function(t) t.Item2)
+                Dim pairedParts = contentTitles.Zip(validPathParts).ToList()
+                Dim grouping = pairedParts.Where(Function(t) t.Item1.Key IsNot Nothing).ToDictionary(Function(t) t.Item1.Key, Function(t) t.Item2)
+                Dim noContentPart = pairedParts.Where(Function(t) t.Item1.Key Is Nothing).Select(Function(t) t.Item2).FirstOrDefault()
 
                 ' The title "Offer" on page 3 gives {"Offer", "3"}. This sequence is lazy and is
                 ' evaluated inside BuildPaths.
-                pathPartsPerPage = data.Select(Function(v) {grouping(v.Content), CStr(pageNumberProvider(v.Page))}.AsEnumerable)
+                pathPartsPerPage = data.Select(Function(v) {If(v.Content Is Nothing, noContentPart, grouping(v.Content)), CStr(pageNumberProvider(v.Page))}.AsEnumerable)
             End If
 
             _pathBuilder.BuildPaths(pathPartsPerPage)
