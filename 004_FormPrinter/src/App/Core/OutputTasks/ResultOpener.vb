@@ -50,8 +50,9 @@ Namespace App.Core.OutputTasks
                 ' rest from opening.
                 For Each p In paths
                     Dim startInfo = New ProcessStartInfo(p.Path) With {.UseShellExecute = True}
-                    Dim proc = New Process() With {.StartInfo = startInfo}
-                    proc.Start()
+                    Using proc As New Process() With {.StartInfo = startInfo}
+                        proc.Start()
+                    End Using
                 Next
             Catch ex As Exception
                 ' The export itself has succeeded, so this is only a notice and not an error.
