@@ -272,10 +272,12 @@ Namespace App.Core.Rendering.OutputTasks
                 Dim detitles = PathBuilder.GetUniqueValidIndexes(From g In contentGroups Select If(g.Key Is Nothing, "", g.Key.Title))
                 ' Groups and their cleaned titles are paired by position, so GetUniqueValidIndexes
                 ' must return one value per group, in group order.
-                Dim titleContentMap As Dictionary(Of IRecord, String) = contentGroups.Zip(detitles).ToDictionary(Function(t) t.Item1.Key, Function(t) t.Item2)
+                Dim titlePairs = contentGroups.Zip(detitles).ToList
+                Dim titleContentMap As Dictionary(Of IRecord, String) = titlePairs.Where(Function(t) t.Item1.Key IsNot Nothing).ToDictionary(Function(t) t.Item1.Key, Function(t) t.Item2)
+                Dim noRecordTitle = titlePairs.Where(Function(t) t.Item1.Key Is Nothing).Select(Function(t) t.Item2).FirstOrDefault
                 ' Each page gets its record's cleaned title plus its page number, so all pages of
                 ' one record share the title part.
-                indexes = data.Select(Function(v) New String() {titleContentMap(v.Content), CStr(pageNumberProvider(v.Page))}.AsEnumerable)
+                indexes = data.Select(Function(v) New String() {If(v.Content Is Nothing, noRecordTitle, titleContentMap(v.Content)), CStr(pageNumberProvider(v.Page))}.AsEnumerable)
             End If
 
             pathBuilder.BuildPaths(indexes)
