@@ -35,10 +35,13 @@ Namespace App.Core.OutputTasks
         Public Overrides Function Perform(data As TOutputData, stream As Stream) As VoidValue
             ' Inner takes no argument, so Nothing stands for VoidValue.
             Dim img = inner.Perform(data, Nothing)
-            PerformSave(stream, img)
-            ' This writer owns the rendered image and disposes it after saving. Subclasses can
-            ' change that through ReleaseImage.
-            ReleaseImage(img)
+            Try
+                PerformSave(stream, img)
+            Finally
+                ' This writer owns the rendered image and disposes it after saving. Subclasses can
+                ' change that through ReleaseImage.
+                ReleaseImage(img)
+            End Try
 
             Return Nothing
         End Function

@@ -34,9 +34,12 @@ Namespace App.Core.Rendering.OutputTasks
         Public Overrides Function Perform(ByVal data As TOutputData, ByVal stream As Stream) As Common.ChainTask.VoidValue
             ' The inner link receives Nothing as its second argument.
             Dim img As Image = Inner.Perform(data, Nothing)
-            PerformSave(stream, img)
-            ' Overridable, so a subclass can keep the image instead of disposing it.
-            ReleaseImage(img)
+            Try
+                PerformSave(stream, img)
+            Finally
+                ' Overridable, so a subclass can keep the image instead of disposing it.
+                ReleaseImage(img)
+            End Try
             Return Nothing
         End Function
 
