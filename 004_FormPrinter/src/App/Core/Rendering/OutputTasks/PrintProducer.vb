@@ -127,8 +127,8 @@ Namespace App.Core.Rendering.OutputTasks
 
         Private Sub PrintDokument_EndPrint(ByVal sender As Object, ByVal e As Printing.PrintEventArgs)
             ' Items still queued at EndPrint mean the job stopped early. Perform then throws an
-            ' AbortException.
-            If currentData.Any() Then
+            ' AbortException, unless a page failure is already stored.
+            If currentData.Any() AndAlso exceptionWhilePrinting Is Nothing Then
                 exceptionWhilePrinting = New AbortException()
             End If
             ' Releases the wait in Perform.
