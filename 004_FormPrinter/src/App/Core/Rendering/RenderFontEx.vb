@@ -9,9 +9,13 @@ Namespace App.Core.Rendering
     ''' </summary>
     Public Class RenderFontEx
         ''' <summary>
-        ''' Keyed by the Font object. Widths are measured on the HDC where the font was first drawn.
+        ''' Keyed by the Font object. Widths belong to the GDI font handle held in charWidthFont.
         ''' </summary>
         Private Shared charWidthTable As New Dictionary(Of Font, IDictionary(Of Char, Single))
+        ''' <summary>
+        ''' The GDI font handle each entry of charWidthTable was measured with.
+        ''' </summary>
+        Private Shared charWidthFont As New Dictionary(Of Font, IntPtr)
         ''' <summary>
         ''' GDI font handles, keyed by the value built in GetFontPtr. They stay alive until
         ''' FlushFontCache.
@@ -26,15 +30,17 @@ Namespace App.Core.Rendering
                 ' Every path must reach ReleaseHdc in Finally. The IDeviceContext cannot be used
                 ' for anything else while the HDC is held.
                 ptr = dc.GetHdc
-                SafeNativeMethods.SelectObject(ptr, GetFontPtr(ptr, font, useAntialias, dpiY))
+                Dim fontPtr As IntPtr = GetFontPtr(ptr, font, useAntialias, dpiY)
+                SafeNativeMethods.SelectObject(ptr, fontPtr)
 
                 Dim dx(s.Length - 1) As Integer
                 ' A font's first use measures "A" to "z" in one call. Other characters are
                 ' measured on demand below.
-                If Not charWidthTable.ContainsKey(font) Then
+                If Not charWidthTable.ContainsKey(font) OrElse Not charWidthFont(font).Equals(fontPtr) Then
                     Dim lookup As New Dictionary(Of Char, Single)
 
-                    charWidthTable.Add(font, lookup)
+                    charWidthTable(font) = lookup
+                    charWidthFont(font) = fontPtr
                     SetCharWidth(ptr, "A"c, "z"c, lookup)
                 End If
 
@@ -172,8 +178,8 @@ Namespace App.Core.Rendering
         ''' target.
         ''' </summary>
         Private Shared Sub SetCharWidth(ByVal hdc As IntPtr, ByVal cFirst As Char, ByVal cLast As Char, ByVal target As Dictionary(Of Char, Single))
-            Dim first As UInteger = CUInt(Asc(cFirst))
-            Dim last As UInteger = CUInt(Asc(cLast))
+            Dim first As UInteger = CUInt(AscW(cFirst))
+            Dim last As UInteger = CUInt(AscW(cLast))
             ' Holds last - first + 1 entries: "A" to "z" gives 122 - 65 + 1 = 58.
             Dim abc(last - first) As UnsafeNativeMethods.ABCFloat
 
