@@ -70,7 +70,9 @@ Namespace App.Core.OutputTasks
         ''' Matrix instance.
         ''' </summary>
         Public Function GetTransform() As Matrix Implements IRenderable.GetTransform
-            Return RefGraphics.Transform.Clone()
+            Using current As Matrix = RefGraphics.Transform
+                Return current.Clone()
+            End Using
         End Function
 
         Public Sub SetTransform(newMatrix As Matrix) Implements IRenderable.SetTransform
@@ -84,7 +86,7 @@ Namespace App.Core.OutputTasks
         ''' <param name="layoutRectangle"></param>
         ''' <remarks></remarks>
         Public Sub DrawString(s As String, font As Font, foreColor As Color, layoutRectangle As RectangleF, Optional textAlign As HorizontalAlignment = HorizontalAlignment.Left) Implements IRenderable.DrawString
-            Dim sFormat As StringFormat = New StringFormat()
+            Using sFormat As StringFormat = New StringFormat()
             With sFormat
                 Select Case textAlign
                     Case HorizontalAlignment.Left
@@ -101,6 +103,7 @@ Namespace App.Core.OutputTasks
             ' Unlike the PDF renderer, there is no 2-unit shift, no trimming and no zero-size
             ' fallback here. The text and rectangle are used exactly as given.
             DrawStringOnPage(s, font, GetBrush(foreColor), layoutRectangle, sFormat)
+            End Using
         End Sub
 
         ''' <summary>
@@ -155,7 +158,7 @@ Namespace App.Core.OutputTasks
             End If
 
             Dim xPos As Single = rect.Left
-            Dim sFormat As StringFormat = New StringFormat()
+            Using sFormat As StringFormat = New StringFormat()
             ' Each character is centred in its own cell, so narrow and wide glyphs share the same
             ' pitch.
             sFormat.Alignment = StringAlignment.Center
@@ -167,6 +170,7 @@ Namespace App.Core.OutputTasks
                 DrawStringOnPage(c, font, brush, charRect, sFormat)
                 xPos += +charWidth
             Next
+            End Using
         End Sub
 
         Public Function MeasureString(text As String, font As Font) As SizeF Implements IRenderable.MeasureString

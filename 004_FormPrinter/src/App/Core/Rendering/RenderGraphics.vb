@@ -64,7 +64,9 @@ Namespace App.Core.Rendering
         ''' </summary>
         Public Function GetTransform() As Matrix Implements IRenderable.GetTransform
             ' Returns a clone, so changing the result leaves the Graphics untouched.
-            Return RefGraphics.Transform.Clone
+            Using current As Matrix = RefGraphics.Transform
+                Return current.Clone
+            End Using
         End Function
 
         ''' <summary>
@@ -80,7 +82,7 @@ Namespace App.Core.Rendering
         ''' </summary>
         Public Sub DrawString(ByVal s As String, ByVal font As Font, ByVal brush As Brush, ByVal layoutRectangle As RectangleF, Optional ByVal TextAlign As HorizontalAlignment = HorizontalAlignment.Left) Implements IRenderable.DrawString
 
-            Dim sInfo As New StringFormat()
+            Using sInfo As New StringFormat()
             With sInfo
                 Select Case TextAlign
                     Case HorizontalAlignment.Left
@@ -95,6 +97,7 @@ Namespace App.Core.Rendering
             End With
 
             RefGraphics.DrawString(s, font, brush, layoutRectangle, sInfo)
+            End Using
         End Sub
 
         ''' <summary>
@@ -117,7 +120,7 @@ Namespace App.Core.Rendering
             End If
 
             Dim x As Single = rect.Left
-            Dim sf As New StringFormat()
+            Using sf As New StringFormat()
             ' Centres each character inside its own cell.
             sf.Alignment = StringAlignment.Center
 
@@ -127,6 +130,7 @@ Namespace App.Core.Rendering
                     _RefGraphics.DrawString(c, font, b, rectChar, sf)
                     x += charWidth
                 Next
+            End Using
             End Using
         End Sub
 
