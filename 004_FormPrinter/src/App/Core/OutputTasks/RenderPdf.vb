@@ -177,7 +177,10 @@ Namespace App.Core.OutputTasks
             Catch ex As Exception
                 ' If drawing fails, the image is scaled to the target size in whole pixels and
                 ' drawn again. A second failure propagates.
-                RefGraphics.DrawImage(ToXImage(image.Scale(rect.Size.ToSize, PixelFormat.DontCare)), ToXRect(rect))
+                Dim scaled As Image = image.Scale(rect.Size.ToSize, PixelFormat.DontCare)
+                RefGraphics.DrawImage(ToXImage(scaled), ToXRect(rect))
+                ' Scale hands back the image itself when it already has that size.
+                If scaled IsNot image Then scaled.Dispose()
             End Try
         End Sub
 

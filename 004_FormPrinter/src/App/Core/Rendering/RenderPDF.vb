@@ -153,7 +153,10 @@ Namespace App.Core.Rendering
             Try
                 RefGraphics.DrawImage(image, Rect)
             Catch ex As Exception
-                RefGraphics.DrawImage(image.Scale(Rect.Size.ToSize, Imaging.PixelFormat.DontCare), Rect)
+                Dim scaled As Image = image.Scale(Rect.Size.ToSize, Imaging.PixelFormat.DontCare)
+                RefGraphics.DrawImage(scaled, Rect)
+                ' Scale hands back the image itself when it already has that size.
+                If scaled IsNot image Then scaled.Dispose()
             End Try
 
         End Sub
@@ -193,6 +196,7 @@ Namespace App.Core.Rendering
         ''' first.
         ''' </summary>
         Private clipWasSetAfterTransform As Boolean
+        Private clipWasSet As Boolean
 
         Public Function GetTransform() As Matrix Implements IRenderable.GetTransform
             ' Returns the last matrix set here, not the full transform of the XGraphics.
@@ -214,6 +218,7 @@ Namespace App.Core.Rendering
 
         Public Sub SetClipBounds(ByVal clipBounds As RectangleF) Implements IRenderable.SetClipBounds
             clipWasSetAfterTransform = True
+            clipWasSet = True
             currentClipBounds = clipBounds
             UpdateTransformAndClip()
         End Sub
@@ -231,7 +236,9 @@ Namespace App.Core.Rendering
                 Me.RefGraphics.MultiplyTransform(Me.currentTransform)
                 Me.RefGraphics.IntersectClip(Me.currentClipBounds)
             Else
-                Me.RefGraphics.IntersectClip(Me.currentClipBounds)
+                If Me.clipWasSet Then
+                    Me.RefGraphics.IntersectClip(Me.currentClipBounds)
+                End If
                 Me.RefGraphics.MultiplyTransform(Me.currentTransform)
             End If
         End Sub
