@@ -159,8 +159,7 @@ Namespace Gui_FP.Bootstrap.PrintCommand
             Try
                 records = GetRecords(printRecordsArgument, formular)
                 Return True
-            Catch ex As FormatException
-            Catch ex As InvalidOperationException
+            Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidOperationException
                 Context.Interactions.InformUser("Bei der Interpretation des print-records-Parameters ist folgender Fehler aufgetreten: " & vbCrLf & vbCrLf & ex.Message, Common.Interactions.NotificationLevel.Error)
                 Return False
             End Try
@@ -205,8 +204,7 @@ Namespace Gui_FP.Bootstrap.PrintCommand
                 printRange = range
 
                 Return True
-            Catch ex As FormatException
-            Catch ex As InvalidOperationException
+            Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidOperationException
                 Context.Interactions.InformUser("Bei der Interpretation des print-range-Parameters ist folgender Fehler aufgetreten: " & vbCrLf & vbCrLf & ex.Message, Common.Interactions.NotificationLevel.Error)
             End Try
 
