@@ -127,9 +127,11 @@ Public class ExtendedComboBox : inherits ComboBox
                 Case Keys.Up
                     flagLbAutoCompleteManagement = True
                     If LbAutoComplete.SelectedIndex > 0 then LbAutoComplete.SelectedIndex -= 1
-                    Me.Text = CStr(LbAutoComplete.SelectedItem)
-                    Me.SelectionStart = Me.Text.Length
-                    suggestedItem = ""
+                    If LbAutoComplete.SelectedItem IsNot Nothing Then
+                        Me.Text = CStr(LbAutoComplete.SelectedItem)
+                        Me.SelectionStart = Me.Text.Length
+                        suggestedItem = ""
+                    End If
                     e.Handled = True
             End Select
         End If
@@ -163,6 +165,7 @@ Public class ExtendedComboBox : inherits ComboBox
             timeStampLastScoll.Stop()
             timeStampLastScoll.Reset()
             timeStampLastScoll.Start()
+            suggestedItem = ""
             ' A positive delta moves the list selection up, a negative one moves it down.
             If Not e.Delta < 0 Then
                 If LbAutoComplete.SelectedIndex > 0 then LbAutoComplete.SelectedIndex -= 1
