@@ -36,6 +36,7 @@ Public Class GroupPanel
         Set(ByVal Value As Int32)
             If Not Value = Me.TitleRectVPadding Then
                 _TitleRectVPadding = Value
+                Me.PerformLayout()
                 Me.Invalidate()
             End If
         End Set
@@ -57,6 +58,7 @@ Public Class GroupPanel
         Set(ByVal Value As Int32)
             If Not Value = Me.FooterHeight Then
                 _FooterHeight = Value
+                Me.PerformLayout()
                 Me.Invalidate()
             End If
         End Set
@@ -77,6 +79,14 @@ Public Class GroupPanel
     <EditorBrowsable(EditorBrowsableState.Always)>
     <Bindable(True)>
     Public Overrides Property [Text] As String
+        Get
+            Return MyBase.Text
+        End Get
+        Set(ByVal Value As String)
+            MyBase.Text = Value
+            Me.Invalidate()
+        End Set
+    End Property
 
     Public Property UserPaint As Boolean = False
 
