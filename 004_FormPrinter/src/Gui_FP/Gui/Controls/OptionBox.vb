@@ -199,8 +199,11 @@ If e.Index >= 0 AndAlso Not e.Index > Items.Count Then
         Dim selFrameRect As Drawing2D.GraphicsPath = Global.FormPrinter.Context.RoudedRectanglePath( new Rectangle(rectr.Location.Add(_imageFrameArea.Location),_imageFrameArea.Size ),roundednessSize ,false)
         Dim selFrameColor As Color = Color.FromArgb(242, 149, 54)
         Dim selBackColor As Color = Color.FromArgb(252, 241, 194)
-        e.Graphics.FillPath(new SolidBrush(selBackColor), selFrameRect)
-        e.Graphics.DrawPath(new Pen(selFrameColor), selFrameRect)
+        Using selBackBrush As New SolidBrush(selBackColor), selFramePen As New Pen(selFrameColor)
+            e.Graphics.FillPath(selBackBrush, selFrameRect)
+            e.Graphics.DrawPath(selFramePen, selFrameRect)
+        End Using
+        selFrameRect.Dispose()
     End If
 
     'Caption
@@ -265,8 +268,13 @@ If e.ClipRectangle = Me.Clientrectangle Then
 
     With e.graphics
         .FillPath(brushIlluminationi, rndedRect)
-        .DrawPath(new Pen(brushOutlinec), rndedRect)
+        Using outlinePen As New Pen(brushOutlinec)
+            .DrawPath(outlinePen, rndedRect)
+        End Using
     End With
+    brushIlluminationi.Dispose()
+    brushOutlinec.Dispose()
+    rndedRect.Dispose()
 
     With e.Graphics
             .SmoothingMode = Drawing2D.SmoothingMode.None
@@ -276,9 +284,11 @@ If e.ClipRectangle = Me.Clientrectangle Then
           Dim trianglePath As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath()
               trianglePath.AddLine(arrowRect.Location, New Point(arrowRect.Right, arrowRect.Top))
               trianglePath.AddLine(New Point(arrowRect.Right, arrowRect.Top), New Point(CInt(arrowRect.Left + arrowRect.Width / 2), arrowRect.Bottom))
-              trianglePath.Clone()
 
-            .FillPath(New SolidBrush(Color.FromArgb(38, 38, 38)), trianglePath)
+            Using arrowBrush As New SolidBrush(Color.FromArgb(38, 38, 38))
+                .FillPath(arrowBrush, trianglePath)
+            End Using
+            trianglePath.Dispose()
           .SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
     End With
@@ -286,7 +296,9 @@ If e.ClipRectangle = Me.Clientrectangle Then
 
     'Caption
     If Me.SelectedIndex = -1 Then
-        TextRenderer.DrawText(e.Graphics, "Bitte Element auswählen", New Font(Me.font, FontStyle.Italic) , e.ClipRectangle ,Me.FontendColor,Nothing,TextFormatFlags.Horizontalcenter OR TextFormatFlags.Verticalcenter)
+        Using hintFont As New Font(Me.font, FontStyle.Italic)
+            TextRenderer.DrawText(e.Graphics, "Bitte Element auswählen", hintFont , e.ClipRectangle ,Me.FontendColor,Nothing,TextFormatFlags.Horizontalcenter OR TextFormatFlags.Verticalcenter)
+        End Using
     Else
     ' The cast holds because every base item comes from OptionBoxCollection.
     Dim descItem As OptionBoxItems = DirectCast(Me.selecteditem, OptionBoxItems)
