@@ -120,7 +120,9 @@ Public Class RibbonCombo
         MyBase.WndProc(m)
         Select Case m.Msg
             Case WM_PAINT
-                DrawComboBorder(Me.CreateGraphics)
+                Using g = Me.CreateGraphics
+                    DrawComboBorder(g)
+                End Using
         End Select
     End Sub
 
@@ -152,7 +154,8 @@ Public Class RibbonCombo
             End If
 
             If e.Index = dropDownClosedSelectedIndex And Not ((e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit) Then
-                Dim imageSelectionBounds As Rectangle
+                Dim f = SystemUtils.WindowsScaleFactor.Y
+                Dim imageSelectionBounds = New Rectangle(5 * f, e.Bounds.Y + 3 * f, 40 * f, 40 * f)
                 DrawSelectedEntryBg(e.Graphics, imageSelectionBounds)
             End If
 
@@ -187,10 +190,11 @@ Public Class RibbonCombo
     End Sub
 
     Private Shared Sub DrawTextContent(e As DrawItemEventArgs, textBounds As Rectangle, descriptionBounds As Rectangle, elem As RibbonComboItem)
-        Dim textStr = New StringFormat
-        textStr.Trimming = StringTrimming.EllipsisCharacter
-        e.Graphics.DrawString(elem.Title, dropDownTitleFont, dropDownTitleBrush, textBounds, textStr)
-        e.Graphics.DrawString(elem.Description, dropDownDecriptionFont, dropDownDescriptionBrush, descriptionBounds, textStr)
+        Using textStr = New StringFormat
+            textStr.Trimming = StringTrimming.EllipsisCharacter
+            e.Graphics.DrawString(elem.Title, dropDownTitleFont, dropDownTitleBrush, textBounds, textStr)
+            e.Graphics.DrawString(elem.Description, dropDownDecriptionFont, dropDownDescriptionBrush, descriptionBounds, textStr)
+        End Using
     End Sub
 
     Private Shared Sub DrawStyledSelectionBg(e As DrawItemEventArgs)
@@ -199,17 +203,20 @@ Public Class RibbonCombo
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected AndAlso Not ((e.State And DrawItemState.ComboBoxEdit) = DrawItemState.ComboBoxEdit) Then
             Dim bounds = e.Bounds
             Dim borderColor = Color.FromArgb(229, 195, 101)
-            Dim b1 = New SolidBrush(Color.FromArgb(255, 248, 228))
-            Dim b2 = New SolidBrush(Color.FromArgb(255, 236, 181))
-            Dim path = RoudedRectanglePath(bounds, 2)
-            Dim path2 = RoudedRectanglePath(bounds, 2, True)
-            Dim g = e.Graphics
-            g.FillPath(b1, path)
-            g.FillPath(b2, path2)
-            g.DrawPath(New Pen(borderColor), path)
+            Using b1 = New SolidBrush(Color.FromArgb(255, 248, 228)),
+                  b2 = New SolidBrush(Color.FromArgb(255, 236, 181)),
+                  path = RoudedRectanglePath(bounds, 2),
+                  path2 = RoudedRectanglePath(bounds, 2, True),
+                  borderPen = New Pen(borderColor)
+                Dim g = e.Graphics
+                g.FillPath(b1, path)
+                g.FillPath(b2, path2)
+                g.DrawPath(borderPen, path)
+            End Using
         Else
-            Dim bg = New SolidBrush(Color.White)
-            e.Graphics.FillRectangle(bg, e.Bounds)
+            Using bg = New SolidBrush(Color.White)
+                e.Graphics.FillRectangle(bg, e.Bounds)
+            End Using
         End If
     End Sub
 
