@@ -40,6 +40,9 @@ Public Class DataConnectRecordOrder
                 ' Verwende den Weg, der am meisten Sinn macht
                 If Math.Abs(origIndex - newIndexListBox) > Math.Abs(newIndexCollection - newIndexLoop) Then
                     datensätze.MoveDatensatz(origIndex, newIndexListBox) ' Liste durchschlängeln
+                    newIndexCollection = datensätze.IndexOf(DirectCast(LB_RecordSequence.Items(i), _
+                        DataConnectManager.Datensatz))
+                    If newIndexCollection <> newIndexLoop Then datensätze.MoveDatensatz(newIndexCollection, newIndexLoop)
                 Else
                     datensätze.MoveDatensatz(newIndexCollection, newIndexLoop) ' Umkehren durchschlängeln
                 End If
@@ -137,13 +140,19 @@ Public Class DataConnectRecordOrder
         If e.Index = LastDropIndex Then
             ' A line at the top of the item marks the drop position; at Count it goes under the
             ' last item.
-            e.Graphics.DrawLine(New Pen(Brushes.LightBlue, 2), e.Bounds.Location, New Point(e.Bounds.Right, e.Bounds.Top))
+            Using dropPen As New Pen(Brushes.LightBlue, 2)
+                e.Graphics.DrawLine(dropPen, e.Bounds.Location, New Point(e.Bounds.Right, e.Bounds.Top))
+            End Using
         ElseIf LastDropIndex = LB_RecordSequence.Items.Count AndAlso e.Index = (LastDropIndex - 1) Then
-            e.Graphics.DrawLine(New Pen(Brushes.LightBlue, 2), New Point(e.Bounds.Left, e.Bounds.Bottom), New Point(e.Bounds.Right, e.Bounds.Bottom))
+            Using dropPen As New Pen(Brushes.LightBlue, 2)
+                e.Graphics.DrawLine(dropPen, New Point(e.Bounds.Left, e.Bounds.Bottom), New Point(e.Bounds.Right, e.Bounds.Bottom))
+            End Using
         End If
         e.DrawFocusRectangle()
-        e.Graphics.DrawString((DirectCast(LB_RecordSequence.Items(e.Index), DataConnectManager.Datensatz)).Title, _
-            e.Font, New SolidBrush(e.ForeColor), e.Bounds)
+        Using textBrush As New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString((DirectCast(LB_RecordSequence.Items(e.Index), DataConnectManager.Datensatz)).Title, _
+                e.Font, textBrush, e.Bounds)
+        End Using
     End Sub
 
     Private Sub MoveSelectedItem(newIndex As Integer)
