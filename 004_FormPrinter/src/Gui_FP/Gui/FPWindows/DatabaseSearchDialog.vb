@@ -86,7 +86,7 @@ Public Class DatabaseSearchDialog
             Me._searchedKeyword = searchText
         Catch ex As Exception
             Context.Interactions.InformUser(String.Format("Fehler beim Ermitteln der Suchergebnisse: {0}{0}{1}", vbNewLine, ex.Message), NotificationLevel.[Error])
-            Me.Abort()
+            Me.Invoke(New MethodInvoker(AddressOf Me.Abort))
         End Try
     End Sub
 
@@ -97,7 +97,9 @@ Public Class DatabaseSearchDialog
         Try
             ' Warten bis erster Thread beendet, falls dieser noch läuft
             If (Me._searchThread IsNot Nothing) Then
-                Me._searchThread.Join()
+                Do While Not Me._searchThread.Join(50)
+                    Application.DoEvents()
+                Loop
             End If
 
             Me.Search(Me.GetSearchText())
