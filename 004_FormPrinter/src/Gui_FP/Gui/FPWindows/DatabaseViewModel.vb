@@ -172,7 +172,8 @@ Public Class DatabaseViewModel
 	''' <returns>False wenn der Benutzer abgebrochen hat</returns>
 	Public Function AskWhenNotSavedChanges() As Boolean
 		' Asks only when a formular exists, there are unmarked front-end changes and a record is
-		' selected. Returns False only when the user aborts. "No" continues without saving.
+		' selected. Returns False when the user aborts or the chosen save does not succeed. "No"
+		' continues without saving.
 		If Context.Formular IsNot Nothing AndAlso
 		   Not Context.Formular.UndoRedoManager.IsMarkedVersion({Context.UndoCategory_FontendChange}, Nothing) And
 		   HasSelectedRecord Then
@@ -187,7 +188,7 @@ Public Class DatabaseViewModel
 				Return False
 			End Try
 			If doSave Then
-				Save()
+				Return Save()
 			End If
 
 		End If
