@@ -227,7 +227,7 @@ Public Class SetupWindowFile_NewFormular
     End Property
     Public ReadOnly Property ShowHelpForWrongScanAlign As Boolean Implements ISetupWindowContainsFormularschablone.ShowHelpForWrongScanAlign
         Get
-            Return True
+            Return AddFormularSchabloneByScan
         End Get
     End Property
     Public Property AddFormularSchabloneByScan As Boolean Implements ISetupWindowContainsFormularschablone.AddFormularSchabloneByScan
