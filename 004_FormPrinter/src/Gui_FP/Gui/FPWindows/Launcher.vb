@@ -71,7 +71,7 @@ Public Class Launcher
 			My.Forms.Updates.Focus()
 	End Sub
 	Private Sub Startbildschirm_DisposedOrClosed(sender As Object, e As EventArgs) _
-		Handles Me.FormClosing, Me.Disposed
+		Handles Me.FormClosed, Me.Disposed
 		' Wakes the thread out of WaitOne or Sleep with a ThreadInterruptedException, which ends
 		' its loop and disposes its buffer.
 		_animateThumbnailChangeThread.Interrupt()
@@ -380,8 +380,10 @@ Public Class Launcher
 							Dim alpha As Single = 0.25F
 							Do
 								g.Clear(Color.Transparent)
-								g.DrawImage(SetImageAlpha(oldClone, 1 - alpha), Point.Empty)
-								g.DrawImage(SetImageAlpha(newImg, alpha), Point.Empty)
+								Using oldFrame As Image = SetImageAlpha(oldClone, 1 - alpha), newFrame As Image = SetImageAlpha(newImg, alpha)
+									g.DrawImage(oldFrame, Point.Empty)
+									g.DrawImage(newFrame, Point.Empty)
+								End Using
 								' Each frame is a new clone, so the frame it replaces is disposed
 								' once the box shows the new one.
 								Dim oldImg As Bitmap = DirectCast(Me.PB_Thumbnail.Image, Bitmap)
