@@ -172,7 +172,7 @@ Namespace Gui_FP.Gui.FPWindows
                     Dim fi As New IO.FileInfo(savePath)
                     ' The ReadOnly attribute separates write-protected files from other access
                     ' denials, which show the system message instead.
-                    If (fi.Attributes And IO.FileAttributes.ReadOnly) Then
+                    If fi.Exists AndAlso (fi.Attributes And IO.FileAttributes.ReadOnly) Then
                         MsgBox("Die Datei kann nicht gespeichert werden, da sie schreibgeschützt ist.", MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
                     Else
                         MsgBox("Der Zugriff auf die Datei ist aus folgenden Grund fehlgeschlagen: " & _

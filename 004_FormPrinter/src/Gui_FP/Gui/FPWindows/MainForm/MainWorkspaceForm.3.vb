@@ -165,12 +165,13 @@ Partial Public NotInheritable Class MainWorkspaceForm
         'Background selbst erzeugen, damit PictureBox nicht als Background auf AWS_main gezeichnet wird. Dies sorgt für ständiges redrawn vom Highlight bei AWS_main.ShowClipImage, welches für ein "verkorkstes" Highlight beim einschalten sorgt.
         Dim tmpBMP As New Bitmap(AWS_Main.Width, AWS_Main.Height)
         Dim newBackground As New Bitmap(EditControl.Width, EditControl.Height)
-        With Graphics.FromImage(newBackground)
+        Using g As Graphics = Graphics.FromImage(newBackground)
             AWS_Main.DrawToBitmap(tmpBMP, New Rectangle(0, 0, AWS_Main.Width, AWS_Main.Height))
             ' Copies the workspace strip under the tooltip's columns, from the workspace's top
             ' edge, as the tooltip background.
-            .DrawImage(tmpBMP, New Rectangle(0, 0, EditControl.Width, EditControl.Height), New Rectangle(EditControl.Left, 0, EditControl.Width, EditControl.Height), GraphicsUnit.Pixel)
-        End With
+            g.DrawImage(tmpBMP, New Rectangle(0, 0, EditControl.Width, EditControl.Height), New Rectangle(EditControl.Left, 0, EditControl.Width, EditControl.Height), GraphicsUnit.Pixel)
+        End Using
+        tmpBMP.Dispose()
         introductionToolTip.BackgroundImage = newBackground
         introductionToolTip.Size = EditControl.Size
         introductionToolTip.Location = EditControl.Location
@@ -478,7 +479,7 @@ Partial Public NotInheritable Class MainWorkspaceForm
                 Dim dia As New FileInfo(actualSavepath)
                 ' The read-only attribute separates a write-protected file from other access
                 ' denials.
-                If (dia.Attributes And FileAttributes.ReadOnly) Then
+                If dia.Exists AndAlso (dia.Attributes And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
                     MsgBox("Die Datei kann nicht gespeichert werden, da sie schreibgeschützt ist.", MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
                 Else
                     MsgBox("Der Zugriff auf die Datei ist aus folgendem Grund fehlgeschlagen: " & vbNewLine & vbNewLine & errMsgSelect, MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
