@@ -362,8 +362,11 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         ' The content change is wrapped in one undo container, so it undoes as a
                         ' single step.
                         Context.Formular.UndoRedoManager.OpenUndoContainer("Ausschneiden")
-                        SelectedFocusedControls.First.CutContent()
-                        Context.Formular.UndoRedoManager.CloseUndoContainer()
+                        Try
+                            SelectedFocusedControls.First.CutContent()
+                        Finally
+                            Context.Formular.UndoRedoManager.CloseUndoContainer()
+                        End Try
                     End If
                 Catch ex As Exception
                     MsgBox("Beim Ausschneiden ist ein Fehler aufgetreten.", MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
@@ -402,8 +405,11 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                         AWS_Main.PasteClipboardObjects()
                     ElseIf CanPaste_Text Then
                         Context.Formular.UndoRedoManager.OpenUndoContainer("Einfügen")
-                        SelectedFocusedControls.First.PasteContent()
-                        Context.Formular.UndoRedoManager.CloseUndoContainer()
+                        Try
+                            SelectedFocusedControls.First.PasteContent()
+                        Finally
+                            Context.Formular.UndoRedoManager.CloseUndoContainer()
+                        End Try
                     End If
                 Catch ex As Exception
                     MsgBox("Beim Einfügen ist ein Fehler aufgetreten.", MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
