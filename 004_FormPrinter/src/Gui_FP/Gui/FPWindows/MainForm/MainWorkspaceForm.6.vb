@@ -416,6 +416,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                     ' muss auch hier sein
                     MsgBox("Bitte wählen Sie zunächst eine Formularschablone, bevor Sie die Auto-Erkennung starten.", MsgBoxStyle.Exclamation, Context.MsgBoxÜberschrift)
                     SelPage_ChangeSchablone()
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
 
@@ -481,8 +482,7 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
                                                                                       End Sub)
 
                 ' geschlossen, wenn Thread und Dialog beendet sind
-                While Not (ts.Join(50) _
-                    AndAlso Not tokenSource.IsCancellationRequested)
+                While Not ts.Join(50)
                     ' DoEvents keeps the progress dialog and the form responsive during the wait.
                     ' Re-entry is blocked by the flag in AutoRecognizeSelPage.
                     Application.DoEvents()
