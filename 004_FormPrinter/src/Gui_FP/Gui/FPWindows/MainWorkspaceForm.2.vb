@@ -96,7 +96,7 @@ Namespace Gui_FP.Gui.FPWindows
                     ' the last dot, lowercased, e.g. "C:\a.b\Form.FMPX" gives "fmpx".
                     If commandLineFile.LastIndexOf("."c) > 0 Then
                         Dim CommandLineFileType = commandLineFile.Split("."c)(commandLineFile.Split("."c).Count - 1).ToLower()
-                        If CommandLineFileType = "fmp" OrElse CommandLineFileType = "fmpx" AndAlso _
+                        If (CommandLineFileType = "fmp" OrElse CommandLineFileType = "fmpx") AndAlso _
                            IO.File.Exists(commandLineFile) Then
 
                             commandLineFileToLoad = commandLineFile
@@ -179,11 +179,15 @@ Namespace Gui_FP.Gui.FPWindows
                 If LoadFileByStartup Then
                     ' Passes False for LoadDataConnectDatensatz when a record number was given on
                     ' the command line.
-                    Formular_Open(commandLineFileToLoad, Not dataConnectRecord.HasValue)
+                    If Formular_Open(commandLineFileToLoad, Not dataConnectRecord.HasValue) AndAlso _
+                       dataConnectRecord.HasValue AndAlso _
+                       Context.Formular IsNot Nothing AndAlso Context.Formular.DataConnect IsNot Nothing Then
+                        Context.Formular.DataConnect.Datensätze.SelectedDatensatzIndex = dataConnectRecord.Value + 1
+                    End If
                 End If
             Finally
-                ' Always signalled, even when loading throws, because FormClosing waits on this
-                ' event; without it, closing the window would block forever.
+                ' Always signalled, even when loading throws, because FormClosing checks this
+                ' event; without it, the window could never be closed.
                 loadCloseOrder.Set()
             End Try
 
@@ -350,9 +354,12 @@ Namespace Gui_FP.Gui.FPWindows
 #End Region
 
         Private Sub MainWorkspace_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-            ' Blocks until MainWorkspace_Load has finished, so closing cannot run against a
-            ' half-initialised window.
-            loadCloseOrder.WaitOne()
+            ' Closing is refused until MainWorkspace_Load has finished, so closing cannot run
+            ' against a half-initialised window.
+            If Not loadCloseOrder.WaitOne(0) Then
+                e.Cancel = True
+                Return
+            End If
             'Formular überprüfen, ggf. abspeichern:
             If Not CheckforFormularEditAndNotSaved() Then
                 e.Cancel = True
@@ -407,6 +414,8 @@ Namespace Gui_FP.Gui.FPWindows
             AWS_Main.DrawToBitmap(DrawnWorkspaceImage, New Rectangle(0, 0, AWS_Main.Width, AWS_Main.Height))
 
             ToolTipImageGraphic.DrawImage(DrawnWorkspaceImage, New Rectangle(0, 0, IntroToolTipBounds.Width, IntroToolTipBounds.Height), New Rectangle(IntroToolTipBounds.Left, 0, IntroToolTipBounds.Width, IntroToolTipBounds.Height), GraphicsUnit.Pixel)
+            ToolTipImageGraphic.Dispose()
+            DrawnWorkspaceImage.Dispose()
             IntroductionToolTip.BackgroundImage = DrawnTooltipImage
             IntroductionToolTip.Size = IntroToolTipBounds.Size
             IntroductionToolTip.Location = IntroToolTipBounds.Location
@@ -610,6 +619,7 @@ Namespace Gui_FP.Gui.FPWindows
             If Not Context.RemoteControl Then
                 'Einen neuen Feedback.Mittelding erstellen und anzeigen
                 Context.LoadDialog = New ProcessWindow()
+                Context.LoadDialog.ProcessStatus = "Formular laden..."
                 Context.LoadDialog.ShowDialogAsync(1500, Bounds, Nothing)
             End If
         End Sub
