@@ -27,8 +27,11 @@ Namespace Gui_FP.Gui.FPWindows
                     AWS_Main.PasteClipboardObjects()
                 ElseIf CanPaste_Text Then
                     Context.Formular.UndoRedoManager.OpenUndoContainer("Einfügen")
-                    SelectedFocusedControls.First().PasteContent()
-                    Context.Formular.UndoRedoManager.CloseUndoContainer()
+                    Try
+                        SelectedFocusedControls.First().PasteContent()
+                    Finally
+                        Context.Formular.UndoRedoManager.CloseUndoContainer()
+                    End Try
                 End If
             Catch ex As Exception
                 MsgBox("Beim Einfügen ist ein Fehler aufgetreten.", MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
