@@ -172,7 +172,7 @@ Partial Public Class MainWorkspaceForm
             ' DataConnect.
             If Me.AWS_Main.SelectedObjects.Count > 0 AndAlso Context.Modus(SelControls.SelectableControlBase.Modie.Edit) AndAlso Context.Formular.HasDataConnect Then 'Control ausgewählt
                 Dim TSMI_ChangeDataConnectMapping As New ToolStripMenuItem("DataConnect Zuordnung ändern")
-                Dim MappingMenuItem As New AppWorkspace.AppWorkspace.MenuData.MenuDataItem("EditFormular", TSMI_ChangeDataConnectMapping, AddressOf SelControlDialog_ChangeDataMapping)
+                Dim MappingMenuItem As New AppWorkspace.AppWorkspace.MenuData.MenuDataItem("ChangeDataConnectMapping", TSMI_ChangeDataConnectMapping, AddressOf SelControlDialog_ChangeDataMapping)
                 e.MenuData.ConfirmItems("ApplicationGroup", MappingMenuItem, MenuItem)
             Else 'Kein Control ausgewählt
                 e.MenuData.ConfirmItems("ApplicationGroup", MenuItem)
@@ -217,6 +217,9 @@ Partial Public Class MainWorkspaceForm
                 Dim TextArea As New RectangleF((ControlSize.Width - TextSize.Width) / 2, (ControlSize.Height + IconContainerSize.Height - TextSize.Height) / 2, TextSize.Width, TextSize.Height)
                 e.Graphics.DrawImage(ErrorIcon, New RectangleF((ControlSize.Width - MaxErrorIconSize.Width) / 2, TextArea.Top - IconContainerSize.Height, MaxErrorIconSize.Width, MaxErrorIconSize.Height))
                 e.Graphics.DrawString(Txt, Font, Brush, TextArea, StringFormat)
+                StringFormat.Dispose()
+                Brush.Dispose()
+                Font.Dispose()
             End With
             ' Only the main workspace hides its page objects. Other senders only get the error
             ' screen.
