@@ -386,6 +386,10 @@ Namespace Gui_FP.Gui.FPWindows
             If (Not EnsureDataConnectIsWriteable()) Then Exit Sub
 
             Dim tempInputBoxName As String
+            If (Context.Formular.DataConnect.Datensätze.SelectedDatensatz Is Nothing) Then
+                MsgBox("Bitte selektieren Sie in der DropDownliste den Datensatz, den Sie umbenennen möchten", MsgBoxStyle.Exclamation, Context.MsgBoxÜberschrift)
+                Exit Sub
+            End If
             tempInputBoxName = InputBox("Name des Datensatzes:", Context.MsgBoxÜberschrift, Context.Formular.DataConnect.Datensätze.SelectedDatensatz.Title)
             If (tempInputBoxName <> "") Then
                 Context.Formular.UndoRedoManager.OpenUndoContainer("Datensatz umbenennen")
@@ -408,6 +412,11 @@ Namespace Gui_FP.Gui.FPWindows
         ''' </summary>
         Private Shared Sub DCD_Delete()
             If (Not EnsureDataConnectIsWriteable()) Then Exit Sub
+
+            If (Context.Formular.DataConnect.Datensätze.SelectedDatensatzIndex < 0) Then
+                MsgBox("Bitte selektieren Sie in der DropDownliste den Datensatz, den Sie löschen möchten", MsgBoxStyle.Exclamation, Context.MsgBoxÜberschrift)
+                Exit Sub
+            End If
 
             'Datensatz löschen
             Context.Formular.DataConnect.Datensätze.RemoveAt(Context.Formular.DataConnect.Datensätze.SelectedDatensatzIndex)
