@@ -203,9 +203,10 @@ Partial   Public Class Optionen
                     TB_P_Server.Focus()
                     Return
                 End If
+                Context.Config.CustomProxy = Nothing
             End Try
 
-            If CB_P_Anmeldung.Checked Then
+            If CB_P_Anmeldung.Checked AndAlso Context.Config.CustomProxy IsNot Nothing Then
                 Try
                     Context.Config.CustomProxy.Credentials = New NetworkCredential(TB_P_Benutername.Text, TB_P_Passwort.Text)
                 Catch ex As Exception
