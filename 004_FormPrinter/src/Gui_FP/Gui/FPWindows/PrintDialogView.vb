@@ -352,8 +352,8 @@ Public Class PrintDialogView
     End Sub
 
     ''' <summary>
-    ''' Runs on the timer thread. Descriptions are changed there; only the redraw is marshalled to
-    ''' the UI thread through Invoke.
+    ''' Runs on the timer thread. Item lookups, description changes and the redraw are marshalled
+    ''' to the UI thread through Invoke.
     ''' </summary>
     Private Sub UpdatePrinterStatus()
         Try
@@ -368,13 +368,15 @@ Public Class PrintDialogView
                 Boolean.TryParse(printer.Properties("WorkOffline").Value, isOffline)
                 Dim status As String = If(isOffline, "Offline", "Bereit")
                 ' Printers reported by WMI but missing from the combo are skipped.
-                Dim item = RC_Printer.Items.Cast(Of RibbonComboItem).FirstOrDefault(Function(v) v.Title = printerName)
-                If (Not item Is Nothing) Then
-                    If (item.Description <> status) Then
-                        item.Description = status
-                        statusChanged = True
-                    End If
-                End If
+                Me.Invoke(Sub()
+                              Dim item = RC_Printer.Items.Cast(Of RibbonComboItem).FirstOrDefault(Function(v) v.Title = printerName)
+                              If (Not item Is Nothing) Then
+                                  If (item.Description <> status) Then
+                                      item.Description = status
+                                      statusChanged = True
+                                  End If
+                              End If
+                          End Sub)
             Next
             If statusChanged Then
                 Me.Invoke(Sub()
@@ -433,8 +435,14 @@ Public Class PrintDialogView
         Dim buf As IntPtr = Marshal.AllocHGlobal(devModeSize)
         ' 14 = DM_OUT_BUFFER (2) | DM_IN_PROMPT (4) | DM_IN_BUFFER (8). This shows the driver's
         ' properties dialog, starting from the current DEVMODE, and writes the result into buf.
-        SafeNativeMethods.DocumentProperties(Me.Handle, IntPtr.Zero, pset.PrinterName, buf, devModePtr, 14)
+        Dim dialogResultCode = SafeNativeMethods.DocumentProperties(Me.Handle, IntPtr.Zero, pset.PrinterName, buf, devModePtr, 14)
         UnsafeNativeMethods.GlobalUnlock(hdevMode)
+        ' 1 = IDOK. On cancel or error buf holds no valid DEVMODE, so nothing is applied.
+        If dialogResultCode <> 1 Then
+            UnsafeNativeMethods.GlobalFree(hdevMode)
+            Marshal.FreeHGlobal(buf)
+            Return
+        End If
         ' The result goes to both printer and page settings before both native buffers are
         ' released.
         pset.SetHdevmode(buf)
