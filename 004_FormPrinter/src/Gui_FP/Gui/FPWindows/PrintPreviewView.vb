@@ -107,11 +107,12 @@ Namespace Gui_FP.Gui.FPWindows
             Static wk As New ShadowFrameRenderer
             If PC_Preview.SelectedPage IsNot Nothing Then
                 ' Moves the origin to the selected page so the frame is drawn in page coordinates.
-                Dim m As New Matrix
-                With PC_Preview.CanvasTranslationVector(PC_Preview.SelectedPage)
-                    Call m.Translate(.X, .Y)
-                End With
-                e.Graphics.Transform = m
+                Using m As New Matrix
+                    With PC_Preview.CanvasTranslationVector(PC_Preview.SelectedPage)
+                        Call m.Translate(.X, .Y)
+                    End With
+                    e.Graphics.Transform = m
+                End Using
 
                 wk.RenderShadowFrame(e.Graphics, PC_Preview.CanvasRectScaled(PC_Preview.SelectedPage))
 
