@@ -81,15 +81,27 @@ Public Class SetupWindowDataConenct
     End Sub
 
     Private Sub T7_CL_neue_Tabelle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles T7_CL_neue_Tabelle.Click
+        Dim Success = False
         Try
             Me.T7_RunAsynchronThread(
                 "erzeuge neue Arbeitsmappe...",
                 New Action(Sub()
-                               T7_ConnectionProperties = CreateNewSampleTableProvider()
-                               T7_ConnectionProperties.WorkbookVisible = True
+                               Try
+                                   T7_ConnectionProperties = CreateNewSampleTableProvider()
+                                   T7_ConnectionProperties.WorkbookVisible = True
+                                   Success = True
+                               Catch ex As Exception
+                               End Try
                            End Sub))
 
-            TryMoveNext()
+            If Success Then
+                TryMoveNext()
+            Else
+                MsgBox("Die Arbeitsmappe konnte nicht erzeugt werden.",
+                       MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly,
+                       Context.MsgBoxÜberschrift)
+                Me.T7_ShowOptions(T7_Modie.NewConnection)
+            End If
 
 
         Catch ex As Threading.ThreadStartException : ThreadLauncher.showThreadFailMsgOoM()
@@ -303,6 +315,7 @@ Public Class SetupWindowDataConenct
             Context.Interactions.InformUser(
                 "Beim Zugriff auf die Tabellenkalkulation ist ein unerwarteter Fehler aufgetreten. Ein Neustart des PC´s könnte das Problem beheben.",
                 FormPrinter.App.Common.Interactions.NotificationLevel.Critical)
+            e.Handled = True
         End Try
     End Sub
 
