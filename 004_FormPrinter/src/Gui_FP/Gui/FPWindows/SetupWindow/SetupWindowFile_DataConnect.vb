@@ -107,7 +107,9 @@ Namespace Gui_FP.Gui.FPWindows.SetupWindow
                     Catch ex As InvalidOperationException
                         MsgBox("Unbekannter Fehler bei der DataConnect-Verbindung. Das Setup muss beendet werden.", MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
                         Me.SetupWindow.Close()
-                        Me.AbortSetup()
+                        Me.FinalizeSetup()
+                        MyBase.AbortSetup()
+                        Exit Sub
                     End Try
                 End If
                 MyBase.MovePrevious()
