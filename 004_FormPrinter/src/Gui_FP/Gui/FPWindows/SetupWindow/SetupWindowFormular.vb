@@ -296,6 +296,7 @@ Partial Public Class SetupWindowFormular
 
     Private Sub T1_UpdateVorschau()
         Dim SetupFileData_Format As USize? = Me.T1_SetupFileData_Format
+        Dim OldVorschau As Image = Me.T1_PB_FormatVorschau.Image
         ' An empty size gets no preview image.
         If Me.T1_SetupFileData_Format.HasValue AndAlso Not SetupFileData_Format.Value.IsEmpty Then
             Dim VoschauRect As Rectangle = Context.ShadowFrameRenderer.GetZoomInnerPictureRect(Me.T1_PB_FormatVorschau.Size, SetupFileData_Format.Value)
@@ -311,6 +312,7 @@ Partial Public Class SetupWindowFormular
         Else
             Me.T1_PB_FormatVorschau.Image = Nothing
         End If
+        If OldVorschau IsNot Nothing Then OldVorschau.Dispose()
     End Sub
 
     Private Sub T1_SetCBFormatEmtpyString()
@@ -539,6 +541,7 @@ Partial Public Class SetupWindowFormular
                                                                          Dim FrameImage As Image = CType(Image.Clone, Image)
                                                                          Me.T3_SetupFileData_Formularschablonen.Add(New TurboImageRenderer(FrameImage))
                                                                      Next
+                                                                     Image.Dispose()
 
                                                                  Else
                                                                      ' Without the multi-page feature only the frame that
@@ -690,12 +693,18 @@ Partial Public Class SetupWindowFormular
         Try
             ' The message image is painted at once by Update, so it stays visible while the slower
             ' shadow render runs.
+            Dim OldImage As Image = T4_PB_Vorschau.Image
             T4_PB_Vorschau.Image = Me.T4_GetMessageImage("Vorschau wird erstellt...")
+            If OldImage IsNot Nothing Then OldImage.Dispose()
             Me.T4_PB_Vorschau.Update()
 
+            OldImage = Me.T4_PB_Vorschau.Image
             Me.T4_PB_Vorschau.Image = Context.ShadowFrameRenderer.RenderImageWithShadow(Me.T4_PB_Vorschau.Size, Me.T3_SetupFileData_Formularschablonen(0).Image)
+            OldImage.Dispose()
         Catch ex As Exception
+            Dim PreviousImage As Image = Me.T4_PB_Vorschau.Image
             Me.T4_PB_Vorschau.Image = Me.T4_GetMessageImage("Fehler beim Erstellen der Vorschau")
+            If PreviousImage IsNot Nothing Then PreviousImage.Dispose()
 
             ' Worked out separately so that the error report itself cannot fail on an empty list
             ' or a missing image.
