@@ -105,7 +105,7 @@ Partial Public Class SetupWindowScannerType
         ' Row two is built only from face-up types, so the configured type is mapped to its
         ' face-up variant before it is looked up among the panels.
         Dim lastSelected As ScannerType = FindSketchWithFlipState(Context.Config.ScannerTyp, SheetFeedFlipState.FaceUp)
-        T2_Align.SelectedMember = T2_Align.Members.FirstOrDefault(Function(ctrl) GetSketchFromPanel(ctrl) Is GetScannerSketch(lastSelected, False))
+        T2_Align.SelectedMember = T2_Align.Members.FirstOrDefault(Function(ctrl) Object.Equals(ctrl.Tag, lastSelected))
         If Not T2_Align.SelectedMember Is Nothing Then
             T2_Align.SelectedMember.Focus()
         End If
