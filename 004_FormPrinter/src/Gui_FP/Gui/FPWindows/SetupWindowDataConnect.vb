@@ -131,7 +131,9 @@ Public Class SetupWindowFile_DataConnect
                     MsgBox("Unbekannter Fehler bei der DataConnect-Verbindung. Das Setup muss beendet werden.",
                            vbCritical, Context.MsgBoxÜberschrift)
                     Me.SetupWindow.Close()
-                    AbortSetup()
+                    FinalizeSetup()
+                    MyBase.AbortSetup()
+                    Return
                 End Try
             End If
             MyBase.MovePrevious()
