@@ -114,7 +114,9 @@ Namespace Gui_FP.Gui.FPWindows
                     Catch ex As InvalidOperationException
                         MsgBox("Unbekannter Fehler bei der Datenbank-Verbindung. Das Setup muss beendet werden.", MsgBoxStyle.Critical, Context.MsgBoxÜberschrift)
                         SetupWindow.Close()
-                        AbortSetup()
+                        FinalizeSetup()
+                        MyBase.AbortSetup()
+                        Return
                     End Try
                 End If
 
@@ -157,6 +159,7 @@ Namespace Gui_FP.Gui.FPWindows
                 MappingPageVisible = False
             Catch ex As Exception
             End Try
+            DatabaseProvider = Nothing
             Manager.CloseUndoContainer()
         End Sub
 
@@ -281,6 +284,7 @@ Namespace Gui_FP.Gui.FPWindows
             Dim connString = Context.Config.DbConnectionStrings(connName)
             ' A new provider is created on every call, even for the current connection name.
             DatabaseProvider = New App.Core.Database.MySqlDatabaseProvider(connString)
+            _availableColumnCache = Nothing
             If ConnectionName <> connName Then
                 ConnectionName = connName
             End If
