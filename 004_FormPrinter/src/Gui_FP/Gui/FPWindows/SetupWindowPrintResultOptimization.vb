@@ -119,7 +119,7 @@ Partial Public Class SetupWindowPrintResultOptimization
             CP_TopRight.RefreshBySetupFile()
         End If
         SynchronizeCalibrationOptionsCollapsed()
-        CP_TopLeft.FocusWorkspace()
+        CP_TopRight.FocusWorkspace()
 
     End Sub
     Private Sub TP_KalibrationBottom_Shown(sender As Object, e As SetupPage.ExtendetEventArgs) Handles SP_KalibrationBottom.Shown
@@ -129,16 +129,16 @@ Partial Public Class SetupWindowPrintResultOptimization
             CP_Bottom.RefreshBySetupFile()
         End If
         SynchronizeCalibrationOptionsCollapsed()
-        CP_TopLeft.FocusWorkspace()
+        CP_Bottom.FocusWorkspace()
 
     End Sub
     Private Sub TP_KalibrationFinished_Shown(sender As Object, e As SetupPage.ExtendetEventArgs) Handles SP_KalibrationFinished.Shown
         P_SuccessfullCalibration.Visible = SetupFile.HasAdjustChanges And (Not SetupFile.HasCalibrationCalculationError)
         P_MatrixCalculationError.Visible = SetupFile.HasAdjustChanges And SetupFile.HasCalibrationCalculationError
         P_NoCalibrationPossible.Visible = SetupFile.CalibrationSteps = 0 And Not SetupFile.HasAdjustChanges
-        ' This is the fallback panel, shown whenever neither the success panel nor the
-        ' no-calibration panel is visible.
-        P_NoChangesInAdjustment.Visible = Not P_SuccessfullCalibration.Visible And Not P_NoCalibrationPossible.Visible
+        ' This is the fallback panel, shown whenever none of the success, error and
+        ' no-calibration panels is visible.
+        P_NoChangesInAdjustment.Visible = Not P_SuccessfullCalibration.Visible And Not P_NoCalibrationPossible.Visible And Not P_MatrixCalculationError.Visible
 
         ' Setting Checked raises CheckedChanged, which writes the same value back to the setup
         ' file.
