@@ -79,7 +79,7 @@ Partial Public Class SetupWindowScannerType
         ' The 12 alignment panels are tagged with FrontToBack types only, so the configured type
         ' is mapped to its FrontToBack variant before matching. Flip state is shown separately in
         ' the orientation row.
-        Dim alignScanner = FindSketchWithFlipState(Context.Config.ScannerTyp, SheetFeedFlipState.FrontToBack)
+        Dim alignScanner = FindSketchWithFlipState(SetupFile.SelectedScannerType, SheetFeedFlipState.FrontToBack)
         _t2Align.SelectedMember =
             _t2Align.Members.
             FirstOrDefault(Function(elem) CType(elem.Tag, ScannerType) = alignScanner)
