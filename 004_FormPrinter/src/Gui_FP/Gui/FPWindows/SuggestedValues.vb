@@ -67,7 +67,11 @@ Public Class SuggestedValues
             Context.Interactions.InformUser("Bitte klicken Sie in ein Textfeld, um die Zeile zu löschen.", NotificationLevel.Warning)
         ElseIf P_Container.Controls.Count > 1 Then
             Dim i = P_Container.Controls.IndexOf(lastEnteredSuggestedValueControl)
-            P_Container.Controls.Remove(lastEnteredSuggestedValueControl)
+            Dim removedControl = lastEnteredSuggestedValueControl
+            P_Container.Controls.Remove(removedControl)
+            RemoveHandler removedControl.Enter, AddressOf SuggestedValueTuple_Enter
+            lastEnteredSuggestedValueControl = Nothing
+            removedControl.Dispose()
             Dim index = Math.Max(0, i - 1)
             ' Count was above 1 before removal, so at least one row remains and the index stays
             ' valid.
@@ -121,8 +125,8 @@ Public Class SuggestedValues
     End Sub
 
     Private Shared Function GetFirstLine(str As String) As String
-        ' This only finds CRLF, so a text with a lone LF is kept whole.
-        Dim firstNewline = str.IndexOf(ControlChars.NewLine, StringComparison.CurrentCulture)
+        ' This finds CRLF, a lone CR or a lone LF, whichever comes first.
+        Dim firstNewline = str.IndexOfAny({ControlChars.Cr, ControlChars.Lf})
         Return If(firstNewline = -1, str, str.Substring(0, firstNewline))
     End Function
 
