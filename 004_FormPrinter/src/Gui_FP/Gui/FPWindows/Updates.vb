@@ -442,11 +442,19 @@ Public Class Updates
         Try
             '###### Setup und initialisiere alle notwendigen variablen usw. #########
             SetStatus("Status: Update wird vorbereitet...")
-            Dim Down As New WebClient
+            Using Down As New WebClient
 
             While Context.GetFormPrinterProcessCount > 1
                 If MsgBox("Der FormPrinter ist mehrmals geöffnet. Bitte schließen Sie alle anderen Instanzen des FormPrinters.",
-                          MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, Context.MsgBoxÜberschrift) = MsgBoxResult.Cancel Then Exit Sub
+                          MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, Context.MsgBoxÜberschrift) = MsgBoxResult.Cancel Then
+                    _blockUserClose = False
+                    _closeWithoutOk = False
+                    Try
+                        Me.Invoke(Sub() Close())
+                    Catch
+                    End Try
+                    Exit Sub
+                End If
             End While
 
             If Not newUpdates.Any OrElse updateLogFile Is Nothing Then Throw New Exception("Kein Update gefunden")
@@ -559,6 +567,7 @@ Public Class Updates
             Context.Config.UpdateSettings.AktVersion = Context.Programmversion
             Context.RunUpdate = True
             Context.MainForm.Invoke(Sub() Context.MainForm.Close())
+            End Using
 
         Catch ex As Exception
             _blockUserClose = False
