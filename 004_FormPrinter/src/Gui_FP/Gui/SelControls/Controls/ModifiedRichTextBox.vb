@@ -17,9 +17,15 @@ Public Class ModifiedRichTextBox
     Private globalMouseListener As MouseListener
 
     Protected Overrides Sub Dispose(disposing As Boolean)
+        If globalMouseListener IsNot Nothing Then
+            RemoveHandler globalMouseListener.MouseDown, AddressOf HandleGlobalHook_MouseDown
+            globalMouseListener.Dispose()
+            globalMouseListener = Nothing
+        End If
         If dropDownArea IsNot Nothing Then dropDownArea.Dispose()
         If dropDownWindow IsNot Nothing Then dropDownWindow.Dispose()
         dropDownArrowPen.Dispose()
+        borderPen.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 
