@@ -218,6 +218,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
                 If newValueNodeCounter Then Exit Property
                 newValueNodeCounter = True
 
+                Try
                 If value <> Me.Value Then
                     _Value = value
                     UpdateDtpValue()
@@ -231,7 +232,9 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
                     RedrawIfNecessary(True)
                 End If
+                Finally
                 newValueNodeCounter = False
+                End Try
 
             End Set
         End Property
@@ -240,7 +243,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             ' input. The picker cannot hold a date that early, so it is given today's date and
             ' shows ErrorFormat instead.
             If Me.Value.Ticks = 0 Then
-                If Me.RefControl.Value <> Me.Value Then
+                If Me.RefControl.CustomFormat <> ErrorFormat Then
                     Me.RefControl.Value = Date.Now
                 End If
                 ' "ERROR!" has no date specifiers, so the picker text reads ERROR! instead of a
@@ -434,7 +437,8 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
             ' An alpha of 110 draws the snapshot at about 43 % opacity (110 / 255), so a selected
             ' field looks lighter.
-            If Selected AndAlso Not e.IsThumbnail Then
+            Dim isAlphaImage As Boolean = Selected AndAlso Not e.IsThumbnail
+            If isAlphaImage Then
                 img = GetAlphaImage(img, 110) ' Bild aufhellen
             End If
 
@@ -448,6 +452,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
                                Me.Width * e.ScaleFactor.X, _
                                GetPreferredHeight(Me.Font.Height * e.ScaleFactor.X))
                 .DrawImage(img, targetRect, New Rectangle(0, 0, img.Width, img.Height), GraphicsUnit.Pixel)
+                If isAlphaImage Then img.Dispose()
                 e.AutoScale = True
 
                 e.Graphics.TextRenderingHint = If(e.IsThumbnail, Drawing.Text.TextRenderingHint.AntiAlias, Drawing.Text.TextRenderingHint.ClearTypeGridFit)
@@ -623,7 +628,7 @@ ReturnValueHasntSetWarning:
                 SyncLock Me._dateTimePickerLockObj
                     With _drawBitmapDtp
                         Dim b As Boolean = .Value = Me.RefControl.Value
-                        b = b And .CustomFormat = Me.RefControl.Format
+                        b = b And .CustomFormat = Me.RefControl.CustomFormat
                         b = b And .Font.Equals((Me.ScaledFont(MyBase.ScaleFactor)))
                         b = b And .Width = Me.Width * MyBase.ScaleFactor
                         b = b And drawToBitmapCachedImage IsNot Nothing
@@ -635,7 +640,7 @@ ReturnValueHasntSetWarning:
         Private Sub UpdateDrawToBitmapDtp()
             With Me._drawBitmapDtp
                 .Value = Me.RefControl.Value
-                .CustomFormat = CType(Me.RefControl.Format, String)
+                .CustomFormat = Me.RefControl.CustomFormat
                 .Font = Me.ScaledFont(MyBase.ScaleFactor)
                 .Width = CInt(Me.Width * MyBase.ScaleFactor)
             End With
