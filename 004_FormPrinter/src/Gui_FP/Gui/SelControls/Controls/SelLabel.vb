@@ -122,6 +122,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
 
     Private Shadows _editValueTb As New ModifiedTextBox
+    Private _editTbFont As Font
     Protected ReadOnly Property EditValueTb As TextBox
       Get
         Return _editValueTb
@@ -436,7 +437,9 @@ Namespace Gui_FP.Gui.SelControls.Controls
         e.AutoScale = False
         Dim bounds = Me.Rect.Multiply(e.ScaleFactor).ToRectangle
         If Me.BackColor <> Color.Transparent Then
-          e.Graphics.FillRectangle(New SolidBrush(BackColor), bounds)
+          Using backBrush As New SolidBrush(BackColor)
+            e.Graphics.FillRectangle(backBrush, bounds)
+          End Using
         End If
 
 
@@ -462,6 +465,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
       renderingService.RenderContent(context, txt)
 
       context.SetTransform(transform)
+      transform90.Dispose()
     End Sub
 
     Private ReadOnly renderingService As New SimpleTextRenderService(Me, False)
@@ -581,7 +585,10 @@ Namespace Gui_FP.Gui.SelControls.Controls
     Private Sub UpdateEditTbProberties()
       With Me.EditValueTb
         ' The font is scaled to the zoom. Example: 10 pt at ScaleFactor 1.5 gives 15 pt.
-        .Font = New Font(Me.Font.FontFamily, Me.Font.Size * ScaleFactor, Me.Font.Style, Me.Font.Unit)
+        Dim oldEditTbFont As Font = _editTbFont
+        _editTbFont = New Font(Me.Font.FontFamily, Me.Font.Size * ScaleFactor, Me.Font.Style, Me.Font.Unit)
+        .Font = _editTbFont
+        If oldEditTbFont IsNot Nothing Then oldEditTbFont.Dispose()
         .ForeColor = Me.ForeColor
         Dim controlPaddingScaled = ControlPadding.Multiply(ScaleFactor)
         Try
