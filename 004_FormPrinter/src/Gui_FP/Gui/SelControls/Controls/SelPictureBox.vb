@@ -155,7 +155,7 @@ Public Class SelPictureBox
                 Try
 
                     Dim bmp = DirectCast(Image, Bitmap)
-                    If bmp Is Nothing Then _hasAlpha = False
+                    If bmp Is Nothing Then _hasAlpha = False : Return False
                     If bmp.PixelFormat = PixelFormat.Format32bppArgb Then
                         Dim data = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.[ReadOnly], bmp.PixelFormat)
                         Dim chan = New Byte(data.Stride * data.Height - 1) {}
@@ -433,7 +433,9 @@ Public Class SelPictureBox
             ' Transparent images go to PNG; opaque ones go to JPEG, which has no alpha channel.
             Dim imFormat = If(HasAlpha, System.Drawing.Imaging.ImageFormat.Png, System.Drawing.Imaging.ImageFormat.Jpeg)
             Dim imFormatDescription = If(HasAlpha, "png", "jpg")
-            Call .SetImage("Image", Me.GetCompressedImage, imFormat, imFormatDescription)
+            Dim compressedImage = Me.GetCompressedImage
+            Call .SetImage("Image", compressedImage, imFormat, imFormatDescription)
+            If compressedImage IsNot Image Then compressedImage.Dispose()
 
             Call .SetBoolean("HasAlpha", HasAlpha)
 
@@ -578,7 +580,9 @@ Public Class SelPictureBox
 
                 For c = 0 To CInt(Math.Ceiling(len / 3)) - 1
                     Dim thisColor = If(c Mod 2 = 0, c1, c2)
-                    .FillRectangle(New SolidBrush(thisColor), Left - offsetX, Top - offsetY + c * 3, Width + offsetX * 2, 3)
+                    Using stripeBrush As New SolidBrush(thisColor)
+                        .FillRectangle(stripeBrush, Left - offsetX, Top - offsetY + c * 3, Width + offsetX * 2, 3)
+                    End Using
                 Next
 
                 .ResetClip()
@@ -683,6 +687,7 @@ Public Class SelPictureBox
 
         If img IsNot Nothing Then
             context.DrawImage(img, GetRenderImageBounds(img, Rect))
+            If img IsNot Image Then img.Dispose()
         End If
 
     End Sub
