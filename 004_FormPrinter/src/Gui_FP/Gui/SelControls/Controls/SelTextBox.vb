@@ -1552,7 +1552,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
                 snapeFixedCharWidthByKey = True
                 BeginSnapFixedCharWidth()
 
-                If Selected AndAlso e.Shift Then
+                If Selected AndAlso e.Shift AndAlso Me.beginActionCharWidth <> -1 Then
                     If e.KeyCode = Keys.Left OrElse e.KeyCode = Keys.Right Then
                         Dim newMaxLength = MaxLength
                         If e.KeyCode = Keys.Left AndAlso MaxLength > 1 Then
