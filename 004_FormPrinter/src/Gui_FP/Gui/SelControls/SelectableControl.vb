@@ -13,6 +13,8 @@ Namespace Gui_FP.Gui.SelControls
 
         Private rectPropertyChangedStart As RectangleF
 
+        Private _ScaledFont As Font
+
         Private ReadOnly _RefControl As Control
 
         Protected Sub New(ByVal refControl As Control)
@@ -361,9 +363,14 @@ Namespace Gui_FP.Gui.SelControls
 
         Protected Overridable Sub UpdateControlFont()
             ' The font size follows the zoom. For example, 10 at a ScaleFactor of 1.5 gives 15.
-            RefControl.Font = New System.Drawing.Font(Font.FontFamily, _
+            Dim oldScaledFont As Font = _ScaledFont
+            _ScaledFont = New System.Drawing.Font(Font.FontFamily, _
                 Font.Size * ScaleFactor, _
                 Font.Style, Font.Unit, Font.GdiCharSet, Font.GdiVerticalFont)
+            RefControl.Font = _ScaledFont
+            If oldScaledFont IsNot Nothing Then
+                oldScaledFont.Dispose()
+            End If
         End Sub
 
         Protected Overrides Sub HandleFontChanged(ByVal oldFont As Font, ByVal newFont As Font)
