@@ -827,11 +827,18 @@ Namespace Gui_FP.Gui.SelControls
 
 			e.AutoScale = False
 			e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-			e.Graphics.FillPath(New SolidBrush(Color.FromArgb(alpha, 112, 112, 112)), border1)
+			Using fillBrush As New SolidBrush(Color.FromArgb(alpha, 112, 112, 112))
+				e.Graphics.FillPath(fillBrush, border1)
+			End Using
 			e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighSpeed
-			e.Graphics.FillPath(New SolidBrush(Color.FromArgb(alpha, 252, 252, 252)), border2)
+			Using fillBrush As New SolidBrush(Color.FromArgb(alpha, 252, 252, 252))
+				e.Graphics.FillPath(fillBrush, border2)
+			End Using
 			e.Graphics.FillPath(buttonBrush, innerPath)
-			e.Graphics.FillPath(New SolidBrush(Color.FromArgb(alpha, Color.Black)), buttonArrow)
+			Using fillBrush As New SolidBrush(Color.FromArgb(alpha, Color.Black))
+				e.Graphics.FillPath(fillBrush, buttonArrow)
+			End Using
+			border1.Dispose() : border2.Dispose() : innerPath.Dispose() : buttonArrow.Dispose() : buttonBrush.Dispose()
 
 			e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
 			Dim itemText As String
@@ -1019,6 +1026,8 @@ Main:		result.Clear()
 					posInString += lineSplit(lineIndex).Length
 				Next
 				result.AddRange(lineSplit)
+				' Accounts for the line feed that Split removed between source lines.
+				posInString += 1
 			Next
 
 			Return DirectCast(result.ToArray(GetType(String)), String())
