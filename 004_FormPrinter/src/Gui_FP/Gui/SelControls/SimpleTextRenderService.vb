@@ -99,6 +99,7 @@ Public Class SimpleTextRenderService
             ' one font height tall.
             Dim data = bmp.LockBits(checkRegion, Imaging.ImageLockMode.[ReadOnly], Imaging.PixelFormat.Format32bppArgb)
             Dim byteData = data.CopyToArray()
+            bmp.UnlockBits(data)
             Return byteData.Any(Function(x) x > 0)
         End Using
     End Function
