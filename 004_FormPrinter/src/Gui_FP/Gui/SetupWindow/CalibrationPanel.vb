@@ -147,7 +147,7 @@ Public Class CalibrationPanel
             Dim selectionStartText As String = DirectCast(sender, Control).Text
             Dim selectionStart As Decimal = DirectCast(sender, NumericUpDown).Value
             DirectCast(sender, NumericUpDown).Select(selectionStartText.Length, DirectCast(sender, Control).Text.Length - selectionStartText.Length)
-            e.Handled = (e.KeyCode And Keys.Enter) <> 0
+            e.Handled = (e.KeyCode = Keys.Enter)
         End If
     End Sub
 
@@ -164,6 +164,9 @@ Public Class CalibrationPanel
             ' The fields accept only -10 to 10 mm. A larger offset makes the setter throw, and the
             ' catch lets the warning check still run and the flag still be reset.
             NUP_HorizontalDelta.Value = Math.Round(Context.ConvertInch100ToMm(setupFile.CurrentPageUsedAdjustContent.CorrectionDelta.X), 4)
+        Catch ex As Exception
+        End Try
+        Try
             NUP_VerticalDelta.Value = Math.Round(Context.ConvertInch100ToMm(setupFile.CurrentPageUsedAdjustContent.CorrectionDelta.Y), 4)
         Catch ex As Exception
         End Try
