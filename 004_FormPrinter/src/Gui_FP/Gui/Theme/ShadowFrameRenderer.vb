@@ -173,6 +173,7 @@ Namespace Gui_FP.Gui.Theme
       If innerPictureRect.Size <> CachedStripSize Then
         ' Disposes the old bitmaps before their slots are overwritten.
         ClearShadowStripCache() ' clear cach
+        CachedStripSize = SizeF.Empty
 
         ' GetShadowStrip takes the color ByRef, so a local copy is passed instead of the field.
         Dim s As Drawing.Color = _shadowColor
@@ -190,7 +191,7 @@ Namespace Gui_FP.Gui.Theme
 
 
         ' Set only after all four strips are rebuilt.
-        CachedStripSize = innerPictureRect.Size
+        If Array.IndexOf(ShadowStripCache, Nothing) < 0 Then CachedStripSize = innerPictureRect.Size
       End If
 
 
@@ -323,8 +324,9 @@ Namespace Gui_FP.Gui.Theme
 
     Private Sub ClearShadowStripCache()
       ' Slots stay Nothing until the first render.
-      For Each img In Me.ShadowStripCache
-        If img IsNot Nothing Then img.Dispose()
+      For i As Integer = 0 To Me.ShadowStripCache.Length - 1
+        If Me.ShadowStripCache(i) IsNot Nothing Then Me.ShadowStripCache(i).Dispose()
+        Me.ShadowStripCache(i) = Nothing
       Next
     End Sub
 
