@@ -96,11 +96,11 @@ Namespace Gui_FP.Gui.Theme
                 End If
 
                 ' Reference comparison, so assigning the current skin again raises no event and
-                ' does not restyle. StyleChanged fires before _CurrentStyle is assigned, so
-                ' handlers reading CurrentStyle still get the previous skin.
+                ' does not restyle. StyleChanged fires after _CurrentStyle is assigned, so
+                ' handlers reading CurrentStyle get the new skin.
                 If Not _CurrentStyle Is value Then
-                    OnStyleChanged()
                     _CurrentStyle = value
+                    OnStyleChanged()
                     RefreshTargets()
                 End If
             End Set
@@ -362,14 +362,24 @@ Namespace Gui_FP.Gui.Theme
                     Dim bgColorBrushPath = RoudedRectanglePath(targetBounds, 1)
                     Dim bgHightlightBrush = RoudedRectanglePath(targetBounds, 1, True)
 
+                    Dim borderPen As New Pen(borderColor)
+
                     With e.Graphics
                         .FillPath(bgColorBrush, bgColorBrushPath)
                         .FillPath(bgHighlightBrush, bgHightlightBrush)
-                        .DrawPath(New Pen(borderColor), bgColorBrushPath)
+                        .DrawPath(borderPen, bgColorBrushPath)
                     End With
+
+                    borderPen.Dispose()
+                    bgColorBrush.Dispose()
+                    bgHighlightBrush.Dispose()
+                    bgColorBrushPath.Dispose()
+                    bgHightlightBrush.Dispose()
                 Else
 
-                    e.Graphics.FillRectangle(New SolidBrush(defaultBackColor), e.Bounds)
+                    Using defaultBackBrush As New SolidBrush(defaultBackColor)
+                        e.Graphics.FillRectangle(defaultBackBrush, e.Bounds)
+                    End Using
 
                     ' This branch runs only when the item is neither focused nor selected, or when
                     ' it is the edit part of a combo box. So the focus rectangle can only appear
