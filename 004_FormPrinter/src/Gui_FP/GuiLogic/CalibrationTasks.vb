@@ -212,13 +212,14 @@ Public Class CalibrationTasks
         ' calibration throws.
         Dim filename = Gui.Dialogs.Dialogs.ShowDialog_Scan(False, OwnerWindow)
         Try
-            Dim img = ImageUtils.LoadImage(filename)
+            Using img = ImageUtils.LoadImage(filename)
             Dim correction = GenerateScannerCalibration(img)
             ' Stored under the fixed name "DefaultScanner", not under the scanner's device name.
             Context.Config.Calibration("DefaultScanner", Context.Config.GetScannerDeviceAsCalibrationDevice()) = correction
             ' Set only after the correction is stored. On failure the state stays
             ' CalibrateScanner, so the scan can be repeated.
             currentState = Modus.Done
+            End Using
         Finally
             tmpFileManagerInstance.ReleaseTmpFile(filename)
         End Try
