@@ -42,9 +42,11 @@ Namespace Gui_FP.GuiLogic
                 Dim mainFormNullCode As Integer = GetNullReferenceCode(Context.MainForm)
                 Me.dataConenctLogger.Enqueue($"FEHLER beim Loggen! ({ex.Message}) {targetFormNullCode},{mainFormNullCode}, Environment.Stacktrace: {Environment.StackTrace}")
             Finally
-                ' Drops one oldest entry per call once the queue holds more than 50, but a call
+                ' Drops the oldest entries until the queue holds at most 50, since a call
                 ' can add up to three entries.
-                If Me.dataConenctLogger.Count > 50 Then Me.dataConenctLogger.Dequeue()
+                While Me.dataConenctLogger.Count > 50
+                    Me.dataConenctLogger.Dequeue()
+                End While
             End Try
         End Sub
 
