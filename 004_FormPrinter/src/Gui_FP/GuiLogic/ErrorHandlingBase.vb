@@ -45,10 +45,11 @@ Namespace Gui_FP.GuiLogic
 
 
         Public Overridable Sub HandleDataConnectReadOnly()
+            Dim loadDialogWasVisible As Boolean = Context.LoadDialog.Visible
             Context.LoadDialog.Visible = False 'Ohne diese Zeile bleibt das LoadDialog permanent sichtbar.
             MsgBox("Da die DataConnect-Verbindung nur schreibgeschützt geöffnet werden konnte, ist die Manipulation der Datensätze zur Zeit nicht möglich." & vbNewLine & vbNewLine & "Um die Tabelle ohne Schreibschutz zu öffnen, schließen Sie die Tabelle und öffnen Sie dieses Formular anschließend erneut. Wenn die Tabelle nicht sichtbar geöffnet ist, hilft vermutlich nur ein Neustart des Computers, um die Blockade zu lösen.", MsgBoxStyle.Exclamation, "Wegen Schreibschutz ist Manipulation nicht möglich")
-            ' Shows the load dialog again afterwards, even if it was hidden before the call.
-            Context.LoadDialog.Visible = True
+            ' Restores the load dialog's visibility from before the call afterwards.
+            Context.LoadDialog.Visible = loadDialogWasVisible
         End Sub
 
         Public Sub InformUserForMissingFeatures(missingFeatures As IReadOnlyCollection(Of License.Feature))
