@@ -27,10 +27,10 @@ Public Class OpenFormularServiceImpl
 	End Function
 
 	Private Shared Function ResolveSaveFolder(ByVal url As String) As String
-		Dim fileEnding As String = url.SubstringAfterLastIndexOfCharacter(".").ToLower()
 		Dim baseFolderPath As String = CStr(DefaultPath.DefaultWebFormularDirectoryPath)
 		Dim fileName As String = GetFileName(url)
-		fileName = fileName.Substring(0, fileName.Length - fileEnding.Length - 1)
+		Dim extensionIndex As Integer = fileName.LastIndexOf("."c)
+		If extensionIndex > 0 Then fileName = fileName.Substring(0, extensionIndex)
 		fileName = fileName & "_" & DateTime.Now.ToString("s").Replace(":", "")
 		fileName = GetUniqueFolderName(baseFolderPath, fileName)
 		Dim fullPath As String = baseFolderPath & "\" & fileName
@@ -39,7 +39,9 @@ Public Class OpenFormularServiceImpl
 	End Function
 
 	Private Shared Function GetFileName(url As String) As String
-		Return url.SubstringAfterLastIndexOfCharacter("/")
+		Dim queryIndex As Integer = url.IndexOfAny({"?"c, "#"c})
+		Dim urlPath As String = If(queryIndex >= 0, url.Substring(0, queryIndex), url)
+		Return urlPath.SubstringAfterLastIndexOfCharacter("/")
 	End Function
 
 	Private Shared Function GetUniqueFolderName(path As String, folderNameBase As String) As String
@@ -94,9 +96,10 @@ Public Class OpenFormularServiceImpl
 
 	Private Async Function DownloadFileAsync(url As String, downloadedFilePath As String) As Task
 		Dim httpClient As HttpClient = _webClientFactory.CreateHttpClient()
-		Dim streamToReadFrom As Stream = Await (httpClient.GetStreamAsync(url))
-		Using fileStream As FileStream = File.OpenWrite(downloadedFilePath)
-			Await streamToReadFrom.CopyToAsync(fileStream)
+		Using streamToReadFrom As Stream = Await (httpClient.GetStreamAsync(url))
+			Using fileStream As FileStream = File.OpenWrite(downloadedFilePath)
+				Await streamToReadFrom.CopyToAsync(fileStream)
+			End Using
 		End Using
 	End Function
 End Class
