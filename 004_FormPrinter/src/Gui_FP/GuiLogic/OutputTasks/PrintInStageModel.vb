@@ -98,7 +98,7 @@ Namespace Gui_FP.GuiLogic.OutputTasks
                     Return
                 End If
                 _printInStages = value
-                OnPropertyChanged("ShowPrintInstructionsForEveryPage")
+                OnPropertyChanged("PrintInStages")
             End Set
         End Property
 
