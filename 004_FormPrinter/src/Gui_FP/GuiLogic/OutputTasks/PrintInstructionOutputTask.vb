@@ -51,11 +51,12 @@ Namespace Gui_FP.GuiLogic.OutputTasks
                 ' once. The mode is re-read each round, so a change made in the window takes
                 ' effect for the next pages.
                 Do
+                    Dim everyPage = instructionContext.ShowPrintInstructionsForEveryPage
                     SetCurrentPrintJob(queue)
                     If window.ShowDialog <> DialogResult.OK Then
                         Throw New AbortException()
                     End If
-                    If instructionContext.ShowPrintInstructionsForEveryPage Then
+                    If everyPage Then
                         Me.inner.Perform(New PageWithContent() {queue.Dequeue()}, document)
                     Else
                         Me.inner.Perform(queue, document)
