@@ -170,7 +170,7 @@ Public Class ActionKey
     End Function
 
     Public Shared Operator =(a As ActionKey, b As ActionKey)
-        Return a.Equals(b)
+        Return Object.Equals(a, b)
     End Operator
 
     Public Shared Operator <>(a As ActionKey, b As ActionKey)
