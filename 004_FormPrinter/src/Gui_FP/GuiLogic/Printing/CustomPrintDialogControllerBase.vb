@@ -31,8 +31,11 @@ Namespace Gui_FP.GuiLogic.Printing
         Public Overrides Function Perform(data As IEnumerable(Of PageWithContent), printDocument As Drawing.Printing.PrintDocument) As TResult
             If _printDataBag.ShouldShowPrinterSettings Or _printDataBag.ShowPrintInstruction Then
                 AddHandler _model.PropertyChanged, AddressOf PrintDialogModel_PropertyChanged
-                ShowPrintDialog(data)
-                RemoveHandler _model.PropertyChanged, AddressOf PrintDialogModel_PropertyChanged
+                Try
+                    ShowPrintDialog(data)
+                Finally
+                    RemoveHandler _model.PropertyChanged, AddressOf PrintDialogModel_PropertyChanged
+                End Try
             End If
 
             Dim result As TResult = MyBase.inner.Perform(data, printDocument)
