@@ -283,10 +283,9 @@ Namespace Gui_FP.GuiLogic.Printing
             ' scores 0. A4 is returned only for an empty list.
             Dim A As Long = -1
             For Each paperSize In PrinterCachedPaperSizes(printerName)
-                ' CLng rounds each side to whole thousands, banker's style. So 827 x 1169 scores 1
-                ' x 1 = 1, and sides under 500 score 0. Many sizes tie, and the strict > keeps the
-                ' first one listed.
-                Dim sizeA As Long = CLng(paperSize.Width / 1000) * CLng(paperSize.Height / 1000)
+                ' The score is the full area, so 827 x 1169 scores 966763. On a tie the strict >
+                ' keeps the first one listed.
+                Dim sizeA As Long = CLng(paperSize.Width) * CLng(paperSize.Height)
                 If sizeA > A Then
                     bestSizeCandidate = paperSize
                     A = sizeA
