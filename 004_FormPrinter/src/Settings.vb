@@ -280,6 +280,9 @@ Partial Public Class Settings
     Private Shared ReadOnly parseCulture As IFormatProvider = CultureInfo.CreateSpecificCulture("de-DE")
 
     Private _configChangedThread As Thread
+    Private ReadOnly _saveRequestLock As New Object
+    Private _saveRequested As Boolean
+    Private _saveWorkerActive As Boolean
 
 #Region "Properties"
 #Region "Readonly"
@@ -602,27 +605,45 @@ Partial Public Class Settings
     End Sub
 
     Public Sub save_async()
-        ' Starts a new thread only when none exists or the previous one has stopped. Calls
-        ' made while one is pending are dropped, because that thread reads the current state
-        ' when it saves.
-        If _configChangedThread Is Nothing OrElse _configChangedThread.ThreadState = Threading.ThreadState.Stopped Then
-            _configChangedThread = New Threading.Thread(AddressOf DoWork)
-            _configChangedThread.Priority = ThreadPriority.Lowest
+        ' Starts a new thread only when no save thread is active. Calls made while one is
+        ' active are recorded, and that thread saves again before it ends.
+        Dim runNow As Boolean = False
+        SyncLock _saveRequestLock
+            _saveRequested = True
+            If Not _saveWorkerActive Then
+                _configChangedThread = New Threading.Thread(AddressOf DoWork)
+                _configChangedThread.Priority = ThreadPriority.Lowest
 
-            ' If the thread cannot be started, the save runs at once on the calling thread.
-            If Not App.Common.Utils.ThreadLauncher.StartThread(_configChangedThread) Then
-                Save(SyncSaveOnly:=True)
+                ' If the thread cannot be started, the save runs at once on the calling thread.
+                _saveWorkerActive = True
+                If Not App.Common.Utils.ThreadLauncher.StartThread(_configChangedThread) Then
+                    _saveWorkerActive = False
+                    _saveRequested = False
+                    runNow = True
+                End If
             End If
+        End SyncLock
+        If runNow Then
+            Save(SyncSaveOnly:=True)
         End If
     End Sub
 
     Private Sub DoWork()
         ' The delay merges bursts of changes into one write. For example, PushLastOpenForm
         ' trimming several entries calls save_async once per removal.
-        Thread.Sleep(200)
-        ' True keeps this background save away from the main form and stores the size last
-        ' collected on the UI side.
-        Save(SyncSaveOnly:=True)
+        Do
+            Thread.Sleep(200)
+            SyncLock _saveRequestLock
+                If Not _saveRequested Then
+                    _saveWorkerActive = False
+                    Exit Do
+                End If
+                _saveRequested = False
+            End SyncLock
+            ' True keeps this background save away from the main form and stores the size last
+            ' collected on the UI side.
+            Save(SyncSaveOnly:=True)
+        Loop
     End Sub
 
     ''' <summary>
@@ -919,11 +940,13 @@ Partial Public Class Settings
         Set(value As App.Core.Calibration.CalibrationCorrection)
             ' Every entry for this name and device type is removed before value is appended,
             ' leaving one entry per key.
-            Dim CalibrationArray = Calibrations.Where(Function(elem) elem.Name = deviceName And elem.DeviceTyp = deviceType).ToArray()
-            For Each itm In CalibrationArray
-                Calibrations.Remove(itm)
-            Next
-            Calibrations.Add(value)
+            SyncLock LocalIOLock
+                Dim CalibrationArray = Calibrations.Where(Function(elem) elem.Name = deviceName And elem.DeviceTyp = deviceType).ToArray()
+                For Each itm In CalibrationArray
+                    Calibrations.Remove(itm)
+                Next
+                Calibrations.Add(value)
+            End SyncLock
         End Set
     End Property
 
