@@ -47,11 +47,14 @@ Friend Class UndoRedoClientHelperImpl
             ' CheckForChanges on this helper return early instead of recording it as a new
             ' change.
             Me._URItemChanging = True
-            ' Aktualisieren, falls Parent auf UndoRedoItem-instanz referiert
-            updateValueAction.Invoke(sender, e)
-            ' Selbst auslösen
-            Me.OnURPropertyValChanged(UndoProperty)
-            Me._URItemChanging = False
+            Try
+               ' Aktualisieren, falls Parent auf UndoRedoItem-instanz referiert
+               updateValueAction.Invoke(sender, e)
+               ' Selbst auslösen
+               Me.OnURPropertyValChanged(UndoProperty)
+            Finally
+               Me._URItemChanging = False
+            End Try
          End Sub
       Return UndoProperty
    End Function
@@ -174,9 +177,12 @@ Friend Class UndoRedoClientHelperImpl
       ' Changes made inside the action are not recorded by AddUndoItem or CheckForChanges on
       ' this helper.
       Me._URItemChanging = True
-      ' Auszuführende Aktion
-      action.Invoke()
-      Me._URItemChanging = False
+      Try
+         ' Auszuführende Aktion
+         action.Invoke()
+      Finally
+         Me._URItemChanging = False
+      End Try
    End Sub
 
    Protected Overloads Sub OnURPropertyValChanged(ByVal prop As Object)
