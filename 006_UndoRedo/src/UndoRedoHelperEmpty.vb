@@ -59,9 +59,12 @@ Friend Class UndoRedoHelperEmpty
       If action Is Nothing Then Throw New ArgumentNullException("action")
       ' The same flag as in the full helper, so callers that query URItemChanging behave alike.
       Me._URItemChanging = True
-      ' Auszuführende Aktion
-      action.Invoke()
-      Me._URItemChanging = False
+      Try
+         ' Auszuführende Aktion
+         action.Invoke()
+      Finally
+         Me._URItemChanging = False
+      End Try
    End Sub
 
    Public Overrides ReadOnly Property UndoContainerIsOpen As Boolean
