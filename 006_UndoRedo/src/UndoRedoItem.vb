@@ -350,9 +350,10 @@ Public NotInheritable Class UndoRedoItem(Of T)
          ' marked slots change.
          For i = 0 To count - 1
             If indexesFromTopOfStack.Contains(i) Then
-               ' The version is popped before DestroyVersion, so the reference check only sees
-               ' the remaining slots.
-               Me.DestroyVersion(Me.UndoStack.Pop())
+               ' The version is popped before DestroyVersion, so the reference check sees the
+               ' remaining slots; slots already lifted into auxStack are checked here.
+               Dim version = Me.UndoStack.Pop()
+               If Not auxStack.Any(Function(x) Object.ReferenceEquals(x, version)) Then Me.DestroyVersion(version)
                ' Nothing keeps the slot so positions below stay the same. For value types this
                ' stores the default value.
                auxStack.Push(Nothing)
@@ -417,7 +418,7 @@ Public NotInheritable Class UndoRedoItem(Of T)
       If keepVersion Then keptVersion = Me.UndoStack.Pop()
       While Me.UndoStack.Count > 0
          Dim disposeableItem = TryCast(Me.UndoStack.Pop, IDisposable)
-         If disposeableItem IsNot Nothing Then
+         If disposeableItem IsNot Nothing AndAlso Not (keepVersion AndAlso Object.ReferenceEquals(disposeableItem, keptVersion)) Then
             disposeableItem.Dispose()
          End If
       End While
@@ -433,6 +434,7 @@ Public NotInheritable Class UndoRedoItem(Of T)
    Private Sub OnItemChanged(ByVal NewItemVersion As T, ByVal OldItemVersion As T, ByVal Modus As UndoRedoModus)
       ' While handlers run, CheckForChanges returns False without recording anything.
       Me.suspendUpdates = True
+      Try
       If Not Me.CloneValues Then
          RaiseEvent ItemChanged(Me, New UndoRedoItemChangedEventArgs(Of T)(NewItemVersion,
                                                                           OldItemVersion,
@@ -444,7 +446,9 @@ Public NotInheritable Class UndoRedoItem(Of T)
                                                                           Clone(OldItemVersion),
                                                                           Modus, True))
       End If
+      Finally
       Me.suspendUpdates = False
+      End Try
    End Sub
 
 
