@@ -304,7 +304,7 @@ Public NotInheritable Class UndoRedoManager
 		Dim lastContainerInStack = UndoStack.Peek()
 		If lastContainerInStack Is atomsToIntegrate Then Throw New ArgumentException("Die Atome können nicht verschoben werden, " _
 			& "da der Quell-UndoContainer dem Ziel-UndoContainer entspricht", "atomsToIntegrate")
-		For Each atom In atomsToIntegrate.Atoms
+		For Each atom In atomsToIntegrate.Atoms.Reverse
 			lastContainerInStack.Atoms.Push(atom)
 		Next
 	End Sub
