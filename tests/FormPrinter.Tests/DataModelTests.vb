@@ -73,6 +73,20 @@ Public Class DataModelTests
    End Sub
 
    <Fact>
+   Public Sub FormPrintingTwoPagesPerConfirmation_IsSavedAndOpenedWithThatSetting()
+      fx.Ui(Sub()
+               MakeForm()
+               Context.Formular.Flags(FormularProject.FormularProjectFlags.PrintPagesIndividuallyEveryTwoPagesOnly) = True
+               Dim file = Path.Combine(tmp, "Zweiseitig.fmpx")
+               Context.Formular.Save(file)
+               Context.Formular = Nothing
+
+               Assert.True(fx.Form.Formular_Open(file))
+               Assert.True(Context.Formular.Flags(FormularProject.FormularProjectFlags.PrintPagesIndividuallyEveryTwoPagesOnly))
+            End Sub)
+   End Sub
+
+   <Fact>
    Public Sub ExternalChangeOfTheOpenFile_IsReportedOnce_OwnSaveIsNot()
       fx.Ui(Sub()
                MakeForm()
