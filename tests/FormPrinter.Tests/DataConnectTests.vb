@@ -1,6 +1,7 @@
 Imports System.Xml.Linq
 Imports AppWorkspace
 Imports ClosedXML.Excel
+Imports FormPrinter.App.Common.Interactions
 Imports FormPrinter.App.Common.License
 Imports FormPrinter.App.Common.Print
 Imports FormPrinter.App.Core.DataConnect
@@ -103,6 +104,30 @@ Public Class DataConnectTests
                fx.Form.B_DC_FertigStellen.PerformClick()
                Assert.Equal(2, tbOrt.DataConnectColumnIndex)
                Assert.Equal("7", tbOrt.Text)
+            End Sub)
+   End Sub
+
+   <Fact>
+   Public Sub ColumnsFoundAtOtherPositions_AreRelinkedByName_WhenTheUserAgrees()
+      fx.Ui(Sub()
+               ' As saved when the workbook had Ort before Name: Ort in column 0, Name in column 1.
+               Dim node = SerXMLFileFormat.CreateFromXElement(New XElement("DataConnect",
+                                                                          New XAttribute("Path", book),
+                                                                          New XAttribute("Startzelle", "Tabelle1!B11"),
+                                                                          New XAttribute("LastSelectedIndex", "0"),
+                                                                          New XElement("SavedColumnNames", {"Ort", "Name", "Nummer"}.Select(Function(n) New XElement("Column", New XAttribute("value", n))))))
+               Context.Formular.DataConnect = DataConnectManager.FromXml(Context.Formular.UndoRedoManager, node, tmp)
+               tbName.DataConnectColumnIndex = 1
+               tbOrt.DataConnectColumnIndex = 0
+               Dim before = Context.Interactions
+               Context.Interactions = New AgreeingInteractions()
+               Try
+                  Context.Formular.DataConnect.CheckAndCorrectColumnOrder(Context.Formular.SelControls.ToArray())
+               Finally
+                  Context.Interactions = before
+               End Try
+               Assert.Equal(0, tbName.DataConnectColumnIndex)
+               Assert.Equal(1, tbOrt.DataConnectColumnIndex)
             End Sub)
    End Sub
 
@@ -238,4 +263,27 @@ Public Class DataConnectTests
                Assert.Equal({"7", "8", "9"}, consecutive.Select(Function(r) r(2)))
             End Sub)
    End Sub
+
+   ''' <summary>Answers yes to every question.</summary>
+   Private Class AgreeingInteractions
+      Implements IUserInteractions
+
+      Public Sub InformUser(msg As String, level As NotificationLevel) Implements IUserInteractions.InformUser
+      End Sub
+
+      Public Function InformUserWithAbort(msg As String, level As NotificationLevel) As Boolean Implements IUserInteractions.InformUserWithAbort
+         Return False
+      End Function
+
+      Public Function AskUser(question As String, Optional level As NotificationLevel = NotificationLevel.Normal) As Boolean Implements IUserInteractions.AskUser
+         Return True
+      End Function
+
+      Public Function AskUserWithAbort(question As String, level As NotificationLevel) As Object Implements IUserInteractions.AskUserWithAbort
+         Return True
+      End Function
+
+      Public Sub RequestUserToRetry(msg As String, level As NotificationLevel) Implements IUserInteractions.RequestUserToRetry
+      End Sub
+   End Class
 End Class
