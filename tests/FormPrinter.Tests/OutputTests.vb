@@ -389,6 +389,7 @@ Public Class OutputTests
    <Theory>
    <InlineData("--printer-name", "GibtEsNicht", "nicht gefunden")>
    <InlineData("--print-range", "2-3", "zwischen 1 und 2")>
+   <InlineData("--print-range", "2-1", "print-range")>
    <InlineData("--print-records", "1", "DataConnect")>
    Public Sub PrintCommand_WrongArguments_AnswerMinusOne(optionName As String, value As String, expectedMessagePart As String)
       Dim interactions As New RecordingInteractions()
