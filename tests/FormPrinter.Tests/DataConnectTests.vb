@@ -196,6 +196,24 @@ Public Class DataConnectTests
    End Sub
 
    <Fact>
+   Public Sub FourRecordsReorderedInTheOrderDialog_KeepTheOrderShown()
+      fx.Ui(Sub()
+               fx.Form.ECB_Datensatz.SelectedIndex = 0
+               fx.Form.TSM_DCD_Duplicate.PerformClick()
+               Using dialog As New DataConnectRecordOrder()
+                  dialog.Show()
+                  ' Anna, Bert, Carla, Anna - Kopie becomes Carla, Anna - Kopie, Bert, Anna.
+                  For Each index In {2, 1, 3, 2, 3}
+                     dialog.LB_RecordSequence.SelectedIndex = index
+                     dialog.B_Up.PerformClick()
+                  Next
+                  dialog.B_OK.PerformClick()
+               End Using
+               Assert.Equal({"Carla", "Anna - Kopie", "Bert", "Anna"}, Context.Formular.DataConnect.Datensätze.Select(Function(r) r.Title))
+            End Sub)
+   End Sub
+
+   <Fact>
    Public Sub SerialPdfExport_WritesOnePdfPerMarkedRecord_WithItsValues()
       Dim folder = Path.Combine(tmp, "pdf")
       Directory.CreateDirectory(folder)
