@@ -205,6 +205,17 @@ Public Class MainWindowTests
    End Sub
 
    <Fact>
+   Public Sub StoredTextWithLineFeeds_ConfirmedInTheSingleLineDialog_StaysOneText()
+      fx.Ui(Sub()
+               Using dialog As New Gui_FP.Gui.FPWindows.SuggestedValues With {.bsv = {("Anschrift", "Hauptstraße 1" & vbLf & "Berlin")}}
+                  dialog.Show()
+                  dialog.B_OK.PerformClick()
+                  Assert.Equal({("Hauptstraße 1", "Hauptstraße 1")}, dialog.bsv)
+               End Using
+            End Sub)
+   End Sub
+
+   <Fact>
    Public Sub ToolboxEntry_ClickedThenPageClicked_PlacesTheField()
       fx.Ui(Sub()
                Dim page = fx.NewFormularWithPage()
