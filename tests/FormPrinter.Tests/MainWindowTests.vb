@@ -351,6 +351,21 @@ Public Class MainWindowTests
    End Sub
 
    <Fact>
+   Public Sub DatePickerShowingAnUnreadableDate_KeepsItsErrorMark_WhenTheFormatChanges()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim dtp = fx.DropNewElement(Of SelDateTimePicker)()
+               ' An unreadable record date arrives as the earliest date; the field shows ERROR!.
+               dtp.Value = Date.MinValue
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(dtp)
+               Form.TB_DTP_Format.Text = "yyyy-MM-dd"
+               Assert.Equal("yyyy-MM-dd", dtp.Format)
+               Assert.Equal(Date.MinValue, dtp.Value)
+            End Sub)
+   End Sub
+
+   <Fact>
    Public Sub FieldStrip_ShowsOnlyThePropertiesOfTheSelectedKind()
       fx.Ui(Sub()
                fx.NewFormularWithPage()
