@@ -480,6 +480,20 @@ Public Class MainWindowTests
    End Sub
 
    <Fact>
+   Public Sub AltShiftRight_OnATextFieldWithoutFixedCells_DoesNotShrinkIt()
+      fx.Ui(Sub()
+               fx.NewFormularWithPage()
+               Dim tb = fx.DropNewElement(Of SelTextBox)()
+               Form.Workspace.SelectedObjects.Clear()
+               Form.Workspace.SelectedObjects.Add(tb)
+               Dim width = tb.Width
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnKeyDown", New KeyEventArgs(Keys.Right Or Keys.Shift Or Keys.Alt))
+               MainWindowFixture.RaiseProtected(Form.Workspace, "OnKeyUp", New KeyEventArgs(Keys.Menu))
+               Assert.True(tb.Width >= width)
+            End Sub)
+   End Sub
+
+   <Fact>
    Public Sub Editing_CutThenPaste_RightAlignedTyping_SelectedDateField()
       ' A cut then a paste are two undo steps.
       fx.Ui(Sub()
