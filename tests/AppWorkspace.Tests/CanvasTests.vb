@@ -91,4 +91,11 @@ Public Class CanvasTests
                    loaded.Objects.Cast(Of SelRectangle).Select(Function(v) v.Rect).ToArray)
    End Sub
 
+   <Fact>
+   Public Sub TextInBracesSavedAndLoaded()
+      Dim xml As New SerXMLFileFormat("Test", "1.0", "Tests")
+      xml.SetString("Text", "{1.5}")
+      Assert.Equal("{1.5}", New SerXMLFileFormat(xml.GetData()).GetString("Text"))
+   End Sub
+
 End Class
