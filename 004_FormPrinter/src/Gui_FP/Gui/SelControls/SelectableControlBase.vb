@@ -1007,10 +1007,10 @@ Main:		result.Clear()
 			text = text.Replace(vbCr, "")
 			For Each line In text.Split(CChar(vbLf))
 				_getLineHelperTb.Text = line
-				' Sends the same value as EmFmtlines (Win32 EM_FMTLINES) with wParam 1. The edit
+				' Sends EmFmtlines (Win32 EM_FMTLINES) with wParam 1. The edit
 				' box inserts soft line breaks where it wraps, and this reads them back as
 				' separate lines.
-				NativeMethods.SendMessage(_getLineHelperTb.Handle, &HC8, 1, 0)
+				NativeMethods.SendMessage(_getLineHelperTb.Handle, EmFmtlines, 1, 0)
 				Dim lineSplit = _getLineHelperTb.Text.Replace(vbCr, "").Split(CChar(vbLf))
 				For lineIndex = 0 To lineSplit.Length - 1
 					' A wrapped continuation line that starts with whitespace has that whitespace
