@@ -345,9 +345,9 @@ Namespace App.Core.AutoRecognition
                     Dim bottomMax = Subs.Select(Function(r) r.Bottom).OrderBy(Function(s As Single) s).ElementAtOrDefault(Subs.Count \ 2)
                     ' MaxLength allows one character per cell. The width 30 is replaced on the
                     ' next line from the pitch.
-                    Dim Suso As New Gui.SelControls.Controls.SelTextBox(New RectangleF(startint - 1, If(modus = RectType.BottomLine, bottomMax + Gui.SelControls.Controls.SelTextBox.GetTopDeltaFromBaseLine(font), topMax + Gui.SelControls.Controls.SelTextBox.GetTopDeltaFromTopRect(current.Height, font)), 30, tbHeight)) With {.Font = font, .CharWidthFixed = True, .MaxLength = Subs.Count}
-                    Suso.Width = Suso.CharWidthTbWidth(average, -1)
-                    result.Add(Suso)
+                    Dim cellTextBox As New Gui.SelControls.Controls.SelTextBox(New RectangleF(startint - 1, If(modus = RectType.BottomLine, bottomMax + Gui.SelControls.Controls.SelTextBox.GetTopDeltaFromBaseLine(font), topMax + Gui.SelControls.Controls.SelTextBox.GetTopDeltaFromTopRect(current.Height, font)), 30, tbHeight)) With {.Font = font, .CharWidthFixed = True, .MaxLength = Subs.Count}
+                    cellTextBox.Width = cellTextBox.CharWidthTbWidth(average, -1)
+                    result.Add(cellTextBox)
                     ' Removes every cell of the row, current included, so none of them is used
                     ' again.
                     For Each rect In Subs
