@@ -130,9 +130,9 @@ Namespace App.Core.DataModel
                         For j = 0 To intAnzahl - 1
                             Dim anzahlFaktoren = CType(binÄrFormatter.Deserialize(serializationStream), Integer)
                             Dim anzahlGelesen = 0
-                            Dim spasibo = collector(j)
-                            If spasibo.Type = Names.TextBox.ToString Then
-                                spasibo.TextBoxTextAlign = CType(binÄrFormatter.Deserialize(serializationStream), HorizontalAlignment)
+                            Dim pageControl = collector(j)
+                            If pageControl.Type = Names.TextBox.ToString Then
+                                pageControl.TextBoxTextAlign = CType(binÄrFormatter.Deserialize(serializationStream), HorizontalAlignment)
                                 anzahlGelesen += 1
                             End If
                             For jj = 0 To anzahlFaktoren - anzahlGelesen - 1
