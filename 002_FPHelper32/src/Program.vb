@@ -128,8 +128,8 @@ Module Program
                     ' Standard output is swapped for a throwaway writer during the scan so
                     ' anything the TWAIN code prints cannot mix with the single status line;
                     ' LogAction writes to stderr and is unaffected.
-                    Using bla = New StringWriter()
-                        Console.SetOut(bla)
+                    Using discardedOutput = New StringWriter()
+                        Console.SetOut(discardedOutput)
                         Using ntwain = New NTwainScan(useDsm)
                             LogAction("Before execute TWAIN")
                             ' ToArray runs the whole scan here, before ntwain is disposed.
