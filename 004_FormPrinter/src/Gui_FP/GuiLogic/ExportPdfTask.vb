@@ -45,8 +45,7 @@ Friend Class PdfExportTask
         Dim pdfProducer = New PdfDocumentProducer(Of PageWithContent)(
             renderer, 
             Function(p As PdfPage) New RenderPdf(p))
-        Dim pdfWriter = New PdfFileWriter(Of IEnumerable(Of PageWithContent))(pdfProducer)
-        Return pdfWriter
+        Return New PdfFileWriter(Of IEnumerable(Of PageWithContent))(pdfProducer)
     End Function
 
     Protected Overrides Function BuildPathBuilder(data As IEnumerable(Of PageWithContent)) As PathBuilder
@@ -101,8 +100,7 @@ Friend Class ImageExportTask
         Dim producer = New ImageProducer(Of PageWithContent)(
             renderer,
             Function(g As Graphics) New RenderGraphics(g))
-        Dim imageWriter = New ImageFileWriterDelegator(Of PageWithContent)(producer, format)
-        Return imageWriter
+        Return New ImageFileWriterDelegator(Of PageWithContent)(producer, format)
     End Function
 
     Protected Overrides Function BuildPathBuilder(data As IEnumerable(Of PageWithContent)) As PathBuilder

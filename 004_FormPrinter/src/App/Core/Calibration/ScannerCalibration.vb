@@ -29,8 +29,7 @@ Public Class ScannerCalibration
         ' search starts where markers should appear on this scan.
         Dim expectedMarkerData As MarkerFrame = MarkerFrame.CreateForScanner(rawScannedImage.USize, paperFormat, scanDevice.Device, expectedMarkerPos)
         Dim actualMarkerData As MarkerFrame = FindMarkersInImage(rawScannedImage, expectedMarkerData)
-        Dim result As CalibrationCorrection = CalculateScannerCalibration(actualMarkerData, expectedMarkerPos)
-        Return result
+        Return CalculateScannerCalibration(actualMarkerData, expectedMarkerPos)
     End Function
 
     Private Function FindMarkersInImage(ByVal rawScannedImage As Image, ByVal expectedMarkerData As MarkerFrame) As MarkerFrame

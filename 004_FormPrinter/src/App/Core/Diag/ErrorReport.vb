@@ -106,8 +106,7 @@ Public Class ErrorReport
     Try
       If (ErrorID = ErrorIDs.Critical OrElse SendImplizitError) Then
         Dim ErrorXML = GenerateErrorXML(ErrorID, ex, StackTrace, AdditionalInfos)
-        Dim result = ReportTarget.ReportError(ErrorXML)
-        Return result
+        Return ReportTarget.ReportError(ErrorXML)
       End If
       Return False
     Catch ex2 As Exception

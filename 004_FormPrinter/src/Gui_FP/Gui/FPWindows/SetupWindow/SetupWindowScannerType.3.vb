@@ -74,8 +74,7 @@ Partial Public Class SetupWindowScannerType
                 If SelectedIndex = -1 Then
                     Return Nothing
                 Else
-                    Dim selected As Control = Members(SelectedIndex)
-                    Return selected
+                    Return Members(SelectedIndex)
                 End If
 
             End Get

@@ -85,15 +85,13 @@ Namespace Gui_FP.Gui.SelControls.Controls
 		Public ReadOnly Property CheckBoxRect As RectangleF
 			Get
 				' Inset of 3 on every side: the 19x19 default gives a 13x13 box.
-				Dim x As RectangleF = New RectangleF(Left + 3, Top + 3, Width - 6, Height - 6)
-				Return x
+				Return New RectangleF(Left + 3, Top + 3, Width - 6, Height - 6)
 			End Get
 		End Property
 		Protected ReadOnly Property Crosssize As Size
 			Get
 				' For a 13x13 box this gives a 6x8 cross.
-				Dim x As Size = New Size(CInt(CheckBoxRect.Width - 7), CInt(CheckBoxRect.Height - 5))
-				Return x
+				Return New Size(CInt(CheckBoxRect.Width - 7), CInt(CheckBoxRect.Height - 5))
 			End Get
 		End Property
 
@@ -456,12 +454,10 @@ Namespace Gui_FP.Gui.SelControls.Controls
 		Protected Shared ReadOnly DcValNegativeLower As String() = New String() {"falsch", "false", "nein", "no", "0", String.Empty}
 
 		Private Shared Function GetPreferedSize() As SizeF
-			Dim x As SizeF = New SizeF(19, 19)
-			Return x
+			Return New SizeF(19, 19)
 		End Function
 		Private Function PreferedCrossSize() As SizeF
-			Dim x As SizeF = New SizeF(8, 10)
-			Return x
+			Return New SizeF(8, 10)
 		End Function
 
 #End Region
