@@ -592,7 +592,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
         Private ReadOnly _dateTimePickerLockObj As New Object
         Private drawToBitmapCachedImage As Bitmap = Nothing
         Protected Function GetDtpBitmap(scaleFactor As Single) As Image
-            Dim failCounter As Boolean = False
+            Dim alreadyRetried As Boolean = False
 ReturnValueHasntSetWarning:
             ' The offscreen picker and the cached bitmap are used only under this lock.
             SyncLock _dateTimePickerLockObj
@@ -610,8 +610,8 @@ ReturnValueHasntSetWarning:
                     ' After the first failure, one retry is made with a fresh offscreen picker.
                     ' After a second failure, the cache is cleared and a blank bitmap is returned
                     ' (scaled width, picker height).
-                    If Not failCounter Then
-                        failCounter = True
+                    If Not alreadyRetried Then
+                        alreadyRetried = True
                         _drawBitmapDtp = New ModifiedDateTimePicker With {.Format = DateTimePickerFormat.Custom}
                         GoTo ReturnValueHasntSetWarning
                     Else
