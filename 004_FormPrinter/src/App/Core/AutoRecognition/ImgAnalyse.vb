@@ -180,12 +180,12 @@ Namespace App.Core.AutoRecognition
             ' never chosen.
             For i = 0 To histo.Length - 1
                 If histo(i) > secondMostFoundGrayValCount And histo(i) < mostFoundGrayValCount Then
-                    Dim foundUnmoreFound As Boolean = True
+                    Dim noHigherNeighbour As Boolean = True
                     If i < mostFoundGrayVal Then
                         For p = i + 1 To i + 8 - 1
                             If p > histo.Length - 1 Then Exit For
                             If histo(p) > histo(i) Then
-                                foundUnmoreFound = False
+                                noHigherNeighbour = False
                                 Exit For
                             End If
                         Next
@@ -193,12 +193,12 @@ Namespace App.Core.AutoRecognition
                         For p = i - 1 To i - 8 - 1 Step -1
                             If p < 0 Then Exit For
                             If histo(p) > histo(i) Then
-                                foundUnmoreFound = False
+                                noHigherNeighbour = False
                                 Exit For
                             End If
                         Next
                     End If
-                    If foundUnmoreFound Then
+                    If noHigherNeighbour Then
                         secondMostFoundGrayValCount = histo(i)
                         secondMostFoundGrayVal = i
                     End If
