@@ -207,10 +207,10 @@ Public Class MainWindowTests
    <Fact>
    Public Sub StoredTextWithLineFeeds_ConfirmedInTheSingleLineDialog_StaysOneText()
       fx.Ui(Sub()
-               Using dialog As New Gui_FP.Gui.FPWindows.SuggestedValues With {.bsv = {("Anschrift", "Hauptstraße 1" & vbLf & "Berlin")}}
+               Using dialog As New Gui_FP.Gui.FPWindows.SuggestedValues With {.SuggestedValueList = {("Anschrift", "Hauptstraße 1" & vbLf & "Berlin")}}
                   dialog.Show()
                   dialog.B_OK.PerformClick()
-                  Assert.Equal({("Hauptstraße 1", "Hauptstraße 1")}, dialog.bsv)
+                  Assert.Equal({("Hauptstraße 1", "Hauptstraße 1")}, dialog.SuggestedValueList)
                End Using
             End Sub)
    End Sub

@@ -9,7 +9,7 @@ Public Class SuggestedValues
     ''' Holds (name, text) pairs. It must be set before Load, and it is replaced only on OK, so
     ''' Cancel leaves it unchanged.
     ''' </summary>
-    Public Property bsv As IReadOnlyList(Of (String, String))
+    Public Property SuggestedValueList As IReadOnlyList(Of (String, String))
     Public Property ValuesCanBeMultiline As Boolean = False
 
     Public Sub New()
@@ -24,16 +24,16 @@ Public Class SuggestedValues
     Private Sub SuggestedValues_Load(sender As Object, e As EventArgs) Handles Me.Load
         HTC_Basis.SelectedTab = If(ValuesCanBeMultiline, TP_Multiline, TP_SingleLine)
         If ValuesCanBeMultiline Then
-            For Each Value In bsv
+            For Each Value In SuggestedValueList
                 AddSuggestedValueControl(Value.Item1, Value.Item2)
             Next
             ' An empty list still gets one blank row, and Delete stays disabled at one row, so
             ' there is always a row to type into.
-            If bsv.Count = 0 Then AddSuggestedValueControl("", "")
+            If SuggestedValueList.Count = 0 Then AddSuggestedValueControl("", "")
         Else
             Size = New Size(520, 350)
             ' This mode shows only the first line of each text and drops the names.
-            Dim Tmp = From x In bsv Select (GetFirstLine(x.Item2))
+            Dim Tmp = From x In SuggestedValueList Select (GetFirstLine(x.Item2))
             TB_SingleLineSuggestedValues.Text = String.Join(vbCrLf, Tmp)
         End If
         UpdateDeleteButtonEnabled()
@@ -107,13 +107,13 @@ Public Class SuggestedValues
                 ' Returning here keeps the dialog open for correction.
                 Return
             Else
-                bsv = (From x In controls Select (x.SuggestedValueName, x.SuggestedValue)).ToReadOnlyList()
+                SuggestedValueList = (From x In controls Select (x.SuggestedValueName, x.SuggestedValue)).ToReadOnlyList()
             End If
         Else
             Dim tokens = TB_SingleLineSuggestedValues.Text.Split({vbCrLf, vbCr, vbLf}, StringSplitOptions.None)
             ' Each non-blank line becomes both name and text, so the name and text of each entry
             ' are the same string.
-            bsv = (From x In tokens Where Not x.Trim() = String.Empty Select (x, x)).ToReadOnlyList()
+            SuggestedValueList = (From x In tokens Where Not x.Trim() = String.Empty Select (x, x)).ToReadOnlyList()
         End If
         DialogResult = DialogResult.OK
         Close()

@@ -537,12 +537,12 @@ Namespace Gui_FP.Gui.FPWindows.MainForm
         Private Sub ShowSuggestedValuesDialog()
             Dim textBoxes = SelectedFocusedControls.OfType(Of SelTextBox)().ToArray()
             If textBoxes.Length = 0 Then Return
-            Using dialog As New SuggestedValues With {.bsv = If(textBoxes(0).SuggestedValues, New List(Of (String, String))), .ValuesCanBeMultiline = textBoxes.All(Function(tb) tb.Multiline)}
+            Using dialog As New SuggestedValues With {.SuggestedValueList = If(textBoxes(0).SuggestedValues, New List(Of (String, String))), .ValuesCanBeMultiline = textBoxes.All(Function(tb) tb.Multiline)}
                 If dialog.ShowDialog(Me) = DialogResult.OK Then
                     Context.Formular.UndoRedoManager.OpenUndoContainer("Gespeicherte Texte")
                     Try
                         For Each tb In textBoxes
-                            tb.SuggestedValues = dialog.bsv
+                            tb.SuggestedValues = dialog.SuggestedValueList
                         Next
                     Finally
                         Context.Formular.UndoRedoManager.CloseUndoContainer()
