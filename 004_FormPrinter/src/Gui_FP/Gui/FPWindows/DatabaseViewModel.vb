@@ -420,7 +420,7 @@ Public Class DatabaseViewModel
 			Dim value As Object
 			Try
 				If columnDataType Is GetType(String) Then
-					value = CType(selectableControl.Text, String)
+					value = selectableControl.Text
 				ElseIf columnDataType Is GetType(Integer) AndAlso TypeOf (selectableControl) Is SelCheckBox = True Then
 					' A checkbox bound to an Integer column is stored as 1 or 0.
 					value = If(CType(selectableControl, SelCheckBox).Checked, 1, 0)

@@ -709,7 +709,7 @@ Partial Public Class SetupWindowFormular
             ' Worked out separately so that the error report itself cannot fail on an empty list
             ' or a missing image.
             Dim Formularschablone_Nothing As Boolean = Me.T3_SetupFileData_Formularschablonen.Count = 0 OrElse Me.T3_SetupFileData_Formularschablonen(0) Is Nothing OrElse Me.T3_SetupFileData_Formularschablonen(0).Image Is Nothing
-            ReportError(ErrorIDs.UpdateVorschauT4, ex, Environment.StackTrace, New String() {"Format = " & CStr(_T1_SetupFileData_Format.ToString), "PB_Vorschau.Size = " & Me.T4_PB_Vorschau.Size.ToString, "Formularschablonen.Count = " & CStr(Me.T3_SetupFileData_Formularschablonen.Count), "Formularschablone(0)_Nothing = " & CStr(Formularschablone_Nothing), "Formularschablone(0).Size = " & If(Formularschablone_Nothing, "--", Me.T3_SetupFileData_Formularschablonen(0).Image.Size.ToString)})
+            ReportError(ErrorIDs.UpdateVorschauT4, ex, Environment.StackTrace, New String() {"Format = " & _T1_SetupFileData_Format.ToString, "PB_Vorschau.Size = " & Me.T4_PB_Vorschau.Size.ToString, "Formularschablonen.Count = " & CStr(Me.T3_SetupFileData_Formularschablonen.Count), "Formularschablone(0)_Nothing = " & CStr(Formularschablone_Nothing), "Formularschablone(0).Size = " & If(Formularschablone_Nothing, "--", Me.T3_SetupFileData_Formularschablonen(0).Image.Size.ToString)})
 
         End Try
     End Sub

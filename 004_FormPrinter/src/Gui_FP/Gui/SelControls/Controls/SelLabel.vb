@@ -275,7 +275,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
       Get
         Return New ToolStripMenuItem("Text bearbeiten", Nothing,
                                      Nothing,
-                                     CType(Keys.E, Keys) Or Keys.Control
+                                     Keys.E Or Keys.Control
                                      )
       End Get
     End Property
@@ -311,7 +311,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
     Protected Overrides Sub CheckForContextmenuShortcut(ByVal e As System.Windows.Forms.KeyEventArgs)
       If Me.Selected AndAlso
          e.Control Then
-        If e.KeyCode = CType(Keys.E, Keys) Then
+        If e.KeyCode = Keys.E Then
           HandleEditValue()
         End If
       End If
