@@ -256,8 +256,7 @@ Partial Public Class AppWorkspace
         Private Shared Function GetDeltaFactor(desired As Size, actual As Size) As Single
             Dim desiredmax = Math.Max(desired.Width, desired.Height)
             Dim actmax = Math.Max(actual.Width, actual.Height)
-            Dim result = CSng(Math.Max(desiredmax, actmax) / Math.Min(desiredmax, actmax))
-            Return result
+            Return CSng(Math.Max(desiredmax, actmax) / Math.Min(desiredmax, actmax))
         End Function
 
         Private Shared Function GetIsPeanutDelta(desired As Size, actual As Size) As Boolean

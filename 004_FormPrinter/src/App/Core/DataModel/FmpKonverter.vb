@@ -11,8 +11,7 @@ Namespace App.Core.DataModel
         Public Shared Function Convert_FMP_to_FMPX(fmpStream As IO.FileStream) As AppWorkspace.DataNode()
             Dim Konverter As New FmpKonverter
             Konverter.Load_FMP(fmpStream)
-            Dim FMPXData = Konverter.Get_FMPX()
-            Return FMPXData
+            Return Konverter.Get_FMPX()
         End Function
 
 #Region "Private methods"

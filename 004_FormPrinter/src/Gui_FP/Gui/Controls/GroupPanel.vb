@@ -22,8 +22,7 @@ Public Class GroupPanel
         Get
             ' Height is Font.Height plus (half of Font.Height + TitleRectVPadding) times the
             ' scale. For example, Font.Height 16, padding 0 and scale 1.5 give 16 + 8 * 1.5 = 28.
-            Dim r As Rectangle = New Rectangle(0, 0, Width, Font.Height + (Font.Height * 0.5 + TitleRectVPadding) * SystemUtils.WindowsScaleFactor.Y)
-            Return r
+            Return New Rectangle(0, 0, Width, Font.Height + (Font.Height * 0.5 + TitleRectVPadding) * SystemUtils.WindowsScaleFactor.Y)
         End Get
     End Property
     Private _TitleRectVPadding As Int32 = 0
@@ -44,8 +43,7 @@ Public Class GroupPanel
 
     Friend ReadOnly Property FooterRectangle As Rectangle
         Get
-            Dim r As Rectangle = New Rectangle(0, Height - FooterHeight, Width, FooterHeight)
-            Return r
+            Return New Rectangle(0, Height - FooterHeight, Width, FooterHeight)
         End Get
     End Property
     Private _FooterHeight As Int32 = 0
@@ -67,8 +65,7 @@ Public Class GroupPanel
     Public Overrides ReadOnly Property DisplayRectangle As Rectangle
         Get
             ' This height goes negative when the two bands together are taller than the control.
-            Dim r As Rectangle = New Rectangle(0, TitleRectangle.Bottom, MyBase.DisplayRectangle.Width, MyBase.DisplayRectangle.Height - TitleRectangle.Height - FooterHeight)
-            Return r
+            Return New Rectangle(0, TitleRectangle.Bottom, MyBase.DisplayRectangle.Width, MyBase.DisplayRectangle.Height - TitleRectangle.Height - FooterHeight)
         End Get
     End Property
 

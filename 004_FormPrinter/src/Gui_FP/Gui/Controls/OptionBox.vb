@@ -182,8 +182,7 @@ End Sub
 
 Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
 ' Always 232x41, whatever size is proposed.
-Dim preferredSize As Size = new Size(232, 41)
-Return preferredSize
+Return new Size(232, 41)
 End Function
 
 Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)

@@ -153,8 +153,7 @@ Namespace Gui_FP.Gui.Theme
 
     Public Function GetLeftShadowStrip(height As Integer) As Image
       ' Builds a new strip that is not cached, so the caller owns it and must dispose it.
-      Dim shd = GetShadowStrip(_alphaStart.Left, _shadowColor, New Size(_shadowThickness.Left, height - _shadowMargins.Left * 2), RotateFlipType.RotateNoneFlipNone)
-      Return shd
+      Return GetShadowStrip(_alphaStart.Left, _shadowColor, New Size(_shadowThickness.Left, height - _shadowMargins.Left * 2), RotateFlipType.RotateNoneFlipNone)
     End Function
     ''' <summary>
     ''' Allows to draw a shadow frame to the control using current inner picture's bounds. So, the client rectange will be painted using a vista style shadow frame.
@@ -254,8 +253,7 @@ Namespace Gui_FP.Gui.Theme
       Dim rectF = GetZoomInnerPictureRectF(clientSize, innerPictureSize)
       ' The location is rounded up and the size truncated, so (6.2, 6.2, 136.7, 136.7) becomes (7,
       ' 7, 136, 136).
-      Dim rect = New Rectangle(Point.Ceiling(rectF.Location), Size.Truncate(rectF.Size))
-      Return rect
+      Return New Rectangle(Point.Ceiling(rectF.Location), Size.Truncate(rectF.Size))
     End Function
 
     ''' <summary>
@@ -275,8 +273,6 @@ Namespace Gui_FP.Gui.Theme
     ''' We're using its size, and location.</param>
     ''' <returns>The RectangleF  floting point values</returns>
     Public Function GetZoomInnerPictureRectF(ByVal clientRectangle As RectangleF, ByVal innerPictureSize As SizeF) As RectangleF
-      Dim resRect As RectangleF
-
       ' Calculate current inner picture control size, in the middle of our UserControl
       ' Set our window size allowed to display the picture...
       Dim usageSize = New RectangleF(
@@ -295,10 +291,8 @@ Namespace Gui_FP.Gui.Theme
       Dim newInnerPictureSizeF = New SizeF(innerPictureSize.Width * zoomFactor,
                                            innerPictureSize.Height * zoomFactor)
       ' Set back the original location of our window
-      resRect = New RectangleF(usageSize.Left, usageSize.Top,
+      Return New RectangleF(usageSize.Left, usageSize.Top,
           newInnerPictureSizeF.Width, newInnerPictureSizeF.Height)
-
-      Return resRect
     End Function
 
 

@@ -153,8 +153,7 @@ Namespace App.Core.DataConnect.Provider
         Private Shared Function CreateProvider(workbookPath As String) As IDataProvider
             Dim provider As IDataProvider = CreateCoreProvide(workbookPath)
             Dim withErrorHandling As IDataProvider = New ErrorHandlerDecorator(provider)
-            Dim withBuffer As IDataProvider = New BufferDecorator(withErrorHandling)
-            Return withBuffer
+            Return New BufferDecorator(withErrorHandling)
         End Function
 
         ''' <summary>

@@ -563,8 +563,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
 
         Protected ReadOnly Property ContextMenuItemEditValue() As ToolStripMenuItem
             Get
-                Dim res As New ToolStripMenuItem("Text bearbeiten", Nothing, Nothing, Keys.Control Or Keys.E)
-                Return res
+                Return New ToolStripMenuItem("Text bearbeiten", Nothing, Nothing, Keys.Control Or Keys.E)
             End Get
         End Property
         Protected Overrides Sub GenerateContextMenu(sender As System.Object, e As AppWorkspace.AppWorkspace.CooperatedContextMenuEventArgs)
@@ -900,8 +899,7 @@ Namespace Gui_FP.Gui.SelControls.Controls
             Dim calcedRealFontWhite As Single = ((fontSizeInPixel - (cellAscent * fontSizeInPixel) / emHeigth) / 2) - realFontSpace
             ' Centres the minimal text height in rectHeight and adds the white space above the
             ' glyph ascent, less the extra line spacing of the font.
-            Dim res = (rectHeight - MinimalHeight(font)) / 2 + calcedRealFontWhite
-            Return res
+            Return (rectHeight - MinimalHeight(font)) / 2 + calcedRealFontWhite
         End Function
 
 #Region "XML Serialize"
