@@ -160,6 +160,13 @@ Public Class SetupTests
    End Sub
 
    <Fact>
+   Public Sub IndexedImage_LikeAGif_IsZoomedIntoTheBox()
+      Using gif As New Bitmap(40, 20, Imaging.PixelFormat.Format8bppIndexed)
+         Assert.Equal(New Size(20, 10), gif.Zoom(New Size(20, 20)).Size)
+      End Using
+   End Sub
+
+   <Fact>
    Public Sub Options_AreSavedToTheSettingsFile_AndReadBack()
       fx.Ui(Sub()
                Dim oldInterface = Context.Config.UsedScanInterface

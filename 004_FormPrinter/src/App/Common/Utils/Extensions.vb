@@ -72,7 +72,7 @@ Namespace App.Common.Utils
             ' into 100x100 gives ratio 0.25 and 100x50. A ratio above 1 enlarges the image.
             Dim ratio As Single = Math.Min(MaxSize.Width / RefImage.Width, MaxSize.Height / RefImage.Height)
             ' Nothing for the enum is 0, i.e. PixelFormat.Undefined, so the source pixel format is
-            ' kept. If the size already matches, the same instance is returned.
+            ' kept unless it is indexed. If the size already matches, the same instance is returned.
             Return RefImage.Scale(New Size(RefImage.Width * ratio, RefImage.Height * ratio), Nothing)
         End Function
 
@@ -95,13 +95,15 @@ Namespace App.Common.Utils
             If RefImage.Size = Size Then Return RefImage
 
             '|-> Neue Bitmap erstellen
-            Dim bmp As Bitmap = New Bitmap(Size.Width, Size.Height, If(format = PixelFormat.Undefined, RefImage.PixelFormat, format))
+            ' Graphics.FromImage throws for indexed pixel formats, so an indexed source that keeps
+            ' its format (e.g. a GIF) is drawn onto a 32 bpp ARGB bitmap.
+            If format = PixelFormat.Undefined Then format = If((RefImage.PixelFormat And PixelFormat.Indexed) = PixelFormat.Indexed, PixelFormat.Format32bppArgb, RefImage.PixelFormat)
+            Dim bmp As Bitmap = New Bitmap(Size.Width, Size.Height, format)
 
             '|-> Zeichnen
             Using g As Graphics = Graphics.FromImage(bmp)
                 ' Only reached when the size differs, otherwise the caller gets RefImage itself
-                ' back. Graphics.FromImage throws for indexed pixel formats, so an indexed source
-                ' needs an explicit non-indexed format.
+                ' back.
                 g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
                 ' The source rectangle is in pixels, so the whole image is stretched onto the
                 ' bitmap regardless of its DPI.
