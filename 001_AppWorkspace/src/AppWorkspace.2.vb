@@ -372,7 +372,7 @@ Partial Public Class AppWorkspace
                 If Key = "" Then Throw New ArgumentException("Der Key darf nicht leer sein")
                 Me._Key = Key
 
-                If Not MenuItems Is Nothing Then Me.MenuItems.AddRange(CType(CType(MenuItems, Object), IEnumerable(Of MenuDataItem)))
+                If Not MenuItems Is Nothing Then Me.MenuItems.AddRange(MenuItems.Select(Function(Item) New MenuDataItem(Item.Name, Item, Nothing)))
                 Me.ShowSeperator = ShowSeperator
             End Sub
 

@@ -98,4 +98,12 @@ Public Class CanvasTests
       Assert.Equal("{1.5}", New SerXMLFileFormat(xml.GetData()).GetString("Text"))
    End Sub
 
+   <Fact>
+   Public Sub MenuGroupMadeOfToolStripItems_GivesThemToTheContextMenu()
+      Dim data As New MenuData
+      Dim item As New ToolStripMenuItem("Drucken") With {.Name = "Print"}
+      data.MenuGroups.Add(New MenuData.MenuDataGroup("Output", {item}))
+      Assert.Equal({item}, data.GetToolStripItems())
+   End Sub
+
 End Class
