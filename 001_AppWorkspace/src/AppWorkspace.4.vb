@@ -758,8 +758,11 @@ Partial Public Class AppWorkspace
     End Class
 
     Public Class RubberBandEventArgs
+        Implements IDisposable
+
         Private _rubberBandModus As RubberBandModie
         Private RotatedRubberBand As RectangleF
+        Private canvasBitmap As Bitmap
         Private g As Graphics
 
         Public Property Handled As Boolean = False
@@ -774,9 +777,14 @@ Partial Public Class AppWorkspace
             RotatedRubberBand = RubberBand
             ' The bitmap exists only to give a Graphics, which Region.IsEmpty requires. Its size
             ' follows the scaled canvas rectangle.
-            Dim canvasBitmap As New Bitmap(CanvasRectScaled.Width, CanvasRectScaled.Height)
+            canvasBitmap = New Bitmap(CanvasRectScaled.Width, CanvasRectScaled.Height)
             g = Graphics.FromImage(canvasBitmap)
             _rubberBandModus = RubberBandModus
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            g.Dispose()
+            canvasBitmap.Dispose()
         End Sub
 
         ''' <summary>

@@ -163,8 +163,12 @@ Partial Public Class AppWorkspace
 
     Protected Sub OnObjectRubberBand(RubberBand As RectangleF)
         ' A new RubberBandEventArgs is created for each object, so no object sees another one's
-        ' changes to the args.
-        RaiseObjectEvent(Sub(obj) obj.Object_RubberBand(Me, New RubberBandEventArgs(RubberBand, CanvasRectScaled(SelectedPage), RubberBandModus)))
+        ' changes to the args. It is disposed when the object has handled it.
+        RaiseObjectEvent(Sub(obj)
+                             Using args As New RubberBandEventArgs(RubberBand, CanvasRectScaled(SelectedPage), RubberBandModus)
+                                 obj.Object_RubberBand(Me, args)
+                             End Using
+                         End Sub)
     End Sub
 
     Protected Sub OnObjectScaleFactorChanged()
