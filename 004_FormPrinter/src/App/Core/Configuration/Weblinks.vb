@@ -15,9 +15,9 @@ Namespace App.Core.Configuration
         ''' <summary>Base of the web API, without a trailing slash (activation, advertising).</summary>
         Public Shared Property UrlApi As String = FromSettings(NameOf(UrlApi), "http://licensing.example/api")
         ''' <summary>Folder of the update lists (log_free.xml ...) and update files, with a trailing slash.</summary>
-        Public Shared Property UrlUpdates As String = FromSettings(NameOf(UrlUpdates), "http://software.example/updates/")
+        Public Shared Property UrlUpdates As String = FromSettings(NameOf(UrlUpdates), "https://software.example/updates/")
         ''' <summary>Base of the updater download, with a trailing slash.</summary>
-        Public Shared Property UrlSoftware As String = FromSettings(NameOf(UrlSoftware), "http://software.example/")
+        Public Shared Property UrlSoftware As String = FromSettings(NameOf(UrlSoftware), "https://software.example/")
         ''' <summary>Receiver of the error reports (form field ErrorXML).</summary>
         Public Shared Property PHP_ReportError As String = FromSettings(NameOf(PHP_ReportError), "http://software.example/report/error")
 
